@@ -1,0 +1,20 @@
+Imports System
+
+''' <summary>
+''' log type
+''' </summary>
+''' <remarks></remarks>
+Public Enum LogType
+    ''' <summary>
+    ''' update
+    ''' </summary>
+    Update = 0
+    ''' <summary>
+    ''' add
+    ''' </summary>
+    Insert = 1
+    ''' <summary>
+    ''' delete 
+    ''' </summary>
+    Delete = 2
+End Enum

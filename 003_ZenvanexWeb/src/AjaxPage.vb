@@ -1,0 +1,33 @@
+Imports Microsoft.VisualBasic
+Imports System
+Imports System.Text
+Imports System.Web
+Imports System.Web.UI
+
+Public MustInherit Class AjaxPage
+    Inherits System.Web.UI.Page
+
+    ' Methods
+    Protected MustOverride Function GetResponseString() As String
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        Me.Response.Write(Me.GetResponseString)
+    End Sub
+
+    Public Sub Append(ByRef str As StringBuilder, ByVal name As String, ByVal val As Object, Optional ByVal isFirst As Boolean = False)
+        If Not (isFirst) Then
+            str.Append(",")
+        End If
+        str.Append(("""" & name & """:"))
+        If TypeOf (val) Is Integer Then
+            str.Append(val).Append("")
+        Else
+            str.Append("""").Append(val).Append("""")
+        End If
+    End Sub
+
+    Private Sub Page_PreInit(ByVal sender As Object, ByVal e As EventArgs) Handles Me.PreInit
+
+    End Sub
+
+End Class

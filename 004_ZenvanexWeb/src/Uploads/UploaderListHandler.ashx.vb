@@ -1,0 +1,18 @@
+Imports System.Web
+Imports System.Web.HttpServerUtility
+Namespace Uploads
+Public NotInheritable Class UploaderListHandler
+    Implements System.Web.IHttpHandler
+
+    Sub ProcessRequest(ByVal context As HttpContext) Implements IHttpHandler.ProcessRequest
+        context.Response.Write(My.Resources.Page.Replace("{0}", "/Uploader.axd?uploadId=" & context.Request.QueryString("uploadId") & "&t=" & context.Request.QueryString("t")).Replace("{1}", context.Request.QueryString("w")))
+    End Sub
+
+    ReadOnly Property IsReusable() As Boolean Implements IHttpHandler.IsReusable
+        Get
+            Return True
+        End Get
+    End Property
+
+End Class
+End Namespace

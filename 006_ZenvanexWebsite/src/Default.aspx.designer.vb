@@ -1,0 +1,2 @@
+Option Strict On
+Option Explicit On

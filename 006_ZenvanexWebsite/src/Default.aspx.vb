@@ -1,0 +1,18 @@
+Imports Zenvanex.Web
+Imports ZenvaNex
+Imports Zenvanex.BLL
+Imports Zenvanex.DAL
+Imports Ajax
+
+''' <summary>
+''' Empty code-behind. All behaviour comes from ManagePage.
+''' </summary>
+Public Class _Default1
+    Inherits Zenvanex.Web.ManagePage
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+
+    End Sub
+
+
+End Class

@@ -1,0 +1,11 @@
+''' <summary>
+''' Empty code-behind. It inherits Page directly, not ManagePage.
+''' </summary>
+Public Class FrameMain
+    Inherits System.Web.UI.Page
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+
+    End Sub
+
+End Class

@@ -1,0 +1,81 @@
+Imports Zenvanex.BLL.MediaAlbums
+Imports Zenvanex.BLL.HDMediaAlbums
+Imports Zenvanex.BLL.MediaChannels
+Imports Zenvanex.BLL.Media
+Imports Zenvanex.BLL
+Imports Zenvanex.DAL
+Imports Zenvanex.Web
+Public Class MyAlbum
+    Inherits Zenvanex.Web.UserPage
+    Dim hdChanService As MediaChannelsService = Zenvanex.BLL.MediaChannels.Provider.MediaChannelsService
+    Public isHd As Boolean = False
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Ajax.Utility.RegisterTypeForAjax(GetType(MyAlbum))
+
+        If (Not Page.IsPostBack()) Then
+            DataBind()
+        End If
+    End Sub
+
+    Private Sub DataBind()
+        page2._urlPageIndexName = "page"
+        page2._pageSize = 3
+        If (Web.Common.Q("page").Length > 0) Then
+            CurrentPage = CInt(Web.Common.Q("page"))
+        End If
+        If (Web.Common.Q("ishd").Length) > 0 Then
+            isHd = CBool(Web.Common.Q("ishd"))
+        End If
+
+        Dim userName As String = User.Identity.Name
+        If __AdminDebug Then
+            userName = __AdminName
+        End If
+
+        Dim whereParamList As New ArrayList
+        whereParamList.Add(New SqlWhereParam("UserName", userName))
+        If isHd Then
+            DT_Data = Zenvanex.BLL.HDMediaAlbums.Provider.HDMediaAlbumsService.GetPageInstanceByWhereList(CurrentPage, 4, PageCount, whereParamList, "CreateDate DESC")
+
+        Else
+            DT_Data = Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer.GetPageInstanceByWhereList(CurrentPage, 4, PageCount, whereParamList, "CreateDate DESC")
+
+        End If
+        page2.PageCount = PageCount
+        Repeater1.DataSource = DT_Data
+        Repeater1.DataBind()
+    End Sub
+
+    Public Function getChanNameByID(ByVal id As String) As String
+        Dim hdChan As Zenvanex.BLL.MediaChannels.MediaChannels = Zenvanex.BLL.MediaChannels.Provider.NewMediaChannels
+        hdChan.ID = New Guid(id)
+        hdChanService.Data = hdChan
+        hdChanService.SelectSingleInstance()
+        Return hdChan.Name
+    End Function
+
+    <Ajax.AjaxMethod()> _
+    Public Function DelAlm(ByVal id As String, ByVal isHd As Boolean) As Boolean
+        Dim meds As New DataTable
+        Dim whereList As New ArrayList
+        whereList.Add(New SqlWhereParam("AlbumID", id))
+        meds = Zenvanex.BLL.Media.Provider.Medias.SelectsInstance(whereList, "ID")
+
+        If meds IsNot Nothing Then
+            Return False
+        End If
+
+        If isHd Then
+            Dim hdalm As Zenvanex.BLL.HDMediaAlbums.HDMediaAlbums = Zenvanex.BLL.HDMediaAlbums.Provider.NewHDMediaAlbums
+            hdalm.ID = New Guid(id)
+            Zenvanex.BLL.HDMediaAlbums.Provider.HDMediaAlbumsService.Data = hdalm
+            Return Zenvanex.BLL.HDMediaAlbums.Provider.HDMediaAlbumsService.DeleteInstance(True)
+        Else
+            Dim alm As Zenvanex.BLL.MediaAlbums.MediaAlbums = Zenvanex.BLL.MediaAlbums.Provider.NewMediaAlbums
+            alm.ID = New Guid(id)
+            Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer.Data = alm
+            Return Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer.DeleteInstance(True)
+        End If
+
+    End Function
+End Class
