@@ -1,0 +1,25 @@
+#!/usr/bin/env bash
+# Starts the web site: the SQL stand-in (unless something already listens on its port),
+# fastcgi-mono-server4 with the site (006_ZenvanexWebsite/src) and nginx on 127.0.0.1:8080.
+# `bash start-site.sh stop` stops what it started. Ports: SITE_PORT, FASTCGI_PORT, SQL_PORT.
+set -uo pipefail
+cd "$(dirname "$0")"
+root=$PWD
+site=$root/006_ZenvanexWebsite/src
+port=${SITE_PORT:-8080}; fcgi=${FASTCGI_PORT:-9000}; sql=${SQL_PORT:-1433}
+run=${SITE_RUN:-/tmp/zenvanex-site-$port}
+export MONO_IOMAP=all
+listening() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
+stop() { for p in nginx fastcgi sql; do [ -f "$run/$p.pid" ] && kill "$(cat "$run/$p.pid")" 2>/dev/null; rm -f "$run/$p.pid"; done; }
+if [ "${1:-start}" = stop ]; then stop; exit 0; fi
+stop; mkdir -p "$run"
+if ! listening "$sql"; then
+  mono stubs/SqlServer/bin/SqlServer.exe "$run/zenvanex.db" "$sql" >"$run/sql.log" 2>&1 & echo $! >"$run/sql.pid"
+fi
+PATH=$root/stubs:$PATH nohup fastcgi-mono-server4 "/applications=/:$site/" "/socket=tcp:127.0.0.1:$fcgi" \
+  /printlog=true >"$run/fastcgi.log" 2>&1 & echo $! >"$run/fastcgi.pid"
+sed -e "s#SITE_ROOT#$site#; s#127.0.0.1:8080#127.0.0.1:$port#; s#127.0.0.1:9000#127.0.0.1:$fcgi#" \
+  stubs/nginx/zenvanex.conf >"$run/nginx.conf"
+nginx -p "$run" -c "$run/nginx.conf" -g "daemon off;" >"$run/nginx.log" 2>&1 & echo $! >"$run/nginx.pid"
+for i in $(seq 60); do listening "$port" && listening "$fcgi" && listening "$sql" && exit 0; sleep 1; done
+echo "start-site.sh: the site did not come up; see $run/*.log" >&2; exit 1
