@@ -29,6 +29,22 @@ Partial Public Class MyAlbumUpdate
         AddHandler Me.Load, AddressOf Page_Load
     End Sub
 
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        If __AdminDebug Then
+            userName = __AdminName
+        Else
+            userName = User.Identity.Name
+        End If
+        If (Web.Common.Q("ishd").Length) > 0 Then
+            isHd = CBool(Web.Common.Q("ishd"))
+        End If
+        hdId = New Guid(Web.Common.Q("id"))
+        If Not IsPostBack Then
+            ChanDateBind()
+            AlbumsDataBind()
+        End If
+    End Sub
+
     Protected Sub ChanDateBind()
         If isHd = True Then
             Dim chandata As Zenvanex.BLL.HDMediaChannels.HDMediaChannels = Zenvanex.BLL.HDMediaChannels.Provider.NewHDMediaChannels()
