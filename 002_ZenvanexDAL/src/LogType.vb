@@ -17,4 +17,10 @@ Public Enum LogType
     ''' delete 
     ''' </summary>
     Delete = 2
+    ''' <summary>
+    ''' other names of Insert
+    ''' </summary>
+    Add = Insert
+    Create = Insert
+    CreateInstance = Insert
 End Enum

@@ -205,13 +205,13 @@ Public Class SqlParams
     ''' <param name="param"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function GetLikeClause(ByVal param As SqlWhereParam) As String
+    Public Shared Function GetLikeClause(ByVal param As SqlWhereParam, Optional ByVal op As String = " LIKE ") As String
         Dim key As String = ""
         Dim value As String = ""
         key = getLogicType(param.LogicType) & InsertBrackets(param.Name)
         value = GetSqlStringByObjectType("%" + param.Value + "%")
 
-        Return key & " LIKE " & value.Replace("_", "[_]") & ""
+        Return key & op & value.Replace("_", "[_]") & ""
 
     End Function
 
@@ -246,6 +246,14 @@ Public Class SqlParams
         Dim where As String = ""
         If whereParams Is Nothing OrElse whereParams.Count = 0 Then Return where
         For Each wp As SqlWhereParam In whereParams
+            ' No AND/OR at the start or after "(", and AND where two conditions meet without one
+            If wp.WhereType <> SqlWhereType.EndBracket AndAlso wp.WhereType <> SqlWhereType.CUSTOM Then
+                If where.Trim = "" OrElse where.EndsWith("(") Then
+                    If wp.LogicType <> LogicType.NOT Then wp.LogicType = LogicType.NULL
+                ElseIf wp.LogicType = LogicType.NULL Then
+                    wp.LogicType = LogicType.AND
+                End If
+            End If
             Select Case wp.WhereType
                 Case SqlWhereType.Equal
                     where &= getLogicType(wp.LogicType) & InsertBrackets(wp.Name) & " = " & GetSqlStringByObjectType(wp.Value)
@@ -263,6 +271,8 @@ Public Class SqlParams
                     where &= GetInClause(wp)
                 Case SqlWhereType.LIKE
                     where &= GetLikeClause(wp)
+                Case SqlWhereType.NotLike
+                    where &= GetLikeClause(wp, " NOT LIKE ")
                 Case SqlWhereType.CUSTOM
                     where &= wp.Value
                 Case SqlWhereType.StartBracket

@@ -17,4 +17,24 @@ Public Enum SqlWhereType
     [IN]
     StartBracket
     EndBracket
+    NotLike
+    ' Other names callers use for the same conditions
+    EQ = Equal
+    [Equals] = Equal
+    Equel = Equal
+    LogicEqual = Equal
+    等于 = Equal
+    NotEquals = NotEqual
+    lg = NotEqual
+    GE = ThenOrEqual
+    GreaterEqual = ThenOrEqual
+    GreaterOrEquals = ThenOrEqual
+    LE = LessOrEqual
+    LessEqual = LessOrEqual
+    LessOrEquals = LessOrEqual
+    LIKEALL = [LIKE]
+    Contains = [LIKE]
+    包含 = [LIKE]
+    Bracket0 = StartBracket
+    Bracket1 = EndBracket
 End Enum

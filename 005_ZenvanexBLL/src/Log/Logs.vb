@@ -49,7 +49,7 @@ Namespace Log
                         Dim props As System.ComponentModel.PropertyDescriptorCollection = System.ComponentModel.TypeDescriptor.GetProperties(obj, True)
                         For Each prop As System.ComponentModel.PropertyDescriptor In props
                             Dim editAttr As EditAttribute = ZenvaNex.PropertyDescriptor.EditAttribute(prop)
-                            Dim dataAttr As DataAttribute = PropertyDescriptor.DataAttribute(prop)
+                            Dim dataAttr As DataAttribute = prop.DataAttribute()
                             Dim lableStr As String = editAttr.PropertyName
                             ' Properties with an empty label are left out of the message.
                             If lableStr = "" Then Continue For
@@ -67,7 +67,7 @@ Namespace Log
                         Dim props As System.ComponentModel.PropertyDescriptorCollection = System.ComponentModel.TypeDescriptor.GetProperties(obj, True)
                         For Each prop As System.ComponentModel.PropertyDescriptor In props
                             Dim editAttr As EditAttribute = ZenvaNex.PropertyDescriptor.EditAttribute(prop)
-                            Dim dataAttr As DataAttribute = PropertyDescriptor.DataAttribute(prop)
+                            Dim dataAttr As DataAttribute = prop.DataAttribute()
                             Dim lableStr As String = editAttr.PropertyName
                             If lableStr = "" Then Continue For
                             If dataAttr.FieldType = DataType.Key Or dataAttr.FieldType = DataType.Identity Then
@@ -92,7 +92,7 @@ Namespace Log
                         Dim props As System.ComponentModel.PropertyDescriptorCollection = System.ComponentModel.TypeDescriptor.GetProperties(obj, True)
                         For Each prop As System.ComponentModel.PropertyDescriptor In props
                             Dim editAttr As EditAttribute = ZenvaNex.PropertyDescriptor.EditAttribute(prop)
-                            Dim dataAttr As DataAttribute = PropertyDescriptor.DataAttribute(prop)
+                            Dim dataAttr As DataAttribute = prop.DataAttribute()
 
                             Dim lableStr As String = editAttr.PropertyName
                             If lableStr = "" Then Continue For

@@ -27,6 +27,17 @@ Public Enum EditTagType
     Password = 2
     Image = 3
     TextArea = 4
+    ''' <summary>single-line text</summary>
+    TextBox = Text
+    ''' <summary>hidden input</summary>
+    Hidden = 5
+    HiddenField = Hidden
+    ''' <summary>read-only display</summary>
+    Label = 6
+    ''' <summary>no editor</summary>
+    None = 7
+    ''' <summary>multi-choice</summary>
+    CheckBox = 8
 End Enum
 
 End Namespace
