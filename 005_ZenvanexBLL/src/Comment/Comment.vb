@@ -71,6 +71,15 @@ Namespace Comment
             Return count
         End Function
 
+        ''' <summary>
+        ''' One media's comments (ArticleID = the media's ID2), newest first.
+        ''' </summary>
+        Public Function GetCommentByArticleID(ByVal articleID As String) As DataTable
+            Dim list = New ArrayList
+            list.Add(New SqlWhereParam("ArticleID", articleID))
+            Return SelectsInstance(list, "CreationDate DESC")
+        End Function
+
         Function CreateInstance(ByVal idate As IData) As Object
             Dim newComment As Comment = idate
 

@@ -71,6 +71,7 @@ Namespace Media
 		Video
 		Record
 		Audio
+		Vidoe = Video
 	End Enum
 
 	<ZenvaNex.ComponentModel.Edit(True, "{Web:网页服务器,Data:数据服务器,Converter:转换服务器,Files:文件服务器,Recorder:录制服务器}", False, ZenvaNex.ComponentModel.EditTagType.None, False)> _

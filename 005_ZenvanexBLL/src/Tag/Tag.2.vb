@@ -31,11 +31,13 @@ Namespace Tag
     Public Enum TagIsSys
         Custom
         System
+        Yes = System
     End Enum
 
     Public Enum TagType
         Obj
         Field
         Sql
+        Table = Sql
     End Enum
 End Namespace
