@@ -168,7 +168,7 @@ Namespace HDMediaAlbums
         ''' Returns a Boolean as Object. The album count of the owner and the Add log entry are
         ''' written only after a successful insert. idate must implement IMediaAlbums.
         ''' </summary>
-        Public Function CreateInstance(ByVal idate As DAL.IData) As Object
+        Public Overloads Function CreateInstance(ByVal idate As DAL.IData) As Object
             Dim result As Boolean
             Dim item As IMediaAlbums = idate
             result = sqlOp.Insert(idate) > 0

@@ -189,7 +189,7 @@ Namespace MediaAlbums
             Return False
         End Function
 
-        Public Shadows Function CreateInstance(ByVal idate As Zenvanex.DAL.IData)
+        Public Overloads Function CreateInstance(ByVal idate As Zenvanex.DAL.IData)
 
             ' idate must be an IMediaAlbums, because its UserName is read after the insert.
             Dim album As IMediaAlbums = idate

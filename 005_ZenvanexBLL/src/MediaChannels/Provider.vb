@@ -14,13 +14,9 @@ Public Class Provider
     End Function
 
 
-    ''' <summary>
-    ''' Unlike the ad and album providers, this property calls NewInstance rather than GetInstance,
-    ''' with the key "MediaChannelsService".
-    ''' </summary>
     Public Shared ReadOnly Property MediaChannelsService() As MediaChannelsService
         Get
-            Return _Instance.NewInstance(Of MediaChannelsService)("MediaChannelsService")
+            Return _Instance.GetInstance(Of MediaChannelsService)("MediaChannelsService")
         End Get
     End Property
 End Class

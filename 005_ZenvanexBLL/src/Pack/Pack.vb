@@ -232,9 +232,9 @@ Public Class Packs
         Dim arr As New ArrayList
         Dim para As New DAL.SqlWhereParam("UserName", pack.UserName, DAL.SqlWhereType.Equal, DAL.LogicType.And)
         arr.Add(para)
-        para = New DAL.SqlWhereParam("MediaID", pack.MediaID, DAL.SqlWhereType.Equal, DAL.LogicType.Or)
+        para = New DAL.SqlWhereParam("MediaID", pack.MediaID, DAL.SqlWhereType.Equal, DAL.LogicType.And)
         arr.Add(para)
-        para = New DAL.SqlWhereParam("IsHD", pack.IsHD, DAL.SqlWhereType.Equal, DAL.LogicType.Or)
+        para = New DAL.SqlWhereParam("IsHD", pack.IsHD, DAL.SqlWhereType.Equal, DAL.LogicType.And)
         arr.Add(para)
         Dim dt As DataTable = Me.SelectsInstance(arr)
 

@@ -382,7 +382,7 @@ Public Class UsersInRoles
     ''' Returns a Boolean boxed as Object, which Update converts back with CType. The log entry is
     ''' written only when the insert reports affected rows.
     ''' </summary>
-    Public Function CreateInstance(ByVal idate As DAL.IData) As Object
+    Public Overloads Function CreateInstance(ByVal idate As DAL.IData) As Object
         Dim b As Boolean = Me.sqlOp.Insert(idate) > 0
         If b Then
             Me.WriteLog(idate, DAL.LogType.Insert)

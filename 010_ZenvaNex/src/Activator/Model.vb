@@ -150,16 +150,11 @@ Public MustInherit Class ProviderBase
 
 
         If (String.IsNullOrEmpty(_Provider)) Then
-            CTypeFull = "Zenvanex." & _AssemblyName & IIf(_ModelName <> "", "." + _ModelName, "") & "." & className
             ' After this, NewInstance below and every later call take the explicit-provider branch
-            ' with "Zenvanex" as the prefix.
+            ' with "Zenvanex" as the prefix, so the first call and later ones use the same key.
             _Provider = "Zenvanex"
-
-        Else
-            ' This key includes the assembly part, unlike the key built in the branch above.
-            CTypeFull = String.Format("{0}.{1}{2}.{3} , {0}.{1}", _Provider, _AssemblyName, IIf(_ModelName <> "", "." + _ModelName, ""), className)
-
         End If
+        CTypeFull = String.Format("{0}.{1}{2}.{3} , {0}.{1}", _Provider, _AssemblyName, IIf(_ModelName <> "", "." + _ModelName, ""), className)
 
         ' A Nothing result is stored as is, and BaseGet still reports Nothing for it, so the next
         ' call creates again.
