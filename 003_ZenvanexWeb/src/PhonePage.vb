@@ -15,7 +15,7 @@ Public Class PhonePage
 
         ' The sign-in check runs in PreInit, before later page events, and is skipped when admin
         ' debugging is on.
-        If Page.__AdminDebug = False Then
+        If Zenvanex.Web.Page.__AdminDebug = False Then
             OnAuthenticate()
         End If
     End Sub

@@ -81,9 +81,10 @@ Public NotInheritable Class Providers : Inherits Xml.XmlInstance(Of Provider) : 
             Return p
         End Get
         Set(ByVal value As Provider)
-            For Each obj As Object In Items
+            For i As Integer = 0 To Items.Count - 1
+                Dim obj As Object = Items(i)
                 If obj.[GetType]() Is GetType(Provider) AndAlso DirectCast(obj, Provider).Name.ToLower() = name.ToLower() Then
-                    obj = value
+                    Items(i) = value
                     Exit For
                 End If
             Next

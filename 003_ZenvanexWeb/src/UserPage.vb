@@ -35,7 +35,7 @@ Public Class UserPage
             If i = 0 Then
                 sp = New SqlWhereParam("ID", ids(i), SqlWhereType.等于, LogicType.开始)
             Else
-                sp = New SqlWhereParam("ID", ids(i))
+                sp = New SqlWhereParam("ID", ids(i), SqlWhereType.等于, LogicType.Or)
             End If
             whereList.Add(sp)
         Next

@@ -29,4 +29,11 @@ Public Module Array
         ' Calls the two-argument overload above.
         Return Join(strArr, separator)
     End Function
+    ''' <summary>
+    ''' 查找值在数组中的位置，找不到返回 -1
+    ''' </summary>
+    <System.Runtime.CompilerServices.Extension()> _
+    Public Function IndexOf(ByVal self As String(), ByVal value As String) As Integer
+        Return System.Array.IndexOf(self, value)
+    End Function
 End Module

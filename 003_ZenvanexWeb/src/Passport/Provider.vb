@@ -8,10 +8,11 @@ Namespace Passport
     Public NotInheritable Class Provider
 
 #Region "Encryption Keys"
-        Friend Const PASS_KEY As String = "REPLACE_WITH_PASS_KEY"
-        Friend Const PASS_IV As String = "REPLACE_WITH_PASS_IV"
-        Friend Const COOKIE_KEY As String = "REPLACE_WITH_COOKIE_KEY"
-        Friend Const COOKIE_IV As String = "REPLACE_WITH_COOKIE_IV"
+        ' appSettings of web.config: hex TripleDES keys (48 digits) and IVs (16 digits).
+        Friend Shared ReadOnly PASS_KEY As String = System.Web.Configuration.WebConfigurationManager.AppSettings("PassportPassKey")
+        Friend Shared ReadOnly PASS_IV As String = System.Web.Configuration.WebConfigurationManager.AppSettings("PassportPassIV")
+        Friend Shared ReadOnly COOKIE_KEY As String = System.Web.Configuration.WebConfigurationManager.AppSettings("PassportCookieKey")
+        Friend Shared ReadOnly COOKIE_IV As String = System.Web.Configuration.WebConfigurationManager.AppSettings("PassportCookieIV")
 #End Region
 
 #Region "Regular Expression"
@@ -71,7 +72,7 @@ Namespace Passport
         '登录
         Public Shared Function Login(ByVal userName As String, ByVal passWord As String) As MembershipEventStatus
 
-            Dim status As MembershipEventStatus
+            Dim status As MembershipEventStatus = MembershipEventStatus.ProviderError
             Dim vs As MembershipEventStatus = CommonVerifity(userName, passWord, passWord)
             If vs <> MembershipEventStatus.Success Then
                 status = vs
@@ -96,11 +97,11 @@ Namespace Passport
                             End If
                             '添加积分
                             tUser.Point += LoginPoint
-                            '设置登录以及过期cookies，写入用户名为登录名
-                            AuthenticateModule.SetAuthCookie(userName)
                             '更新相关属性
                             Zenvanex.BLL.DTCount.Provider.CountService.UpdateLoginCount(DateTime.Now)
                             If Zenvanex.BLL.User.Provider.Users.Login(tUser) Then
+                                '设置登录以及过期cookies，写入用户名为登录名
+                                AuthenticateModule.SetAuthCookie(userName)
                                 status = MembershipEventStatus.Success
                             Else
                             End If
