@@ -3,7 +3,7 @@ Namespace Analysis.DataBind
 ''' CachableConfig
 ''' </summary>
 Public Class CachableConfigs
-    Inherits XmlInstance(Of CachableConfig)
+    Inherits Xml.XmlInstance(Of CachableConfig)
 
     Private Const _CacheName As String = "Zenvanex.Output.CachableConfig"
     Private Shared SYSTEM_CONFIG_PATH As String = "/App_Data/Config/System/"
@@ -11,17 +11,17 @@ Public Class CachableConfigs
     Private Sub New()
         ' Needs a current HttpContext to map the path from the application root.
         MyBase.New(System.Web.HttpContext.Current.Server.MapPath(SYSTEM_CONFIG_PATH) & "CachableConfigs.config")
-        Dim rootNode As Xml.XmlNode = XmlDocument.SelectSingleNode(Me.RootNodeName)
-        For Each node As Xml.XmlNode In rootNode.ChildNodes
+        Dim rootNode As Global.System.Xml.XmlNode = XmlDocument.SelectSingleNode(Me.RootNodeName)
+        For Each node As Global.System.Xml.XmlNode In rootNode.ChildNodes
             ' Comments and elements other than "add", in any letter case, are skipped.
-            If node.NodeType = Xml.XmlNodeType.Comment OrElse node.Name.ToLower <> "add" Then
+            If node.NodeType = Global.System.Xml.XmlNodeType.Comment OrElse node.Name.ToLower <> "add" Then
                 Continue For
             End If
-            Dim attrKey As Xml.XmlAttribute = node.Attributes("key")
-            Dim attrCachable As Xml.XmlAttribute = node.Attributes("cachable")
-            Dim attrHtmlPath As Xml.XmlAttribute = node.Attributes("htmlpath")
-            Dim attrExtension As Xml.XmlAttribute = node.Attributes("extension")
-            Dim attrplayerfolderformat As Xml.XmlAttribute = node.Attributes("playerfolderformat")
+            Dim attrKey As Global.System.Xml.XmlAttribute = node.Attributes("key")
+            Dim attrCachable As Global.System.Xml.XmlAttribute = node.Attributes("cachable")
+            Dim attrHtmlPath As Global.System.Xml.XmlAttribute = node.Attributes("htmlpath")
+            Dim attrExtension As Global.System.Xml.XmlAttribute = node.Attributes("extension")
+            Dim attrplayerfolderformat As Global.System.Xml.XmlAttribute = node.Attributes("playerfolderformat")
 
             ' An entry lacking any of key, cachable, htmlpath or extension is skipped without any
             ' error.

@@ -93,14 +93,13 @@ Namespace Output.Items
                     Dim listPageOutPut As BLL.PageOutput.PageOutput = Me.getPageOutByTempName("list" & ID)
 
                     If listPageOutPut Is Nothing Then
-                        listIndexPage = 0
+                        listIndexPage = 1
                     Else
                         listIndexPage = listPageOutPut.Page
                     End If
                     Dim k As Integer = 0
                     ' Resumes from the page saved in the PageOutput record named "list" & ID. With
-                    ' no record it starts at 0. The bound is inclusive, so listCountPage + 1 pages
-                    ' are rendered, and page 0 is written as file index _PageCount + 1.
+                    ' no record it starts at 1.
                     For listIndexPage = listIndexPage To listCountPage
                         _Page = listIndexPage
                         _Type = 0
@@ -133,11 +132,10 @@ Namespace Output.Items
 
                                 o.Numbers = 0
                                 o.PageName = "list" & ID
-                                ' A new record stores the total page count as its Page, not the
-                                ' page just written.
-                                o.Page = _PageCount
+                                o.Page = Page
                                 s.Data = o
                                 s.CreateInstance()
+                                listPageOutPut = Me.getPageOutByTempName("list" & ID)
                             Else
                                 o.ID = listPageOutPut.ID
                                 s.Data = o
@@ -157,16 +155,14 @@ Namespace Output.Items
 
                     dtHelper.SysTag = New Analysis.DataBind.Items.Channels
                     Dim pageCount As Integer = BLL.MediaChannels.Provider.MediaChannelsService.GetPageCount(16)
-                    listCountPage = pageCount
+                    listCountPage = Math.Max(pageCount, 1)
                     _PageCount = listCountPage
 
                     Dim listPageOutPut As BLL.PageOutput.PageOutput = Me.getPageOutByTempName("list" & ID)
 
                     Dim k As Integer = 0
-                    ' Starts at 0 with an inclusive bound and no clamp, so it renders pageCount +
-                    ' 1 pages. With a count of 0 it still renders page 0 once, written as
-                    ' Default_0_0.
-                    For listIndexPage = 0 To listCountPage
+                    ' Clamped to at least 1, so an empty list still gets page 1.
+                    For listIndexPage = 1 To listCountPage
                         _Page = listIndexPage
                         _Type = 0
                         SetSysTagParams(dtHelper.SysTag)
@@ -222,12 +218,12 @@ Namespace Output.Items
 
                     Dim listPageOutPut As PageOutput.PageOutput = Me.getPageOutByTempName("hdlist" & ID)
                     If listPageOutPut Is Nothing Then
-                        listIndexPage = 0
+                        listIndexPage = 1
                     Else
                         listIndexPage = listPageOutPut.Page
                     End If
                     ' Same resume logic as the standard channel list, keyed "hdlist" & ID. Without
-                    ' a record it starts at 0.
+                    ' a record it starts at 1.
                     For listIndexPage = listIndexPage To listCountPage
                         _Page = listIndexPage
                         _Type = 0
@@ -242,7 +238,7 @@ Namespace Output.Items
                         returnValue = CacheHtml(DT_StringBuild, DT_FileName, DT_FileExtension, DT_FilePath)
 
                         ' Only the final page saves a checkpoint. A run stopped earlier restarts
-                        ' from whatever Page the record already holds, or from 0.
+                        ' from whatever Page the record already holds, or from 1.
                         If _Page = _PageCount Then
                             Dim o As BLL.PageOutput.PageOutput = BLL.PageOutput.Provider.NewPageOutput
                             Dim s As BLL.PageOutput.PageOutputs = BLL.PageOutput.Provider.PageOutputs
@@ -281,7 +277,7 @@ Namespace Output.Items
 
                 Case TemplateType.专辑
                     dtHelper.SysTag = New Analysis.DataBind.Items.Albums
-                    Dim listCnt As Integer = BLL.MediaAlbums.Provider.mediaAlbusSer.GetPageCount(16)
+                    Dim listCnt As Integer = BLL.MediaAlbums.Provider.mediaAlbusSer.GetPageCount(dtHelper.SysTag.PageSize)
                     If listCnt <= 0 Then
                         listCountPage = 1
                     Else
@@ -419,10 +415,8 @@ Namespace Output.Items
                             s.UpdateInstance()
                         End If
                         k = k + 1
-                        ' The progress total is the number of pages left after the resume point.
-                        ' For example, resuming at 31 of 90 reports k out of 59. The loop is
-                        ' inclusive, so it runs 60 times and k ends at 60.
-                        Dim res1 As Boolean = updateProc(k, pageCount - listIndexPage)
+                        ' The progress total is the number of pages from the resume point on.
+                        Dim res1 As Boolean = updateProc(k, pageCount - listIndexPage + 1)
                     Next
                     Return returnValue
                 Case TemplateType.高清全部视频列表
@@ -463,7 +457,7 @@ Namespace Output.Items
                             s.UpdateInstance()
                         End If
                         k = k + 1
-                        Dim res1 As Boolean = updateProc(k, pageCount - listIndexPage)
+                        Dim res1 As Boolean = updateProc(k, pageCount - listIndexPage + 1)
                     Next
                     Return returnValue
                 Case TemplateType.全服点击排行榜调取页面
@@ -566,7 +560,7 @@ Namespace Output.Items
                         Case CacheType.All
                             Dim al As New ArrayList
                             Dim p1 As New SqlWhereParam("IsApproved", True, SqlWhereType.Equal, LogicType.And)
-                            Dim p2 As New SqlWhereParam("IsConverted", True, SqlWhereType.Equal, LogicType.Or)
+                            Dim p2 As New SqlWhereParam("IsConverted", True, SqlWhereType.Equal, LogicType.And)
                             al.Add(p1)
                             al.Add(p2)
                             table = BLL.Media.Provider.Medias.SelectsInstance(al, "ID DESC")
@@ -846,6 +840,8 @@ Namespace Output.Items
                     returnValue = "allhdList"
                 Case TemplateType.频道视频点击排行榜
                     returnValue = "ChanList"
+                Case TemplateType.Special, TemplateType.SpecialContent, TemplateType.NewsList, TemplateType.News, TemplateType.CommentList, TemplateType.Picture, TemplateType.PicturesList, TemplateType.Pictures, TemplateType.Live, TemplateType.Column, TemplateType.Music, TemplateType.MusicPlay, TemplateType.Link, TemplateType.MicroBlogList
+                    returnValue = pageType.ToString.ToLower
             End Select
             Return returnValue
         End Function

@@ -11,8 +11,8 @@ Public Class HDAlbums
 
     Public Overrides Function GetTemplateTag(ByVal tagName As String) As Object
         Select Case tagName
-            ' Matches only the lowercase name "title" and returns fixed text with no site name.
-            Case "title"
+            ' Fixed text with no site name.
+            Case "Title"
                 Return "高清频道 - 示例播客 V5.0"
             Case "HDAlbums"
                 Dim order As String = ""
