@@ -4,6 +4,7 @@ Imports ZenvaNex
 Imports Zenvanex.BLL
 Imports Zenvanex.DAL
 Imports Zenvanex.BLL.Comment
+Imports Provider = Zenvanex.BLL.Comment.Provider
 Imports Ajax
 Public Partial Class CommentList
     Inherits Zenvanex.Web.ManagePage

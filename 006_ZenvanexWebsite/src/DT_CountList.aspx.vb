@@ -2,6 +2,7 @@ Imports Zenvanex.Web
 Imports ZenvaNex
 Imports Zenvanex.BLL
 Imports Zenvanex.BLL.DTCount
+Imports Provider = Zenvanex.BLL.DTCount.Provider
 Imports Zenvanex.DAL
 Imports Ajax
 Partial Public Class DTCountList

@@ -3,6 +3,7 @@ Imports ZenvaNex
 Imports Zenvanex.BLL
 Imports Zenvanex.DAL
 Imports Zenvanex.BLL.Log
+Imports Provider = Zenvanex.BLL.Log.Provider
 Imports Ajax
 
 Partial Public Class LogList

@@ -1,4 +1,5 @@
 Imports Zenvanex.BLL.MediaAds
+Imports Provider = Zenvanex.BLL.MediaAds.Provider
 Imports ZenvaNex
 Imports Zenvanex.Web
 

@@ -1,5 +1,6 @@
 Imports System.Data
 Imports Zenvanex.BLL.Media
+Imports Provider = Zenvanex.BLL.Media.Provider
 Imports Zenvanex.Web
 
 Public Class MediaUpdate

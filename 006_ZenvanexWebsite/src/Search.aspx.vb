@@ -186,7 +186,7 @@ Public Class Search
                     Dim first As Boolean = True
                     For Each column As DataColumn In dt.Columns
                         If column.ColumnName = "PathUrl" Then
-                            rows("PathUrl") = Items.PathCollection.MemberCenter + "?UserName=" + rows("UserName").ToString()
+                            rows("PathUrl") = Zenvanex.Analysis.DataBind.Items.PathCollection.MemberCenter + "?UserName=" + rows("UserName").ToString()
                         End If
 
                         If fields.Contains(column.ColumnName) Then

@@ -1,5 +1,6 @@
 Imports Zenvanex.Web
 Imports Zenvanex.BLL.User
+Imports Provider = Zenvanex.BLL.User.Provider
 Imports Zenvanex.Web.Common
 Public Class UserAdd
     Inherits ManagePage

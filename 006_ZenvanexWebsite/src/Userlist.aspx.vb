@@ -2,6 +2,7 @@ Imports System.Web.UI.WebControls
 Imports Ajax
 Imports Zenvanex.Web
 Imports Zenvanex.BLL.User
+Imports Provider = Zenvanex.BLL.User.Provider
 Imports Zenvanex.Web.Common
 Public Class UserList
     Inherits ManagePage

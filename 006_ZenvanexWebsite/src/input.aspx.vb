@@ -6,7 +6,7 @@ Partial Class AudioImage
     Public MediaID As String
     Public MediaType As String
     Public IsHD As Boolean
-    Public Media As Media.IMedia
+    Public Media As IMedia
     Public FileServer As Server.Server
     Public Max As Integer
     Public convertIndex As String

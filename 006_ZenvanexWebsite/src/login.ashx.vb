@@ -52,7 +52,7 @@ Public Class Login1
                         ' The user fields come from decrypting the cookie named by
                         ' Passport.Provider.CookieName in this request's cookies.
                         Dim cookieValue = Me.Request.Cookies(Passport.Provider.CookieName).Value
-                        Dim loginUser As User = CType(AuthenticateModule.Decrypt(cookieValue), User)
+                        Dim loginUser As Site.User = CType(AuthenticateModule.Decrypt(cookieValue), Site.User)
                         '向前台页面写入用户名信息
                         Append(jsonStr, "username", loginUser.Name, True)
                         retuTf = False
