@@ -13,7 +13,7 @@ Public Class GetConfig
         ' A missing or unknown config leaves value as Nothing.
         Select Case _config
             Case "authentPath"
-                value = "/AJaxPage/authenticate.aspx"
+                value = "/Authenticate.ashx"
             Case "Strings"
                 Dim a As String = ""
                 ' Joins every string value with commas. For example, values a and b give "a,b"

@@ -15,7 +15,7 @@ Public Class Login
         ' Only the Normal status counts as a successful login.
         Dim evmsg As Passport.MembershipEventStatus = Passport.Provider.Login(username, pwd)
 
-        If evmsg = Passport.MembershipEventStatus.Normal Then
+        If evmsg = Passport.MembershipEventStatus.Success Then
             Response.Redirect("/Management/Default.aspx")
         Else
             ' Any other status shows the provider's message and stays on this page.

@@ -21,7 +21,7 @@ Public Class Regsiter
             Case "username"
                 Dim str As String = Request.Params("UserName").ToString()
                 Dim verifity = Web.Passport.Provider.VeritifyUserName(str, "888888", "888888", True)
-                If verifity = Web.Passport.MembershipEventStatus.UserNameExisted Then
+                If verifity = Web.Passport.MembershipEventStatus.SuccessUserName Then
                     status = True
                 End If
                 message = Zenvanex.Web.Passport.Provider.GetMembershipEventStatusMessage(verifity)

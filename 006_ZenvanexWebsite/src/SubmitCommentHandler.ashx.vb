@@ -38,7 +38,7 @@ Public Class SubmitCommentHandler
         Dim isHDMedia As Boolean = IIf(type.ToLower() = "hdplayer", True, False)
         Dim comment As BLL.Comment.Comment = BLL.Comment.Provider.NewComment()
 
-        id = IIf(isHDMedia, BLL.HDMedia.Provider.HDMedias.GetID2ByID(CInt(id)), BLL.Media.Provider.Medias.GetID2ByID(CInt(id)))
+        id = If(isHDMedia, BLL.HDMedia.Provider.HDMedias.GetID2ByID(CInt(id)), BLL.Media.Provider.Medias.GetID2ByID(CInt(id)))
 
         comment.ArticleID = New Guid(id)
         comment.UserName = name

@@ -87,7 +87,7 @@ Public Class AmlPage
             sb.Append(dt.Rows(i).Item("PointCount").ToString)
             sb.Append(""",")
             sb.Append("""")
-            sb.Remove(sb.Length - 1, 1)
+            sb.Remove(sb.Length - 2, 2)
             sb.Append("},")
         Next
         ' Drops the comma after the last object; with no rows there is none to drop.
