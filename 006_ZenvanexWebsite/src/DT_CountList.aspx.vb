@@ -54,6 +54,6 @@ Partial Public Class DTCountList
     ''' Formats a date as yyyy-MM-dd, for example 2024-03-05.
     ''' </summary>
     Public Shared Function GetDate(ByRef da As DateTime) As String
-        Return ZenvaNex.[String].Format(CStr(da), "yyyy-MM-dd")
+        Return da.ToString("yyyy-MM-dd")
     End Function
 End Class

@@ -21,7 +21,7 @@ Public Class MediaAdsList
         Dim model As MediaAds = Provider.NewMediaAds
 
         Page2._urlPageIndexName = "page"
-        Page2._pageSize = CurrentPage
+        Page2._pageSize = PageSize
 
         If q("page").Length > 0 Then
             CurrentPage = q("page")
@@ -36,7 +36,7 @@ Public Class MediaAdsList
 
 
     Public Shared Function GetDate(ByVal da As DateTime) As String
-        Return String.Format(da, "yyyy-MM-dd")
+        Return da.ToString("yyyy-MM-dd")
     End Function
 
     Protected Sub Repeater1_ItemCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.RepeaterCommandEventArgs) Handles Repeater1.ItemCommand

@@ -30,7 +30,6 @@ Public Class MediaUpdate
 
             txtMediaName.Text = model.Name
             rpdAml.SelectedValue = model.AlbumID.ToString
-            IsApproved.SelectedValue = model.IsApproved.ToString
             rpdChan.SelectedValue = model.ChannelID.ToString
             IsApproved.SelectedValue = getTrueAndFalse(model.IsApproved)
             IsBest.SelectedValue = getTrueAndFalse(model.IsBest)

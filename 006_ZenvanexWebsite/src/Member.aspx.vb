@@ -156,7 +156,7 @@ Public Class Member
             selectStatic = 0
         End If
 
-        If selectStatic = 5 Mod selectStatic = 6 Then
+        If selectStatic = 5 Or selectStatic = 6 Then
             Return Zenvanex.Output.Items.Cache_New.GetAlbumPath(id, False, 0, 1)
         Else
             Return Zenvanex.Output.Items.Cache_New.GetImgPath(Eval("ID").ToString, False)

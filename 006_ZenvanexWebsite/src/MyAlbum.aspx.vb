@@ -61,7 +61,7 @@ Public Class MyAlbum
         whereList.Add(New SqlWhereParam("AlbumID", id))
         meds = Zenvanex.BLL.Media.Provider.Medias.SelectsInstance(whereList, "ID")
 
-        If meds IsNot Nothing Then
+        If meds.Rows.Count > 0 Then
             Return False
         End If
 
