@@ -1,12 +1,12 @@
 -- Zenvanex: the rows a fresh site needs, as T-SQL for SQL Server.
--- The administrator's Password is a placeholder: the site's setup replaces it with the value
--- Passport.Provider stores (the password encrypted with the site's keys).
+-- The administrator (admin, password admin888): Password holds it as Passport.Provider stores it,
+-- encrypted with the PassportPassKey/PassportPassIV of the site's web.config.
 
 INSERT INTO dbo.DT_Passport_Roles (ID, IsSystem, RoleName)
 VALUES ('6A1C3E2B-7D54-4F0A-9B1E-2C3D4E5F6A70', 1, N'管理员');
 
 INSERT INTO dbo.DT_Passport_Users (ID, UserName, Nick, Password, Email, IsApproved)
-VALUES ('0F3B2A19-5C6D-4E7F-8A9B-1C2D3E4F5A60', N'admin', N'admin', N'REPLACE_WITH_ADMIN_PASSWORD', N'admin@localhost', 1);
+VALUES ('0F3B2A19-5C6D-4E7F-8A9B-1C2D3E4F5A60', N'admin', N'admin', N'Ioy9L2/AoDA+2BhwTqSjpA==', N'admin@localhost', 1);
 
 INSERT INTO dbo.DT_Passport_UsersInRoles (RoleID, UserID)
 VALUES ('6A1C3E2B-7D54-4F0A-9B1E-2C3D4E5F6A70', '0F3B2A19-5C6D-4E7F-8A9B-1C2D3E4F5A60');
