@@ -14,7 +14,7 @@ stop() { for p in nginx fastcgi sql; do [ -f "$run/$p.pid" ] && kill "$(cat "$ru
 if [ "${1:-start}" = stop ]; then stop; exit 0; fi
 stop; mkdir -p "$run"
 if ! listening "$sql"; then
-  mono stubs/SqlServer/bin/SqlServer.exe "$run/zenvanex.db" "$sql" >"$run/sql.log" 2>&1 & echo $! >"$run/sql.pid"
+  mono stubs/SqlServer/bin/SqlServer.exe "$sql" >"$run/sql.log" 2>&1 & echo $! >"$run/sql.pid"
 fi
 PATH=$root/stubs:$PATH nohup fastcgi-mono-server4 "/applications=/:$site/" "/socket=tcp:127.0.0.1:$fcgi" \
   /printlog=true >"$run/fastcgi.log" 2>&1 & echo $! >"$run/fastcgi.pid"

@@ -10,6 +10,13 @@ Public MustInherit Class AjaxPage
     ' Methods
     Protected MustOverride Function GetResponseString() As String
 
+    ' Page_Load is wired by Handles: a handler page made without markup (WebHandler) must not wire it again by name.
+    Protected Overrides ReadOnly Property SupportAutoEvents() As Boolean
+        Get
+            Return False
+        End Get
+    End Property
+
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Me.Response.Write(Me.GetResponseString)
     End Sub
