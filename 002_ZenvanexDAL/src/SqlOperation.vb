@@ -481,7 +481,7 @@ Public Class SqlOperation
     End Function
 
     Public Shared Sub SaveLog(ByVal TxtStr As String, ByVal tempDir As String)
-        Dim saveLogBol As Boolean = WebConfigurationManager.AppSettings("Debug")
+        Dim saveLogBol As Boolean = If(WebConfigurationManager.AppSettings("Debug"), "False")
         If saveLogBol = False Then
             Exit Sub
         End If
