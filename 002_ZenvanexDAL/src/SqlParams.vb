@@ -209,7 +209,7 @@ Public Class SqlParams
         Dim key As String = ""
         Dim value As String = ""
         key = getLogicType(param.LogicType) & InsertBrackets(param.Name)
-        value = GetSqlStringByObjectType("%" + param.Value + "%")
+        value = GetSqlStringByObjectType("%" & param.Value & "%")
 
         Return key & op & value.Replace("_", "[_]") & ""
 

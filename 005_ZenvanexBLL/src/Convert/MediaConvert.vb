@@ -20,8 +20,8 @@ Namespace Convert
         Private _ServerID As Guid
         Private _CurrentExt As String
         ''' <summary>
-        ''' A status code rather than a flag. The HasConverted queries look for 3, and Converted
-        ''' writes 0.
+        ''' A status code rather than a flag. The HasConverted queries look for 3, which Converted
+        ''' writes.
         ''' </summary>
         Private _IsConverted As Integer
         ''' <summary>
@@ -144,10 +144,11 @@ Namespace Convert
 
         ''' <summary>
         ''' 转换状态
-        ''' 0:转换完毕
-        ''' 1:等待转换
+        ''' 0:等待转换
+        ''' 1:排队
         ''' 2:正在转换
-        ''' 3:转换失败
+        ''' 3:转换完毕
+        ''' 4:转换失败
         ''' </summary>
         ''' <value></value>
         ''' <remarks></remarks>

@@ -149,8 +149,8 @@ Namespace Convert
             ' Loads the stored row first, so only the status changes. Returns False, without
             ' writing, when no record has this ID.
             If sqlOp.SelectSingle(convertData, True) Then
-                ' 0 marks the conversion as finished.
-                convertData.IsConverted = 0
+                ' ConvertType.IsConverted (3) marks the conversion as finished.
+                convertData.IsConverted = Media.ConvertType.IsConverted
                 Me.Data = convertData
                 Return Me.UpdateInstance(True)
             Else

@@ -89,10 +89,10 @@ Public Class DTCountService
         Wheres.Add(New SqlWhereParam("TodayDate", todayDate.ToString(DateFormat)))
         id = ScalarFieldValue(Wheres, "ID", "").ToString
         ' No row exists for this day. Insert one, then look it up again so the returned object
-        ' carries the stored ID and counters.
+        ' carries the stored ID and counters; Nothing when the insert fails.
         If String.IsNullOrEmpty(id) Then
             Data.TodayDate = todayDate
-            CreateInstance(Data)
+            If Not CreateInstance(Data) Then Return Nothing
             Return GetDTCountByTodayDate(todayDate)
         End If
         Data.ID = New Guid(id)
@@ -106,8 +106,8 @@ Public Class DTCountService
     Public Function getCountByDate(ByVal startTime As DateTime, ByVal endTime As DateTime) As DataTable
         Dim Table As New DataTable
         Dim Wheres As New ArrayList
-        Wheres.Add(New SqlWhereParam("TodayDate", startTime.ToString(DateFormat), SqlWhereType.Like, LogicType.And))
-        Wheres.Add(New SqlWhereParam("TodayDate", endTime.ToString(DateFormat), SqlWhereType.NotLike, LogicType.Or))
+        Wheres.Add(New SqlWhereParam("TodayDate", startTime.ToString(DateFormat), SqlWhereType.ThenOrEqual, LogicType.And))
+        Wheres.Add(New SqlWhereParam("TodayDate", endTime.ToString(DateFormat), SqlWhereType.LessOrEqual, LogicType.And))
         Table = SelectsInstance(Wheres, "TodayDate DESC")
         Return Table
     End Function

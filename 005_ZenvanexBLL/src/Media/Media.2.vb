@@ -422,7 +422,7 @@ Namespace Media
         ''' Returns "" when the stored UploadDate does not parse as a date. Both the check and the
         ''' conversion use the current culture.
         ''' </summary>
-        Public Function GetUploadDateByID(ByVal id As String, Optional ByVal format As String = "yyyy-MM-dd hh:mm:ss") As String
+        Public Function GetUploadDateByID(ByVal id As String, Optional ByVal format As String = "yyyy-MM-dd HH:mm:ss") As String
             Dim sqllist As New ArrayList
             sqllist.Add(New SqlWhereParam("ID", id, SqlWhereType.Equal, LogicType.And))
             Dim times As String = CStr(MyBase.ScalarFieldValue(sqllist, "UploadDate", ""))

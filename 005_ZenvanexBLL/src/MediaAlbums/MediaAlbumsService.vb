@@ -29,7 +29,9 @@ Namespace MediaAlbums
             sqlWhere = New SqlWhereParam("Name", Name, SqlWhereType.Equals, LogicType.None)
             sqlWhereList.Add(sqlWhere)
             Dim album As New MediaAlbums
-            If sqlOp.Selects(album, sqlWhereList, 0, "").Rows.Count > 0 Then
+            Dim found As DataTable = sqlOp.Selects(album, sqlWhereList, 0, "")
+            If found.Rows.Count > 0 Then
+                album.ID = found.Rows(0)("ID")
                 album.IsApproved = auth
                 Return sqlOp.Update(album) > 0
             End If
@@ -59,7 +61,9 @@ Namespace MediaAlbums
             sqlWhere = New SqlWhereParam("Name", Name, SqlWhereType.Equals, LogicType.None)
             sqlWhereList.Add(sqlWhere)
             Dim album As New MediaAlbums
-            If sqlOp.Selects(album, sqlWhereList, 0, "").Rows.Count > 0 Then
+            Dim found As DataTable = sqlOp.Selects(album, sqlWhereList, 0, "")
+            If found.Rows.Count > 0 Then
+                album.ID = found.Rows(0)("ID")
                 album.IsBest = auth
                 Return sqlOp.Update(album) > 0
             End If

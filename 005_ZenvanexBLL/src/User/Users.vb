@@ -175,7 +175,7 @@ Namespace User
 
             arrwhere.Add(whereparam)
 
-            dt = Media.Provider.Medias.SelectsInstance(arrwhere, "")
+            dt = Me.SelectsInstance(arrwhere, "")
 
             Return dt
 

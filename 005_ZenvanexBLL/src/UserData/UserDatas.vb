@@ -42,9 +42,9 @@ Namespace UserData
             userdata.UserName = userName
             Me.Data = userdata
             ' With no row for this name, one is inserted and then read back, so the counters start
-            ' from a stored row.
+            ' from a stored row; Nothing when the insert fails.
             If Me.SelectSingleInstance() = False Then
-                Me.CreateInstance(userdata)
+                If Not Me.CreateInstance(userdata) Then Return Nothing
                 Return GetUserDateByUserName(userName)
             Else
                 Return userdata
