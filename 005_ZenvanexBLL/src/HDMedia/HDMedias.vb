@@ -143,9 +143,8 @@ Namespace HDMedia
                 Dim ndate As DateTime
                 ldate = media.LastView
                 ndate = Now
-                ' Only the day-of-month numbers are compared. When they differ, yesterday's count
-                ' takes today's value and today restarts at 1.
-                If ldate.Day = ndate.Day Then
+                ' On a new day, yesterday's count takes today's value and today restarts at 1.
+                If ldate.Date = ndate.Date Then
                     media.TodayView += 1
                 Else
                     media.YestodayView = media.TodayView
@@ -161,8 +160,8 @@ Namespace HDMedia
                 ' The week count continues only while span.Days is between 0 and 6. Otherwise it
                 ' restarts at 1.
                 media.WeekView = IIf(span.Days < 7 And span.Days > -1, media.WeekView + 1, 1)
-                ' Only the month number is compared.
-                media.MonthView = IIf(ldate.Month = ndate.Month, media.MonthView + 1, 1)
+                ' A different month (or year) restarts the month count.
+                media.MonthView = IIf(ldate.Year = ndate.Year And ldate.Month = ndate.Month, media.MonthView + 1, 1)
                 media.TotalView += 1
                 media.LastView = ndate
                 ' The album total and the player count are bumped only after the media row is
@@ -461,6 +460,7 @@ Namespace HDMedia
             Dim alist As New ArrayList
             alist.Add(New DAL.SqlWhereParam("ID2", id2))
             Dim id As String = ScalarFieldValue(alist, "ID", "").ToString
+            If id = "" Then Return Nothing
             Dim media As HDMedia = Provider.NewHDMedia
             media.ID = CInt(id)
             Me.Data = media
@@ -499,6 +499,7 @@ Namespace HDMedia
             alist.Add(New DAL.SqlWhereParam("ServerID", serverID))
 
             Dim id As String = ScalarFieldValue(alist, "ID", "").ToString
+            If id = "" Then Return Nothing
             Dim media As HDMedia = Provider.NewHDMedia
             media.ID = CInt(id)
             Me.Data = media

@@ -196,7 +196,7 @@ Namespace Media
 #Region "根据文件名获取媒体"
         ''' <summary>
         ''' Two steps: look up the ID matching file name, extension, user and server, then load the
-        ''' full record. The looked-up value must parse as an integer or CInt throws.
+        ''' full record. Nothing when no record matches.
         ''' </summary>
         Public Function GetMediaByFileName(ByVal fileName As String, ByVal fileExt As String, ByVal userName As String, ByVal serverID As String) As Media
             Dim ID As String
@@ -206,6 +206,7 @@ Namespace Media
             sqllist.Add(New SqlWhereParam("UserName", userName, SqlWhereType.Equal, LogicType.None))
             sqllist.Add(New SqlWhereParam("ServerID", serverID, SqlWhereType.Equal, LogicType.None))
             ID = ScalarFieldValue(sqllist, "ID", "").ToString
+            If ID = "" Then Return Nothing
 
             Dim mediaInfo As Media = Provider.NewMedia()
             mediaInfo.ID = CInt(ID)
@@ -291,9 +292,8 @@ Namespace Media
             If Me.SelectSingleInstance() Then
                 ' Now is read once so every comparison below uses the same instant.
                 Dim lastVisit As DateTime = _media.LastView, nowDate As DateTime = Now
-                ' Only the day of month is compared. On a new day the old TodayView moves to
-                ' YestodayView and today restarts at 1.
-                If lastVisit.Day = nowDate.Day Then
+                ' On a new day the old TodayView moves to YestodayView and today restarts at 1.
+                If lastVisit.Date = nowDate.Date Then
                     _media.TodayView += 1
                 Else
                     _media.YestodayView = _media.TodayView
@@ -314,8 +314,8 @@ Namespace Media
                 ' also gives 0.
                 _media.WeekView = CInt(IIf(spanValue.Days < 7 And spanValue.Days > -1, _media.WeekView + 1, 1))
 
-                ' Only the month number is compared; a different month restarts MonthView at 1.
-                _media.MonthView = CInt(IIf(lastVisit.Month = nowDate.Month, _media.MonthView + 1, 1))
+                ' A different month (or year) restarts MonthView at 1.
+                _media.MonthView = CInt(IIf(lastVisit.Year = nowDate.Year And lastVisit.Month = nowDate.Month, _media.MonthView + 1, 1))
                 _media.TotalView += 1
                 _media.LastView = nowDate
                 ' The album total and the daily play count change only after the media row saves.
@@ -480,9 +480,8 @@ Namespace Media
 #End Region
 #Region "根据mediaID取媒体的MediaType"
         Public Function GetMediaTypeByID(ByVal id As String) As String
-            ' GetMediaById returns Nothing for an unknown ID, and in that case this throws
-            ' NullReferenceException.
-            Return GetMediaById(id).MediaType.ToString()
+            ' GetMediaById returns Nothing for an unknown ID, which gives "".
+            Return If(GetMediaById(id)?.MediaType.ToString(), "")
         End Function
 
 #End Region
@@ -572,6 +571,7 @@ Namespace Media
             Dim sqllist As New ArrayList
             sqllist.Add(New SqlWhereParam("ID2", id2, SqlWhereType.Equal, LogicType.And))
             Dim ID As String = ScalarFieldValue(sqllist, "ID", "").ToString
+            If ID = "" Then Return Nothing
 
             Dim mediaInfo As Media = Provider.NewMedia()
             mediaInfo.ID = CInt(ID)

@@ -161,7 +161,7 @@ Namespace Tag
         Public Function GetTagByTemplateName(ByVal tempName As String, ByVal Optional isSysTemp As Boolean = True) As DataTable
             ' Returns tags of the named template plus tags with TempID 0, with no ordering. The
             ' template ID comes from Templates.GetIDByName.
-            Dim tempID As Integer = Zenvanex.BLL.Template.Provider.Templates.GetIDByName(tempName)
+            Dim tempID As Integer = Val(Zenvanex.BLL.Template.Provider.Templates.GetIDByName(tempName))
 
             Dim al As New ArrayList
             Dim p As New DAL.SqlWhereParam("TempID", tempID, DAL.SqlWhereType.Equal, DAL.LogicType.None)

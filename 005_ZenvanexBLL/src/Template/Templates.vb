@@ -117,7 +117,7 @@ Namespace Template
             Dim id As String = GetIDByName(Name)
 
             Dim template As Template = Provider.NewTemplate
-            template.ID = id
+            If id <> "" Then template.ID = id
 
             Provider.Templates.Data = template
             If Provider.Templates.SelectSingleInstance Then
