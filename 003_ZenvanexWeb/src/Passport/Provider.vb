@@ -54,6 +54,8 @@ Namespace Passport
         End Function
 
         Public Shared Function ModifyUserInfo(ByVal user As Zenvanex.BLL.User.User) As String
+            '传入的是已保存(加密)的密码
+            user.Password = Passport.Provider.DecryptPassword(user.Password)
             Dim status As MembershipEventStatus = VerityfyBefore(user, user.Password, False)
             If status <> MembershipEventStatus.Success Then
                 Return Passport.Provider.GetMembershipEventStatusMessage(status)
