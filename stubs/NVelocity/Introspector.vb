@@ -47,6 +47,7 @@ Namespace NVelocity
                 Return Not type.IsValueType
             End If
             If type.IsInstanceOfType(v) Then result = v : Return True
+            If type Is GetType(String) Then result = v.ToString : Return True
             Try
                 If type.IsEnum Then
                     result = If(TypeOf v Is String, [Enum].Parse(type, v, True), [Enum].ToObject(type, v))
