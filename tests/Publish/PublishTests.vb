@@ -1,0 +1,85 @@
+Imports System.IO
+Imports System.Web
+Imports System.Web.Hosting
+Imports Zenvanex.Output.Items
+
+Namespace Publish
+    ''' <summary>
+    ''' Runs 009's Cache_New inside an ASP.NET application domain whose root is a copy of the site's
+    ''' publishing files (templates, CachableConfigs.config) with this test's assemblies in bin.
+    ''' </summary>
+    Public Class PublishHost
+        Inherits MarshalByRefObject
+
+        Private Shared Function InRequest(Of T)(ByVal job As Func(Of T)) As T
+            ' CacheHtml.aspx's request: Handle_New adds its folder to the template loader paths.
+            HttpContext.Current = New HttpContext(New SimpleWorkerRequest("Management/CacheHtml.aspx", "", New StringWriter))
+            Try
+                Return job()
+            Finally
+                HttpContext.Current = Nothing
+            End Try
+        End Function
+
+        Public Function Paths() As String()
+            Return InRequest(Function() New String() {
+                Cache_New.GetChannelPath("7"), Cache_New.GetChannelPath("7", True, 0, 3), Cache_New.GetChannelPath(""),
+                Cache_New.GetAlbumPath("a1", True, 0, 2), Cache_New.GetAllVediosPath(0, True, 5),
+                Cache_New.GetChannelsPath(), Cache_New.GetAlbumsPath(True), Cache_New.getChanListPinotPath("7", True)})
+        End Function
+
+        ''' <summary>Publishes as CacheHtml's buttons do: the page type, with ID set first when given.</summary>
+        Public Function Publish(ByVal type As TemplateType, ByVal id As String) As Boolean
+            Return InRequest(Function()
+                                 Dim cache As New Cache_New
+                                 cache.ID = id
+                                 Return cache.CacheHtmlSingle(type)
+                             End Function)
+        End Function
+
+        Public Function PlayerPath(ByVal id As String) As String
+            Return InRequest(Function() Cache_New.GetPagePath(id))
+        End Function
+    End Class
+
+    Public Class PublishTests
+        Friend Shared ReadOnly SqlPort As String = If(Environment.GetEnvironmentVariable("ZENVANEX_SQL_PORT"), "1433")
+        Private Shared _site As String
+        Private Shared _host As PublishHost
+
+        ''' <summary>A site folder with the repo's publishing files and a web.config for the test.</summary>
+        Private Shared Function Host() As PublishHost
+            If _host IsNot Nothing Then Return _host
+            Dim repo = AppDomain.CurrentDomain.BaseDirectory
+            While Not File.Exists(Path.Combine(repo, "Zenvanex.sln"))
+                repo = Path.GetDirectoryName(repo.TrimEnd(Path.DirectorySeparatorChar))
+            End While
+            Dim src = Path.Combine(repo, "006_ZenvanexWebsite", "src")
+            _site = Path.Combine(Path.GetTempPath(), "zenvanex-publish-" & Guid.NewGuid.ToString("N"))
+            Directory.CreateDirectory(Path.Combine(_site, "bin"))
+            Directory.CreateDirectory(Path.Combine(_site, "template"))
+            Directory.CreateDirectory(Path.Combine(_site, "App_Data", "Config", "System"))
+            For Each f In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, "*.dll")
+                File.Copy(f, Path.Combine(_site, "bin", Path.GetFileName(f)))
+            Next
+            For Each f In Directory.GetFiles(Path.Combine(src, "template"))
+                File.Copy(f, Path.Combine(_site, "template", Path.GetFileName(f)))
+            Next
+            File.Copy(Path.Combine(src, "App_Data", "Config", "System", "CachableConfigs.config"), Path.Combine(_site, "App_Data", "Config", "System", "CachableConfigs.config"))
+            File.WriteAllText(Path.Combine(_site, "web.config"),
+                "<configuration><appSettings><add key=""Name"" value=""Zenvanex""/><add key=""Debug"" value=""false""/><add key=""CacheModel"" value=""standard""/><add key=""DataType"" value=""SqlServer""/></appSettings>" &
+                "<connectionStrings><clear/><add name=""LocalSqlServer"" connectionString=""Data Source=127.0.0.1," & SqlPort & ";Initial Catalog=Zenvanex;User ID=sa;Password=Zenvanex!2026;Encrypt=false""/></connectionStrings></configuration>")
+            _host = CType(ApplicationHost.CreateApplicationHost(GetType(PublishHost), "/", _site), PublishHost)
+            Return _host
+        End Function
+
+        <Fact>
+        Public Sub PathBuildersFollowCachableConfigs()
+            Assert.Equal(New String() {
+                "/html/list/List_7_0_1.htm", "/html/hd/list/HDList_7_0_3.htm", "",
+                "/html/hd/album/AlbumHD_a1_0_2.htm", "/html/hd/all/Default_0_5.htm",
+                "/html/channels/Default_0_1.htm", "/html/hd/albums/Default_0_1.htm",
+                "/html/ChanList.htm?action=GetPageData&PageNo=1&type=HDmedia&oder=Point&id=7"}, Host().Paths())
+        End Sub
+    End Class
+End Namespace
