@@ -20,7 +20,7 @@ Public Class ProviderFactory
         myBinding.MaxBufferPoolSize = Integer.MaxValue
         myBinding.ReaderQuotas = Xml.XmlDictionaryReaderQuotas.Max
         myBinding.MaxReceivedMessageSize = Integer.MaxValue
-        Dim myEndpoint As New EndpointAddress("http://192.168.1.117:8088/AL_Server")
+        Dim myEndpoint As New EndpointAddress(My.MySettings.Default.ServerAddress)
         _Proxy = ChannelFactory(Of ALServer.IServiceWCF).CreateChannel(myBinding, myEndpoint)
     End Sub
 

@@ -43,5 +43,14 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://192.168.1.117:8088/AL_Server")>  _
+        Public ReadOnly Property ServerAddress() As String
+            Get
+                Return CType(Me("ServerAddress"),String)
+            End Get
+        End Property
     End Class
 End Namespace
