@@ -1,4 +1,4 @@
-Public Class ServiceAL
+Partial Public Class ServiceAL
 
     Protected Overrides Sub OnStart(ByVal args() As String)
         '开始转换服务
