@@ -119,9 +119,9 @@ Public Class MediaConvert
 
                 '音频设置，高 128 CD 128  低 56
                 If inMediaInfo.AB > 0 Then
-                    tCmd.StartInfo.Arguments &= " -ab " & inMediaInfo.AB
+                    tCmd.StartInfo.Arguments &= " -ab " & inMediaInfo.AB & "k"
                 Else
-                    tCmd.StartInfo.Arguments &= " -ab 56"
+                    tCmd.StartInfo.Arguments &= " -ab 56k"
                 End If
 
                 '采样率，高 44100  低 22050
@@ -136,7 +136,7 @@ Public Class MediaConvert
                 If Not isAudio Then
                     '码率设置，高 720 CD 960  FLV清晰效果 640*480*2  10*640*480*2  连贯效果 400  低 152
                     If inMediaInfo.BIT > 0 Then
-                        tCmd.StartInfo.Arguments &= " -b " & inMediaInfo.BIT
+                        tCmd.StartInfo.Arguments &= " -b " & inMediaInfo.BIT & "k"
                     Else
                         tCmd.StartInfo.Arguments &= " -b 5000"
                     End If
@@ -219,7 +219,7 @@ Public Class MediaConvert
 
         ' MP4 audio rate, sample rate and frame rate are fixed here rather than taken from
         ' inMediaInfo.
-        tCmd.StartInfo.Arguments = "-y -i """ & inFlvFilePath & """ -ab 128"
+        tCmd.StartInfo.Arguments = "-y -i """ & inFlvFilePath & """ -ab 128k"
         tCmd.StartInfo.Arguments &= " -ar 48000"
         tCmd.StartInfo.Arguments &= " -b 150000"
         tCmd.StartInfo.Arguments &= " -r 29.97"
@@ -430,8 +430,9 @@ Public Class MediaConvert
         tCmd.StartInfo.CreateNoWindow = True
         tCmd.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
         tCmd.StartInfo.FileName = xConvertProviderPath & "mplayer.exe"
-        ' With -identify, MPlayer prints ID_ key=value lines, which are parsed below.
-        tCmd.StartInfo.Arguments = " -identify """ & inMediaFilePath & """ -nosound -vc dummy -vo null"
+        ' With -identify, MPlayer prints ID_ key=value lines, which are parsed below. The null
+        ' codec with no frames reads the header only.
+        tCmd.StartInfo.Arguments = " -identify """ & inMediaFilePath & """ -nosound -vc null -vo null -frames 0"
         tCmd.StartInfo.RedirectStandardOutput = True
         tCmd.Start()
 
@@ -443,8 +444,8 @@ Public Class MediaConvert
         Dim cLength As String = "0"
         Dim cFPS As String = "0"
         Dim cBit As String = "0"
-        ' Lines are split on CR LF only. If a key appears more than once, the last value wins.
-        For Each line As String In Split(tReturnStr, vbCrLf)
+        ' Lines end with LF or CR LF. If a key appears more than once, the last value wins.
+        For Each line As String In Split(tReturnStr.Replace(vbCrLf, vbLf), vbLf)
             If line.StartsWith("ID_VIDEO_WIDTH=") Then
                 ' 15 is the length of "ID_VIDEO_WIDTH=", so "ID_VIDEO_WIDTH=640" yields "640".
                 cWidth = line.Substring(15, line.Length - 15)
