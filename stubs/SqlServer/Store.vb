@@ -82,6 +82,7 @@ Public Class Store
         Dim fresh = Not IO.File.Exists(file)
         conn = New SqliteConnection("Data Source=" & file & ";Version=3")
         conn.Open()
+        Exec("PRAGMA synchronous = OFF")
         Dim scripts As String() = {}
         If dbFolder IsNot Nothing AndAlso Directory.Exists(dbFolder) Then
             scripts = Directory.GetFiles(dbFolder, "*.sql")

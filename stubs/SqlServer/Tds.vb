@@ -11,6 +11,7 @@ Public Class Session
 
     Public Sub New(client As TcpClient, store As Store, user As String, password As String)
         Me.client = client
+        client.NoDelay = True
         Me.s = client.GetStream()
         Me.store = store
         Me.user = user
@@ -80,9 +81,10 @@ Public Class Session
         Dim max = packetSize - 8, pos = 0, id = 1
         Do
             Dim n = Math.Min(max, payload.Length - pos)
-            Dim h As Byte() = {4, CByte(If(pos + n >= payload.Length, 1, 0)), CByte((n + 8) >> 8), CByte((n + 8) And &HFF), 0, 51, CByte(id And &HFF), 0}
-            s.Write(h, 0, 8)
-            s.Write(payload, pos, n)
+            Dim packet(n + 7) As Byte
+            Array.Copy(New Byte() {4, CByte(If(pos + n >= payload.Length, 1, 0)), CByte((n + 8) >> 8), CByte((n + 8) And &HFF), 0, 51, CByte(id And &HFF), 0}, packet, 8)
+            Array.Copy(payload, pos, packet, 8, n)
+            s.Write(packet, 0, packet.Length)
             pos += n
             id += 1
         Loop While pos < payload.Length
@@ -230,8 +232,8 @@ Public Class Session
                 Array.Copy(b, 1, m, 0, n - 1)
                 Return New Decimal(BitConverter.ToInt32(m, 0), BitConverter.ToInt32(m, 4), BitConverter.ToInt32(m, 8), b(0) = 0, scale)
             Case &HE7, &HEF, &HA7, &HAF, &HA5, &HAD
-                Dim max = U16(d, pos)
-                pos += If(t = &HA5 OrElse t = &HAD, 2, 7)
+                Dim max = U16(d, pos), lcid = If(t = &HA5 OrElse t = &HAD, 0, U16(d, pos + 2) Or ((d(pos + 4) And &HF) << 16))
+                pos += If(lcid = 0, 2, 7)
                 Dim b As Byte()
                 If max = &HFFFF Then
                     Dim total = BitConverter.ToUInt64(d, pos)
@@ -252,14 +254,14 @@ Public Class Session
                     b = Take(d, pos, n)
                 End If
                 If t = &HA5 OrElse t = &HAD Then Return b
-                Return If(t = &HE7 OrElse t = &HEF, Encoding.Unicode.GetString(b), Encoding.UTF8.GetString(b))
+                Return If(t = &HE7 OrElse t = &HEF, Encoding.Unicode.GetString(b), Ansi(lcid).GetString(b))
             Case &H63, &H23, &H22
                 pos += If(t = &H22, 4, 9)
                 Dim n = BitConverter.ToInt32(d, pos)
                 pos += 4
                 If n < 0 Then Return DBNull.Value
                 Dim b = Take(d, pos, n)
-                Return If(t = &H63, Encoding.Unicode.GetString(b), If(t = &H23, CObj(Encoding.UTF8.GetString(b)), b))
+                Return If(t = &H63, Encoding.Unicode.GetString(b), If(t = &H23, CObj(Encoding.GetEncoding(936).GetString(b)), b))
             Case &H28, &H29, &H2A, &H2B
                 Dim scale = If(t = &H28, 0, CInt(d(pos)))
                 If t <> &H28 Then pos += 1
@@ -279,6 +281,15 @@ Public Class Session
                 Return dt
         End Select
         Throw New SqlFailure(8016, "The stand-in does not read parameters of TDS type 0x" & t.ToString("X2") & ".")
+    End Function
+
+    ''' <summary>The code page of a collation's locale, for varchar values.</summary>
+    Private Shared Function Ansi(lcid As Integer) As Encoding
+        Try
+            Return Encoding.GetEncoding(New Globalization.CultureInfo(lcid).TextInfo.ANSICodePage)
+        Catch ex As Exception
+            Return Encoding.GetEncoding(936)
+        End Try
     End Function
 
     Private Shared Function Take(d As Byte(), ByRef pos As Integer, n As Integer) As Byte()
