@@ -5,8 +5,14 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build Zenvanex.sln -nologo -v q -clp:ErrorsOnly || exit 1
 runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472)
+# The SQL Server stand-in (stubs/SqlServer) on 1433 with a fresh SQLite file, until the tests end.
+sqldir=$(mktemp -d)
+mono stubs/SqlServer/bin/SqlServer.exe 1433 --file="$sqldir/Zenvanex.sqlite" > "$sqldir/server.log" 2>&1 &
+sqlpid=$!
+for i in $(seq 150); do (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null && break; sleep 0.2; done
 mono "$runner/xunit.console.exe" tests/bin/Zenvanex.Tests.dll -noshadow "$@" | tee /tmp/zenvanex-tests.log
 rc=${PIPESTATUS[0]}
+kill $sqlpid 2>/dev/null; rm -rf "$sqldir"
 # The plain closing line: N passed, N failed
 awk '/Total: [0-9]+,/ { gsub(",", ""); t=$3; f=$7+$5; s=$9 } END { if (t != "") printf "tests: %d passed, %d failed, %d skipped\n", t-f-s, f, s }' /tmp/zenvanex-tests.log
 exit $rc
