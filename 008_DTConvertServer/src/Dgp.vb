@@ -7,7 +7,7 @@ Namespace VFun
     ''' </summary>
     Public Class Dgp
         Public Shared Sub ToDGP(ByVal inName As String, ByVal inHttpPath As String, ByVal inDetail As String, ByVal inDgpFilePath As String)
-            File.WriteAllText(inDgpFilePath, inName & vbCrLf & inHttpPath & vbCrLf & inDetail, System.Text.Encoding.UTF8)
+            File.WriteAllText(inDgpFilePath, inName & vbCrLf & inHttpPath & vbCrLf & inDetail)
         End Sub
     End Class
 End Namespace

@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports System.IO
 Imports DT_ConvertServer
 
@@ -94,5 +95,47 @@ Public Class ConvertServerTests
         Assert.Equal({176, 144}, {info.Width, info.Height})
         Assert.InRange(info.Length, 1.9, 2.1)
         Assert.Equal(10.0, info.FPS)
+    End Sub
+
+    Private Shared Function Sql(text As String, ParamArray values() As Object) As Object
+        Using conn As New SqlConnection(ModuleAL.ConnStr), cmd As New SqlCommand(text, conn)
+            For i = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            conn.Open()
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ServiceConvertsQueuedClipAndFailsMissingFile()
+        Dim dir = SetUp()
+        Assert.True(ModuleAL.LoadConfig(Path.Combine(dir, "DT_ConvertServer.Config")))
+        Dim name = "clip" & Guid.NewGuid().ToString("N")
+        Run("ffmpeg", "-nostdin -loglevel error -y -f lavfi -i testsrc=duration=2:size=320x240:rate=15 -f lavfi -i sine=duration=2 -shortest -c:v mpeg4 -c:a aac """ & Path.Combine(xVideoFilePath, name & ".avi") & """")
+        Dim ids = {Guid.NewGuid(), Guid.NewGuid()}
+        For i = 0 To 1
+            Sql("INSERT INTO DT_Media_Convert (ID, FileName, CurrentExt, ImageTime, IsConverted, IsHD, MediaType, Type) VALUES (@p0, @p1, '.avi', 1, 0, 0, 0, 0)", ids(i), name & i)
+            Sql("INSERT INTO DT_Media_List (ID2, Name, Detail, FileName, FileExt, IsConverted) VALUES (@p0, 'Clip', 'About it', @p1, '.avi', 0)", ids(i), If(i = 0, name, name & "-missing"))
+        Next
+
+        ServiceAL.Execute()
+        Dim done = Function(id As Guid) CInt(Sql("SELECT IsConverted FROM DT_Media_Convert WHERE ID=@p0", id)) >= 3
+        Dim until = DateTime.Now.AddSeconds(60)
+        Do Until (done(ids(0)) AndAlso done(ids(1))) OrElse DateTime.Now > until
+            Threading.Thread.Sleep(200)
+        Loop
+
+        Assert.Equal(3, CInt(Sql("SELECT IsConverted FROM DT_Media_Convert WHERE ID=@p0", ids(0))))
+        Assert.Equal(4, CInt(Sql("SELECT IsConverted FROM DT_Media_Convert WHERE ID=@p0", ids(1))))
+        Assert.True(CBool(Sql("SELECT IsConverted FROM DT_Media_List WHERE ID2=@p0", ids(0))))
+        Assert.Equal(New DateTime(2000, 1, 1, 0, 0, 2), CDate(Sql("SELECT FileSize FROM DT_Media_List WHERE ID2=@p0", ids(0))))
+        For Each f In {xFlvPath & name & ".flv", xImageFilePath & name & ".jpg", xImageFilePath & name & "_03.JPG",
+                       x3gpPath & name & ".3gp", x3gpPath & name & "_2.3gp", x3gpPath & name & "_3.3gp",
+                       xmp4Path & name & ".mp4", xDgvPath & name & ".dgv", xDgpPath & name & ".dgp"}
+            Assert.True(New FileInfo(f).Length > 0, f)
+        Next
+        Assert.Equal(4, Directory.GetFiles(xImageFilePath, name & "*").Length)
+        Assert.Equal({"Clip", xDgvURL & name & ".dgv", "About it"}, File.ReadAllLines(xDgpPath & name & ".dgp"))
     End Sub
 End Class
