@@ -243,6 +243,7 @@ Public Class Store
         If m.Contains("no such column:") Then Return New SqlFailure(207, "Invalid column name '" & arg("no such column:") & "'.")
         If m.Contains("UNIQUE constraint failed:") Then Return New SqlFailure(2627, "Violation of PRIMARY KEY or UNIQUE KEY constraint. Cannot insert duplicate key (" & arg("UNIQUE constraint failed:") & ").")
         If m.Contains("NOT NULL constraint failed:") Then Return New SqlFailure(515, "Cannot insert the value NULL into column '" & arg("NOT NULL constraint failed:") & "'; column does not allow nulls.")
+        If m.StartsWith("Conversion failed") Then Return New SqlFailure(If(m.Contains("uniqueidentifier"), 8169, 241), m)
         If m.Contains("syntax error") Then Return New SqlFailure(102, "Incorrect syntax: " & m)
         Return New SqlFailure(50000, m)
     End Function
@@ -258,18 +259,21 @@ Public Class Store
 
     ''' <summary>Triggers that keep a table's dates and Guids in their stored form.</summary>
     Private Sub AddTriggers(table As String)
-        Dim sets As New List(Of String)
+        Dim sets As New List(Of String), dates As New List(Of String), guids As New List(Of String)
         Using cmd As New SqliteCommand("PRAGMA table_info([" & table & "])", conn), rd = cmd.ExecuteReader()
             While rd.Read()
                 Dim col = "[" & rd.GetString(1) & "]", typ = rd.GetString(2).ToLowerInvariant()
-                If typ.StartsWith("date") OrElse typ = "smalldatetime" Then sets.Add(col & " = sqldate(" & col & ")")
-                If typ = "uniqueidentifier" Then sets.Add(col & " = upper(" & col & ")")
+                If typ.StartsWith("date") OrElse typ = "smalldatetime" Then sets.Add(col & " = sqldate(" & col & ")") : dates.Add(col)
+                If typ = "uniqueidentifier" Then sets.Add(col & " = upper(" & col & ")") : guids.Add(col)
             End While
         End Using
         If sets.Count = 0 Then Return
+        ' As SQL Server refuses text that is no date or Guid.
+        Dim check = Function(cols As List(Of String), bad As String, message As String) If(cols.Count = 0, "", " SELECT RAISE(ABORT, 'Conversion failed when converting " & message &
+            " from character string.') FROM [" & table & "] WHERE rowid = NEW.rowid AND (" & String.Join(" OR ", cols.Select(Function(c) String.Format(bad, c))) & ");")
         For Each ev In {"INSERT", "UPDATE"}
-            Exec("CREATE TRIGGER [" & table & "_" & ev & "] AFTER " & ev & " ON [" & table & "] BEGIN UPDATE [" & table & "] SET " &
-                 String.Join(", ", sets) & " WHERE rowid = NEW.rowid; END")
+            Exec("CREATE TRIGGER [" & table & "_" & ev & "] AFTER " & ev & " ON [" & table & "] BEGIN UPDATE [" & table & "] SET " & String.Join(", ", sets) & " WHERE rowid = NEW.rowid;" &
+                 check(dates, "length({0}) <> 23", "date and/or time") & check(guids, "length({0}) <> 36 OR {0} GLOB '*[^0-9A-F-]*'", "uniqueidentifier") & " END")
         Next
     End Sub
 
