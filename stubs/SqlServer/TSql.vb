@@ -115,6 +115,8 @@ Public Module TSql
                 Return Not (prev.Is("UNION") OrElse prev.Is("ALL") OrElse prev.Is("EXCEPT") OrElse prev.Is("INTERSECT") OrElse prev.Text = "(")
             Case "SET"
                 Return Not first.Is("UPDATE")
+            Case "END"
+                Return cur.FindAll(Function(x) x.Is("CASE")).Count <= cur.FindAll(Function(x) x.Is("END")).Count
             Case "INSERT", "UPDATE", "DELETE", "TRUNCATE", "DECLARE", "EXEC", "EXECUTE", "PRINT", "IF", "BEGIN", "COMMIT", "ROLLBACK", "DROP", "CREATE", "ALTER", "USE"
                 Return True
         End Select
