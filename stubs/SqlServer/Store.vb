@@ -244,6 +244,7 @@ Public Class Store
         If m.Contains("UNIQUE constraint failed:") Then Return New SqlFailure(2627, "Violation of PRIMARY KEY or UNIQUE KEY constraint. Cannot insert duplicate key (" & arg("UNIQUE constraint failed:") & ").")
         If m.Contains("NOT NULL constraint failed:") Then Return New SqlFailure(515, "Cannot insert the value NULL into column '" & arg("NOT NULL constraint failed:") & "'; column does not allow nulls.")
         If m.StartsWith("Conversion failed") Then Return New SqlFailure(If(m.Contains("uniqueidentifier"), 8169, 241), m)
+        If m.Contains("Insufficient parameters") Then Return New SqlFailure(137, "Must declare the scalar variable: " & m)
         If m.Contains("syntax error") Then Return New SqlFailure(102, "Incorrect syntax: " & m)
         Return New SqlFailure(50000, m)
     End Function
