@@ -9,7 +9,7 @@ Module Program
         Dim proxy As IServiceWCF = ProviderFactory.Proxy
         Dim code As String = ""
         Dim web As String = "example"
-        Dim sql As String = If(args.Length > 0, args(0), "SELECT TOP 5 * FROM DT_Passport_Roles")
+        Dim sql As String = If(args.Length > 0, args(0), "SELECT TOP 5 ID, Name, StartDate, EndDate FROM DT_Media_Ads")
 
         Dim table As DataTable = proxy.ExecDataTable(code, sql, 0)
         Console.WriteLine(String.Join(vbTab, table.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName)))

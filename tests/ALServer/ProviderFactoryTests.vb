@@ -38,6 +38,19 @@ Public Class ProviderFactoryTests
     End Function
 
     <Fact>
+    Public Sub ExecRunsTheSqlOnTheSqlStandIn()
+        Dim table = P.ExecDataTable("", "SELECT ID, Name FROM DT_Media_Ads", 0)
+        Assert.NotEmpty(table.TableName)
+        Assert.True(table.Rows.Count > 0)
+        Assert.Equal(CStr(table.Rows.Count), P.ExecScalar("", "SELECT COUNT(*) FROM DT_Media_Ads"))
+        Assert.Equal(table.Rows.Count, P.ExecNonQuery("", "UPDATE DT_Media_Ads SET ShowTime = ShowTime"))
+        Dim second = P.ExecDataTable("", "SELECT COUNT(*) AS N FROM DT_Media_Ads; SELECT Name FROM DT_Media_Ads", 1)
+        Assert.Equal("Name", second.Columns(0).ColumnName)
+        Assert.Equal(table.Rows(0)("Name"), second.Rows(0)("Name"))
+        Assert.Throws(Of FaultException(Of ExceptionDetail))(Function() P.ExecScalar("", "SELECT Nothing FROM DT_Missing"))
+    End Sub
+
+    <Fact>
     Public Sub CacheSaveXMLOverwritesOnlyWithIsReplace()
         Assert.Equal(1, P.CacheSaveXML("", Xml("save", "r", "d", "one"), False))
         Dim first = P.CacheGetXML("", "save", "r", "d", "m", "p")
