@@ -4,9 +4,16 @@ set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build Zenvanex.sln -nologo -v q -clp:ErrorsOnly || exit 1
+# DTSetting's form tests need an X display: a private Xvfb when none is set
+if [ -z "${DISPLAY:-}" ]; then
+  Xvfb -displayfd 1 -nolisten tcp >/tmp/zenvanex-xvfb.$$ 2>/dev/null & xvfb_pid=$!
+  for i in $(seq 100); do [ -s /tmp/zenvanex-xvfb.$$ ] && break; sleep 0.1; done
+  export DISPLAY=:$(cat /tmp/zenvanex-xvfb.$$)
+fi
 runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472)
 mono "$runner/xunit.console.exe" tests/bin/Zenvanex.Tests.dll -noshadow "$@" | tee /tmp/zenvanex-tests.log
 rc=${PIPESTATUS[0]}
+[ -n "${xvfb_pid:-}" ] && kill $xvfb_pid && rm -f /tmp/zenvanex-xvfb.$$
 # The plain closing line: N passed, N failed
 awk '/Total: [0-9]+,/ { gsub(",", ""); t=$3; f=$7+$5; s=$9 } END { if (t != "") printf "tests: %d passed, %d failed, %d skipped\n", t-f-s, f, s }' /tmp/zenvanex-tests.log
 exit $rc
