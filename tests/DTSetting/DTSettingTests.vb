@@ -4,14 +4,14 @@ Imports System.Windows.Forms
 Imports DT_Setting
 
 ''' <summary>
-''' FormMain's own ConfigSave, ConfigLoad and InitOtherPathByWebRoot, on a form that is built but not
-''' shown (Mono's Windows Forms needs an X display: test.sh starts Xvfb when none is set).
+''' FormMain's own ConfigSave, ConfigLoad and InitOtherPathByWebRoot and FormDbSetting's test of the
+''' connection, on forms that are built but not shown (Mono's Windows Forms needs an X display: test.sh starts Xvfb when none is set).
 ''' </summary>
-Public Class FormMainTests
+Public Class DTSettingTests
 
     ' Calls a private method of the form in folder dir; closes every message box it shows and
     ' returns "caption|text" of each.
-    Private Shared Function Run(form As FormMain, dir As String, method As String, ParamArray args() As Object) As List(Of String)
+    Private Shared Function Run(form As Form, dir As String, method As String, ParamArray args() As Object) As List(Of String)
         Dim shown As New List(Of String)
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
@@ -26,7 +26,7 @@ Public Class FormMainTests
         Environment.CurrentDirectory = dir
         t.Start()
         Try
-            GetType(FormMain).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, args)
+            form.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, args)
         Finally
             t.Dispose()
             Environment.CurrentDirectory = old
@@ -107,6 +107,24 @@ Public Class FormMainTests
             Dim empty = NewDir()
             Assert.StartsWith("警告|", Run(form, empty, "InitOtherPathByWebRoot", empty).Single())
             Assert.Equal("Data Source=h,1;Initial Catalog=Z", Ctl(Of TextBox)(form, "Txt_ConnStr").Text)
+        End Using
+    End Sub
+
+    ' The database dialog against the SQL stand-in (test.sh starts it): a wrong password shows the
+    ' error and leaves connStr empty; the right one fills it.
+    <Fact>
+    Public Sub DbSettingTestsTheConnection()
+        Dim cs As New Data.SqlClient.SqlConnectionStringBuilder(Configuration.ConfigurationManager.ConnectionStrings("LocalSqlServer").ConnectionString)
+        Using dlg As New FormDbSetting()
+            Ctl(Of TextBox)(dlg, "Txt_Server").Text = cs.DataSource
+            Ctl(Of TextBox)(dlg, "Txt_DbName").Text = cs.InitialCatalog
+            Ctl(Of TextBox)(dlg, "Txt_UserName").Text = cs.UserID
+            Ctl(Of TextBox)(dlg, "Txt_PassWord").Text = "wrong"
+            Assert.StartsWith("错误|", Run(dlg, Environment.CurrentDirectory, "btnSave_Click", Nothing, EventArgs.Empty).Single())
+            Assert.Null(dlg.connStr)
+            Ctl(Of TextBox)(dlg, "Txt_PassWord").Text = cs.Password
+            Assert.Empty(Run(dlg, Environment.CurrentDirectory, "btnSave_Click", Nothing, EventArgs.Empty))
+            Assert.Equal($"Data Source={cs.DataSource};Initial Catalog={cs.InitialCatalog};User ID={cs.UserID};Password={cs.Password};", dlg.connStr)
         End Using
     End Sub
 
