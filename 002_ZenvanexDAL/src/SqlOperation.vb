@@ -481,14 +481,14 @@ Public Class SqlOperation
     End Function
 
     Public Shared Sub SaveLog(ByVal TxtStr As String, ByVal tempDir As String)
-        Dim saveLogBol As Boolean = WebConfigurationManager.AppSettings("Debug")
+        Dim saveLogBol As Boolean = If(WebConfigurationManager.AppSettings("Debug"), "False")
         If saveLogBol = False Then
             Exit Sub
         End If
         Try
             Dim fname As String = System.Web.HttpContext.Current.Request.PhysicalApplicationPath + tempDir + "Log.txt"
             Dim sw As New StreamWriter(fname, True, System.Text.Encoding.UTF8)
-            Dim _heand As String = "---------------------------------------" & vbCrLf & "DateTime : " & DateTime.Now.ToString("yyyy-MM-dd hh:mm:ss") & vbCrLf & "Sql : "
+            Dim _heand As String = "---------------------------------------" & vbCrLf & "DateTime : " & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & vbCrLf & "Sql : "
             TxtStr = _heand & TxtStr
             TxtStr &= vbCrLf
             sw.Write(TxtStr)
