@@ -55,7 +55,8 @@ Namespace Publish
                 repo = Path.GetDirectoryName(repo.TrimEnd(Path.DirectorySeparatorChar))
             End While
             Dim src = Path.Combine(repo, "006_ZenvanexWebsite", "src")
-            _site = Path.Combine(Path.GetTempPath(), "zenvanex-publish-" & Guid.NewGuid.ToString("N"))
+            _site = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "publish-site")
+            If Directory.Exists(_site) Then Directory.Delete(_site, True)
             Directory.CreateDirectory(Path.Combine(_site, "bin"))
             Directory.CreateDirectory(Path.Combine(_site, "template"))
             Directory.CreateDirectory(Path.Combine(_site, "App_Data", "Config", "System"))
@@ -72,6 +73,45 @@ Namespace Publish
             _host = CType(ApplicationHost.CreateApplicationHost(GetType(PublishHost), "/", _site), PublishHost)
             Return _host
         End Function
+
+        Private Shared Function Sql(ByVal con As SqlClient.SqlConnection, ByVal text As String, ByVal ParamArray values() As Object) As Object
+            Using cmd As New SqlClient.SqlCommand(text, con)
+                For i = 0 To values.Length - 1 Step 2
+                    cmd.Parameters.AddWithValue(values(i), values(i + 1))
+                Next
+                Return cmd.ExecuteScalar()
+            End Using
+        End Function
+
+        ''' <summary>CacheHtml's jobs on the SQL stand-in: the home page, a channel's list and a player page.</summary>
+        <Fact>
+        Public Sub PublishesHomeChannelListAndPlayerPages()
+            Dim mark = Guid.NewGuid.ToString("N").Substring(0, 8)
+            Dim channelId = Guid.NewGuid, channelName = "channel-" & mark, mediaName = "media-" & mark
+            Dim mediaId As String
+            Using con As New SqlClient.SqlConnection("Data Source=127.0.0.1," & SqlPort & ";Initial Catalog=Zenvanex;User ID=sa;Password=Zenvanex!2026;Encrypt=false")
+                con.Open()
+                Sql(con, "INSERT INTO DT_Media_Channels (ID, Name, IsBest, ShowHome, LastUpdate) VALUES (@c, @n, 1, 1, @d)", "@c", channelId, "@n", channelName, "@d", Date.Now)
+                Sql(con, "INSERT INTO DT_Media_List (ID2, ChannelID, AlbumID, Name, UserName, Tag, IsApproved, IsConverted, UploadDate) VALUES (@m, @c, @a, @n, 'admin', @n, 1, 1, @d)",
+                    "@m", Guid.NewGuid, "@c", channelId, "@a", Guid.Empty, "@n", mediaName, "@d", Date.Now)
+                mediaId = Sql(con, "SELECT ID FROM DT_Media_List WHERE Name = @n", "@n", mediaName).ToString
+            End Using
+            Dim h = Host()
+            Assert.True(h.Publish(TemplateType.Index, Nothing))
+            Assert.Contains(mediaName, File.ReadAllText(Path.Combine(_site, "html", "Default.htm")))
+            Assert.True(h.Publish(TemplateType.VedioList, channelId.ToString))
+            Dim list = File.ReadAllText(Path.Combine(_site, "html", "list", "List_" & channelId.ToString & "_0_1.htm"))
+            Assert.Contains(channelName & "频道", list)
+            Assert.Contains(mediaName, list)
+            Assert.True(h.Publish(TemplateType.VedioPlayer, mediaId))
+            Dim player = File.ReadAllText(Path.Combine(_site, h.PlayerPath(mediaId).TrimStart("/"c)))
+            Assert.Contains("<h1>" & mediaName & "</h1>", player)
+            Assert.Contains(channelName, player)
+            Assert.DoesNotContain("$", player)
+            ' A page of the AllOtherSystem button, through the generic branch.
+            Assert.True(h.Publish(TemplateType.Link, Nothing))
+            Assert.Contains("<h1>友情链接</h1>", File.ReadAllText(Path.Combine(_site, "html", "link.htm")))
+        End Sub
 
         <Fact>
         Public Sub PathBuildersFollowCachableConfigs()
