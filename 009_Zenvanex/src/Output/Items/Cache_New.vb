@@ -1164,7 +1164,7 @@ Namespace Output.Items
                 configer = CachableConfigs.GetInstance().GetConfigByKey("hdchannels")
                 path = configer.HtmlPath
                 ' Channel list files are numbered forward from the loop page, starting at
-                ' Default_<type>_0.
+                ' Default_<type>_1.
                 fileName = "Default_" & type.ToString & "_" & page.ToString
             Else
                 configer = CachableConfigs.GetInstance().GetConfigByKey("channels")
