@@ -293,6 +293,7 @@ Namespace NVelocity
                         Case "end", "else", "elseif"
                             flush()
                             stopWord = name
+                            If name <> "elseif" Then EatLineEnd()
                             Return nodes
                         Case "if"
                             flush()
@@ -307,6 +308,7 @@ Namespace NVelocity
                             p += 2
                             Dim n As New ForeachNode With {.Name = v, .Items = ParseExpr()}
                             Close()
+                            EatLineEnd()
                             Dim sw As String = Nothing
                             n.Body = ParseBlock(sw)
                             If sw <> "end" Then Throw Fail("#end expected")
@@ -346,6 +348,7 @@ Namespace NVelocity
                 Open()
                 Dim cond = ParseExpr()
                 Close()
+                EatLineEnd()
                 Dim body = ParseBlock(word)
                 n.Branches.Add(New KeyValuePair(Of Expr, List(Of Node))(cond, body))
                 If word = "end" Then Return n
@@ -379,6 +382,7 @@ Namespace NVelocity
             If Not At(")") Then Throw Fail("')' expected")
             p += 1
         End Sub
+        ''' <summary>As Velocity does, a directive that ends its line takes that line break with it.</summary>
         Private Sub EatLineEnd()
             Dim q = p
             While q < s.Length AndAlso (s(q) = " "c OrElse s(q) = ControlChars.Tab OrElse s(q) = ControlChars.Cr)

@@ -42,8 +42,7 @@ Namespace Publish
             Dim text = "<h1>$Title</h1>#foreach($m in $Medias.Rows)[$velocityCount $m.Name $S.Link($m.ID, true) $S.Root]#end" & vbLf &
                 "#set($next = $Page + 1)#if($Page >= $Count)last#elseif($Page == 1 && !($Count < 2))first $next#else mid#end" &
                 " $!nothing|$nothing|${Title}x|$Count.ToString().Length|$Page.Missing"
-            Assert.Equal("<h1>所有视频</h1>[1 猫 /html/HDPlayer_3 /html/][2 dog /html/HDPlayer_5 /html/]" & vbLf &
-                         "first 2 |$nothing|所有视频x|1|$Page.Missing",
+            Assert.Equal("<h1>所有视频</h1>[1 猫 /html/HDPlayer_3 /html/][2 dog /html/HDPlayer_5 /html/]first 2 |$nothing|所有视频x|1|$Page.Missing",
                          Render(text, "Title", "所有视频", "Medias", dt, "S", New Site, "Page", 1, "Count", 3))
             Assert.Equal("mid", Render("#if($P == 1)one#elseif($P > 2)big#else mid#end", "P", "2").Trim)
             Assert.Equal("7.5|2|1|-3", Render("#set($a = 15 / 2.0)#set($b = 7 / 3)#set($c = 7 % 3)#set($d = 1 - 4)$a|$b|$c|$d"))
