@@ -13,6 +13,66 @@ Public Interface ISysTag
     Property PageSize() As Integer
 End Interface
 ''' <summary>
+''' A collection loaded from an XML file and saved back to it. The path given to the protected
+''' constructor is both read and overwritten.
+''' </summary>
+Public Class XmlInstance(Of T)
+    Inherits Collection(Of T)
+    Private _Path As String
+    Private _XmlDocument As Global.System.Xml.XmlDocument
+    Private Sub New()
+
+    End Sub
+
+
+    Protected Sub New(ByVal filePath As String)
+        _Path = filePath
+        _XmlDocument = New Global.System.Xml.XmlDocument
+        ' Load throws if the file is missing or is not well-formed XML, so an instance needs an
+        ' existing, valid file.
+        _XmlDocument.Load(_Path)
+    End Sub
+    Public Overridable ReadOnly Property RootNodeName() As String
+        Get
+            ' The default root element is the lower-cased runtime class name, e.g. a subclass
+            ' PathList writes <pathlist>.
+            Return Me.GetType.Name.ToLower
+        End Get
+    End Property
+    Protected ReadOnly Property XmlDocument() As Global.System.Xml.XmlDocument
+        Get
+            Return _XmlDocument
+        End Get
+    End Property
+
+    Public Sub Write()
+        Dim writer As New Text.StringBuilder
+        writer.AppendLine("<?xml version=""1.0"" encoding=""utf-8"" ?>")
+        RenderContents(writer)
+        ' FileMode.Create truncates any existing file, so the whole collection is rewritten each
+        ' time.
+        Using stream As New System.IO.FileStream(_Path, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+            Dim data() As Byte = System.Text.Encoding.UTF8.GetBytes(writer.ToString)
+            stream.Write(data, 0, data.Length)
+            stream.Close()
+        End Using
+    End Sub
+    Public Overridable Sub RenderContents(ByVal writer As Text.StringBuilder)
+        writer.AppendLine("<" & RootNodeName & ">")
+        For Each item As T In Me.Items
+            ' Each item's ToString is written as is, with no escaping, so items must render
+            ' themselves as XML.
+            writer.AppendLine(item.ToString)
+        Next
+        writer.AppendLine("</" & RootNodeName & ">")
+    End Sub
+
+    Public Shared Function GetInstance() As XmlInstance(Of T)
+        Return New XmlInstance(Of T)
+    End Function
+End Class
+
+''' <summary>
 ''' Template name constants. Most are lower case, but the last four keep mixed case.
 ''' </summary>
 Public Structure TemplateName
