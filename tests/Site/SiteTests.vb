@@ -84,11 +84,13 @@ Public Class SiteTests
 
     <Fact>
     Public Sub PlayCommentSearchAndListsOfAMedia()
-        Dim name As String = "m" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Dim media = Zenvanex.BLL.Media.Provider.NewMedia()
-        media.ID2 = Guid.NewGuid : media.Name = name : media.UserName = "admin" : media.IsApproved = True : media.IsConverted = True
-        Zenvanex.BLL.Media.Provider.Medias.Data = media
-        Assert.True(Zenvanex.BLL.Media.Provider.Medias.CreateInstance(media))
+        Dim name As String = "m" & Guid.NewGuid.ToString("N").Substring(0, 9)
+        Using c As New SqlClient.SqlConnection(System.Configuration.ConfigurationManager.ConnectionStrings("LocalSqlServer").ConnectionString)
+            c.Open()
+            Dim cmd As New SqlClient.SqlCommand("INSERT INTO dbo.DT_Media_List (ID2, UserName, Name, IsApproved, IsConverted) VALUES (@ID2, @UserName, @Name, 1, 1)", c)
+            cmd.Parameters.AddWithValue("@ID2", Guid.NewGuid) : cmd.Parameters.AddWithValue("@UserName", "admin") : cmd.Parameters.AddWithValue("@Name", name)
+            Assert.Equal(1, cmd.ExecuteNonQuery())
+        End Using
         Dim search As String = Text("/Search.aspx?searchType=media&q=" & name & "&page=1&pageSize=10")
         Dim id As String = Regex.Match(search, "\{""ID"":""(\d+)"",""Name"":""" & name & """").Groups(1).Value
         Assert.NotEqual("", id)
@@ -102,7 +104,7 @@ Public Class SiteTests
         Assert.Equal("1", Text("/SubmitCommentHandler.ashx", Form("type", "player", "id", id, "name", "admin", "msg", "好看 " & name, "pageSize", "10")))
         Assert.Contains("好看 " & name, Text("/playerCommentdataservice.ashx?type=player&page=1&pageSize=10&id=" & id))
 
-        Assert.Contains("""Name"":""" & name.Substring(0, 10) & """", Text("/playerdataservice.ashx?action=GetPageData&PageNo=1&oder=ID"))
+        Assert.Contains("""Name"":""" & name & """", Text("/playerdataservice.ashx?action=GetPageData&PageNo=1&oder=ID"))
         Assert.Matches("^\d+$", Text("/jinDu.ashx"))
     End Sub
 
