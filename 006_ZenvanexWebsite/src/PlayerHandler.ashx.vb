@@ -139,9 +139,9 @@ Public Class PlayerHandler
             Case "hdplayer"
                 Select Case fun.ToLower
                     Case "ding"
-                        result = HDMedia.Provider.HDMedias.Sustain(id)
+                        msg = HDMedia.Provider.HDMedias.Sustain(id)
                     Case "cai"
-                        result = HDMedia.Provider.HDMedias.Tread(id)
+                        msg = HDMedia.Provider.HDMedias.Tread(id)
                     Case "collect"
                         Dim url As String = Request.Params("url")
                         Dim userName As String = Request.Params("username")

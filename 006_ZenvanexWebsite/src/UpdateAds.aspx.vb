@@ -68,7 +68,7 @@ Partial Public Class UpdateAds
         End If
 
 
-        If Zenvanex.BLL.MediaAds.Provider.MediaAdsService.ExistByName(AdsName, "") Then
+        If Zenvanex.BLL.MediaAds.Provider.MediaAdsService.ExistByName(AdsName, Request.QueryString("ID")) Then
             msg = "广告名已经存在!"
             Return False
         End If
