@@ -75,6 +75,8 @@ Public Class AddAds
         adsItem.Path = adsPath
         adsItem.ShowTime = showTime
         adsItem.Type = type
+        If IsDate(txtStartTime.Text) Then adsItem.StartDate = txtStartTime.Text
+        If IsDate(txtEndTime.Text) Then adsItem.EndDate = txtEndTime.Text
         media.Data = adsItem
         Return media.CreateInstance()
     End Function

@@ -48,6 +48,9 @@ Partial Class CacheHtml
         For Each dr As DataRow In dtAlbums.Rows
             Me.ddl_Album.Items.Add(New ListItem(dr("Name"), dr("ID").ToString))
         Next
+        For Each dr As DataRow In Zenvanex.BLL.HDMediaAlbums.Provider.HDMediaAlbumsService.SelectAllInstance().Rows
+            Me.ddl_AlbumHD.Items.Add(New ListItem(dr("Name"), dr("ID").ToString))
+        Next
         Dim dtTemplate As DataTable = Zenvanex.BLL.Template.Provider.Templates.GetNotSystemTemp()
         For Each dr As DataRow In dtTemplate.Rows
             Me.ddl_Template.Items.Add(New ListItem(dr("Name"), dr("ID").ToString))
@@ -376,7 +379,7 @@ Partial Class CacheHtml
         b = cache_Ins.CacheHtmlSingle(Zenvanex.Output.Items.TemplateType.AlbumList)
         If b = True Then
             Call cache_Ins.updateProc(0, 0)
-            HttpContext.Current.Cache.Remove("hdplayer")
+            HttpContext.Current.Cache.Remove("albums")
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType, "专辑列表页发布成功！")
         Else
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType, "数据处理错误！")
@@ -398,7 +401,7 @@ Partial Class CacheHtml
         b = cache_Ins.CacheHtmlMultiple(Zenvanex.Output.Items.TemplateType.Album, Output.Items.CacheType.Nothing)
         If b = True Then
             Call cache_Ins.updateProc(0, 0)
-            HttpContext.Current.Cache.Remove("albumhd")
+            HttpContext.Current.Cache.Remove("album")
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType, "专辑内容列表页发布成功！")
         Else
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType, "数据处理错误！")
@@ -479,7 +482,7 @@ Partial Class CacheHtml
         b = cache_Ins.CacheHtmlSingle(Zenvanex.Output.Items.TemplateType.HDAlbum)
         If b = True Then
             Call cache_Ins.updateProc(0, 0)
-            HttpContext.Current.Cache.Remove("albumshd")
+            HttpContext.Current.Cache.Remove("albumhd")
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType, "专辑内容列表页发布成功,专辑ID：" + strAlbum + "！")
         Else
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType, "数据处理错误！")

@@ -271,10 +271,10 @@ Public Class MediaList
         If id Is Nothing Or id = "" Then
             Return False
         End If
-        ' The "转换失败" link passes the row's ID2 here, not its ID. The returned boolean comes from
-        ' the approval call, and the outcome of Converted is not checked.
+        ' The "转换失败" link passes the row's ID2 here: the convert row has that ID, the media is
+        ' approved by its own ID. The returned boolean comes from the approval call.
         Zenvanex.BLL.Convert.Provider.MediaConverts.Converted(id)
-        Return isappMedia(id)
+        Return isappMedia(Zenvanex.BLL.Media.Provider.Medias.GetMediaById2(id).ID)
     End Function
 
     <AjaxMethod()> _

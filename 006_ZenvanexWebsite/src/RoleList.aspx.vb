@@ -5,7 +5,7 @@ Imports Zenvanex.BLL.Role
 Imports Zenvanex.BLL
 
 
-Partial Class RoleList
+Partial Public Class RoleList
     Inherits Web.ManagePage
 
     Private isSys As Boolean

@@ -68,7 +68,7 @@ Partial Public Class UpdateAds
         End If
 
 
-        If Zenvanex.BLL.MediaAds.Provider.MediaAdsService.ExistByName(AdsName, "") Then
+        If Zenvanex.BLL.MediaAds.Provider.MediaAdsService.ExistByName(AdsName, Request.QueryString("ID")) Then
             msg = "广告名已经存在!"
             Return False
         End If
@@ -83,6 +83,8 @@ Partial Public Class UpdateAds
         media.Path = AdsPath
         media.ShowTime = showtime
         media.Type = Type
+        If IsDate(txtStartTime.Text) Then media.StartDate = txtStartTime.Text
+        If IsDate(txtEndTime.Text) Then media.EndDate = txtEndTime.Text
         mediaAdsManager.Data = media
         Return mediaAdsManager.UpdateInstance(True)
     End Function

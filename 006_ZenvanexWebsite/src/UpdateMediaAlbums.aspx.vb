@@ -58,6 +58,7 @@ Partial Public Class UpdateMediaAlbums
             txtDetail.Text = hdAlbum.Detail
             txtImgUrl.Text = hdAlbum.ImageUrl
             txtTag.Text = hdAlbum.Tag
+            txtUserName.Text = hdAlbum.UserName
             rpdChan.SelectedValue = hdAlbum.ChannelID.ToString()
             ' The radio lists use 1 and 0 as their item values.
             IsApproved.SelectedValue = getTrueAndFalse(hdAlbum.IsApproved)

@@ -20,8 +20,8 @@ Public Class UserAdd
         us.Nick = Me.txtNick.Text
         us.Password = Me.txtPwd.Text
         us.Email = Me.txtEmail.Text
-        us.City = Request.Params("ctl00_ContentPlaceHolder1_City")
-        us.Province = Request.Params("ctl00_ContentPlaceHolder1_Province")
+        us.City = Request.Params(ctl00_ContentPlaceHolder1_City.UniqueID)
+        us.Province = Request.Params(ctl00_ContentPlaceHolder1_Province.UniqueID)
         us.TEL = Me.txtTEL.Text
         us.Gender = Me.radGender.SelectedValue
         us.RealName = Me.txtRealName.Text
@@ -35,8 +35,11 @@ Public Class UserAdd
             Return False
         End If
         Provider.Users.Data = us
+        Dim adminName As String = User.Identity.Name
         msg = Passport.Provider.Register(us, Me.txtPwd2.Text)
         If msg = "注册成功" Then
+            ' Register signs the new user in; the administrator stays signed in.
+            AuthenticateModule.SetAuthCookie(adminName)
             MsgBox.ShowAndRedirect(Page, Me.GetType, msg, "UserList.aspx")
         Else
             MsgBox.Show(Page, Me.GetType, msg)
