@@ -584,7 +584,7 @@ Partial Class CacheHtml
             Exit Sub
         End If
         '频道页
-        b = cache_Ins.CacheHtmlSingle(Zenvanex.Output.Items.TemplateType.Channel)
+        b = cache_Ins.CacheHtmlMultiple(Zenvanex.Output.Items.TemplateType.Channel, Output.Items.CacheType.Nothing)
         bResult = cache_Ins.updateProc(10, 16)
         If b = False Then
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType, "数据处理错误！")
@@ -681,7 +681,7 @@ Partial Class CacheHtml
             Exit Sub
         End If
         '频道页
-        b = cache_Ins.CacheHtmlSingle(Zenvanex.Output.Items.TemplateType.Channel)
+        b = cache_Ins.CacheHtmlMultiple(Zenvanex.Output.Items.TemplateType.Channel, Output.Items.CacheType.Nothing)
         If b = False Then
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType, "数据处理错误！")
             Exit Sub

@@ -702,11 +702,11 @@ Namespace Output.Items
             Select Case type
                 Case TemplateType.首页
                     DT_Cachable = Caches.GetConfigByKey("index")
-                    DT_FileName = "Default"
+                    DT_FileName = "default"
                     DT_FilePath = DT_Cachable.HtmlPath
                 Case TemplateType.高清首页
                     DT_Cachable = Caches.GetConfigByKey("hdindex")
-                    DT_FileName = "Default"
+                    DT_FileName = "default"
                     DT_FilePath = DT_Cachable.HtmlPath
                 Case TemplateType.大班播放频道
                     DT_Cachable = Caches.GetConfigByKey("list")
