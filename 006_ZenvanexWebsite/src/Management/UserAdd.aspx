@@ -22,7 +22,7 @@
             </asp:RadioButtonList>
         </td></tr>
         <tr><td>QQ</td><td><asp:TextBox ID="txtIM" runat="server" /></td></tr>
-        <tr><td>生日</td><td><asp:TextBox ID="calBirthday" runat="server" onfocus="WdatePicker()" /></td></tr>
+        <tr><td>生日</td><td><asp:TextBox ID="calBirthday" runat="server" /></td></tr>
     </table>
     <p>
         <asp:ImageButton ID="btnSumbit" runat="server" AlternateText="提交" ImageUrl="~/Skins/default/images/nothing.jpg" />
