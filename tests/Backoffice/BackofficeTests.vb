@@ -1,7 +1,6 @@
 Imports System.Net
 Imports System.Text
 Imports System.Text.RegularExpressions
-Imports Zenvanex.DAL
 
 ''' <summary>
 ''' The back office on the running site (test.sh starts it on 127.0.0.1:8080, or SITE_PORT), signed in as the
@@ -126,39 +125,43 @@ Public Class BackofficeTests
         Assert.Contains("lockUser(&#39;" & id & "&#39;,false)", Send("/Management/UserList.aspx?IsLock=1"))
     End Sub
 
+    ''' <summary>A query on the site's own database (its App_Data/Config/System/ConnectionStrings.config).</summary>
+    Private Shared Function Query(ByVal sql As String, ByVal ParamArray values As Object()) As Object
+        Dim config As New System.Xml.XmlDocument()
+        config.Load(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../006_ZenvanexWebsite/src/App_Data/Config/System/ConnectionStrings.config"))
+        Using db As New SqlClient.SqlConnection(config.SelectSingleNode("//add[@name='LocalSqlServer']/@connectionString").Value)
+            db.Open()
+            Dim command As New SqlClient.SqlCommand(sql, db)
+            For i As Integer = 0 To values.Length - 1
+                command.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            Return command.ExecuteScalar()
+        End Using
+    End Function
+
     <Fact>
     Public Sub MediaApprovedByAjaxAndFailedConversionApprovedByItsID2()
-        ' Rows as an upload leaves them (the BLL's insert writes a log that needs a web request).
-        Dim Medias As Zenvanex.BLL.Media.Medias = Zenvanex.BLL.Media.Provider.Medias
+        ' Rows as an upload leaves them: type 2 is approved from the list at once, type 1 once
+        ' converted (here: failed, IsConverted 4).
         Dim ids As New List(Of Integer)
         Dim id2 As Guid
-        Using db As New SqlClient.SqlConnection(System.Configuration.ConfigurationManager.ConnectionStrings("LocalSqlServer").ConnectionString)
-            db.Open()
-            For mediaType As Integer = 2 To 1 Step -1
-                ' Type 2 is approved from the list at once; type 1 after its conversion (here: failed).
-                Dim file As String = Unique("f")
-                id2 = Guid.NewGuid
-                Dim insert As New SqlClient.SqlCommand("INSERT INTO DT_Media_List (ID2, UserName, Name, FileName, MediaType) VALUES (@id2, N'admin', @name, @name, @type)", db)
-                insert.Parameters.AddWithValue("@id2", id2)
-                insert.Parameters.AddWithValue("@name", file)
-                insert.Parameters.AddWithValue("@type", mediaType)
-                insert.ExecuteNonQuery()
-                ids.Add(CInt(Medias.ScalarFieldValue(New ArrayList From {New SqlWhereParam("FileName", file, SqlWhereType.Equal, LogicType.None)}, "ID")))
-            Next
-            Dim convert As New SqlClient.SqlCommand("INSERT INTO DT_Media_Convert (ID, IsConverted) VALUES (@id, 4)", db)
-            convert.Parameters.AddWithValue("@id", id2)
-            convert.ExecuteNonQuery()
-        End Using
-        Dim converts As Zenvanex.BLL.Convert.MediaConverts = Zenvanex.BLL.Convert.Provider.MediaConverts
+        For mediaType As Integer = 2 To 1 Step -1
+            Dim file As String = Unique("f")
+            id2 = Guid.NewGuid
+            Query("INSERT INTO DT_Media_List (ID2, UserName, Name, FileName, MediaType) VALUES (@p0, N'admin', @p1, @p1, @p2)", id2, file, mediaType)
+            ids.Add(CInt(Query("SELECT ID FROM DT_Media_List WHERE FileName = @p0", file)))
+        Next
+        Query("INSERT INTO DT_Media_Convert (ID, IsConverted) VALUES (@p0, 4)", id2)
+        Dim approved = Function(id As Integer) CBool(Query("SELECT IsApproved FROM DT_Media_List WHERE ID = @p0", id))
 
         Assert.Contains("isappMedia(&#39;" & ids(0) & "&#39;,true)", Send("/Management/Media/MediaList.aspx?sele=1&IsApp=false"))
         Assert.Contains("""value"":true", Ajax("MediaList", "isappMedia", "[""" & ids(0) & """,true]"))
-        Assert.True(Medias.IsApproved(ids(0)))
+        Assert.True(approved(ids(0)))
 
         Assert.Contains("Converted(&#39;" & id2.ToString() & "&#39;)", Send("/Management/Media/MediaList.aspx"))
         Assert.Contains("""value"":true", Ajax("MediaList", "Converted", "[""" & id2.ToString() & """]"))
-        Assert.True(Medias.IsApproved(ids(1)))
-        Assert.Equal(3, converts.GetConvertFileByID(id2.ToString()).IsConverted)
+        Assert.True(approved(ids(1)))
+        Assert.Equal(3, CInt(Query("SELECT IsConverted FROM DT_Media_Convert WHERE ID = @p0", id2)))
     End Sub
 
     <Fact>
