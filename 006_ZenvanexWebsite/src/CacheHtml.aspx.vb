@@ -48,6 +48,9 @@ Partial Class CacheHtml
         For Each dr As DataRow In dtAlbums.Rows
             Me.ddl_Album.Items.Add(New ListItem(dr("Name"), dr("ID").ToString))
         Next
+        For Each dr As DataRow In Zenvanex.BLL.HDMediaAlbums.Provider.HDMediaAlbumsService.SelectAllInstance().Rows
+            Me.ddl_AlbumHD.Items.Add(New ListItem(dr("Name"), dr("ID").ToString))
+        Next
         Dim dtTemplate As DataTable = Zenvanex.BLL.Template.Provider.Templates.GetNotSystemTemp()
         For Each dr As DataRow In dtTemplate.Rows
             Me.ddl_Template.Items.Add(New ListItem(dr("Name"), dr("ID").ToString))
@@ -581,7 +584,7 @@ Partial Class CacheHtml
             Exit Sub
         End If
         '频道页
-        b = cache_Ins.CacheHtmlSingle(Zenvanex.Output.Items.TemplateType.Channel)
+        b = cache_Ins.CacheHtmlMultiple(Zenvanex.Output.Items.TemplateType.Channel, Output.Items.CacheType.Nothing)
         bResult = cache_Ins.updateProc(10, 16)
         If b = False Then
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType, "数据处理错误！")
@@ -678,7 +681,7 @@ Partial Class CacheHtml
             Exit Sub
         End If
         '频道页
-        b = cache_Ins.CacheHtmlSingle(Zenvanex.Output.Items.TemplateType.Channel)
+        b = cache_Ins.CacheHtmlMultiple(Zenvanex.Output.Items.TemplateType.Channel, Output.Items.CacheType.Nothing)
         If b = False Then
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType, "数据处理错误！")
             Exit Sub

@@ -83,6 +83,8 @@ Partial Public Class UpdateAds
         media.Path = AdsPath
         media.ShowTime = showtime
         media.Type = Type
+        If IsDate(txtStartTime.Text) Then media.StartDate = txtStartTime.Text
+        If IsDate(txtEndTime.Text) Then media.EndDate = txtEndTime.Text
         mediaAdsManager.Data = media
         Return mediaAdsManager.UpdateInstance(True)
     End Function
