@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Starts the web site: the SQL stand-in (unless something already listens on its port),
-# fastcgi-mono-server4 with the site (006_ZenvanexWebsite/src) and nginx on 127.0.0.1:8080.
+# fastcgi-mono-server4 with the site (006_ZenvanexWebsite/src) and the file server's stand-in
+# (stubs/FileServer, at /FileServer/) and nginx on 127.0.0.1:8080.
 # `bash start-site.sh stop` stops what it started. Ports: SITE_PORT, FASTCGI_PORT, SQL_PORT.
 set -uo pipefail
 cd "$(dirname "$0")"
@@ -16,9 +17,9 @@ stop; mkdir -p "$run"
 if ! listening "$sql"; then
   mono stubs/SqlServer/bin/SqlServer.exe "$sql" >"$run/sql.log" 2>&1 & echo $! >"$run/sql.pid"
 fi
-PATH=$root/stubs:$PATH nohup fastcgi-mono-server4 "/applications=/:$site/" "/socket=tcp:127.0.0.1:$fcgi" \
+PATH=$root/stubs:$PATH nohup fastcgi-mono-server4 "/applications=/:$site/,/FileServer/:$root/stubs/FileServer/" "/socket=tcp:127.0.0.1:$fcgi" \
   /printlog=true >"$run/fastcgi.log" 2>&1 & echo $! >"$run/fastcgi.pid"
-sed -e "s#SITE_ROOT#$site#; s#127.0.0.1:8080#127.0.0.1:$port#; s#127.0.0.1:9000#127.0.0.1:$fcgi#" \
+sed -e "s#SITE_ROOT#$site#; s#FILESERVER_ROOT#$root/stubs/FileServer#; s#127.0.0.1:8080#127.0.0.1:$port#; s#127.0.0.1:9000#127.0.0.1:$fcgi#" \
   stubs/nginx/zenvanex.conf >"$run/nginx.conf"
 nginx -p "$run" -c "$run/nginx.conf" -g "daemon off;" >"$run/nginx.log" 2>&1 & echo $! >"$run/nginx.pid"
 for i in $(seq 60); do listening "$port" && listening "$fcgi" && listening "$sql" && exit 0; sleep 1; done
