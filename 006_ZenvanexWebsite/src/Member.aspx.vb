@@ -142,11 +142,11 @@ Public Class Member
 
     Protected Sub LinkButton6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LinkButton6.Click
         selectStatic = 5
-        Response.Redirect("/My/AllAlbum.aspx?sele=" + selectStatic.ToString + "&userName=" + _VisitedUserName)
+        Response.Redirect("/My/Member.aspx?sele=" + selectStatic.ToString + "&userName=" + _VisitedUserName)
     End Sub
     Protected Sub LinkButton7_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LinkButton7.Click
         selectStatic = 6
-        Response.Redirect("/My/AllAlbum.aspx?sele=" + selectStatic.ToString + "&userName=" + _VisitedUserName)
+        Response.Redirect("/My/Member.aspx?sele=" + selectStatic.ToString + "&userName=" + _VisitedUserName)
     End Sub
 
     Public Function getImgPath(ByVal id As String) As String

@@ -59,7 +59,7 @@ Public Class MyAlbum
         Dim meds As New DataTable
         Dim whereList As New ArrayList
         whereList.Add(New SqlWhereParam("AlbumID", id))
-        meds = Zenvanex.BLL.Media.Provider.Medias.SelectsInstance(whereList, "ID")
+        meds = If(isHd, Zenvanex.BLL.HDMedia.Provider.HDMedias.SelectsInstance(whereList, "ID"), Zenvanex.BLL.Media.Provider.Medias.SelectsInstance(whereList, "ID"))
 
         If meds.Rows.Count > 0 Then
             Return False

@@ -45,7 +45,7 @@ Public Class MyVideoUpdate
             videoTag.Value = mv.Tag
             videoDetail.Value = mv.Detail
             channalid.Value = mv.ChannelID.ToString()
-            albumid.Value = "00000000-0000-0000-0000-000000000000"
+            albumid.Value = mv.AlbumID.ToString()
             ifBest.Checked = mv.UserBest
             ifTop.Checked = mv.UserTop
             ifUpload.Checked = mv.Download

@@ -241,7 +241,7 @@ Partial Public Class Upload2
 
             '添加到转换表
             If _Type = MediaType.Vidoe Then
-                Dim second = Request.Form("second")
+                Dim second = Request.Form(clientid & "second")
                 If String.IsNullOrEmpty(second) OrElse Not IsNumeric(second) Then second = 3
                 Dim mcvt As MediaConvert = BLL.Convert.Provider.NewMediaConvert()
                 With mcvt
