@@ -83,6 +83,7 @@ Public Class Member
                 For Each dr As Object In dtAlbum.Rows
                     albumId = dr("ID").ToString
                 Next
+                If albumId Is Nothing Then Return
                 where = New SqlWhereParam("AlbumID", New Guid(albumId), SqlWhereType.Equal, LogicType.And)
                 whereList.Add(where)
             Case 6
@@ -91,6 +92,7 @@ Public Class Member
                 For Each dr As Object In dtAlbum.Rows
                     albumId = dr("ID").ToString
                 Next
+                If albumId Is Nothing Then Return
                 where = New SqlWhereParam("AlbumID", New Guid(albumId), SqlWhereType.Equal, LogicType.And)
                 whereList.Add(where)
         End Select

@@ -42,7 +42,7 @@ Public Class MessageList
         If msgIDs Is Nothing OrElse msgIDs.Length = 0 Then
             Return False
         End If
-        Dim Replies As Message = Provider.NewMessage
+        Dim Replies As Zenvanex.BLL.Message.Message = Provider.NewMessage
         Provider.Messages.Data = Replies
         Return Provider.Messages.DeletesIntance(ConvertWhereListByStrings(msgIDs), True)
     End Function
