@@ -1,0 +1,144 @@
+Imports System.Data.SqlClient
+Imports System.IO
+Imports System.Net
+Imports System.Text
+Imports System.Text.RegularExpressions
+
+''' <summary>
+''' A member of the running site (test.sh starts it: ZENVANEX_SITE_URL, ZENVANEX_SQL_PORT): registers
+''' and signs in through the front end, then uses the /My/ pages as a browser does.
+''' </summary>
+Friend Class SiteMember
+    Friend Shared ReadOnly Site As String = If(Environment.GetEnvironmentVariable("ZENVANEX_SITE_URL"), "http://127.0.0.1:8080")
+    Friend Shared ReadOnly Conn As String = "Data Source=127.0.0.1," & If(Environment.GetEnvironmentVariable("ZENVANEX_SQL_PORT"), "1433") & ";Initial Catalog=Zenvanex;User ID=sa;Password=Zenvanex!2026;Encrypt=false"
+    Public Const P As String = "ctl00$ContentPlaceHolder1$"
+    Public ReadOnly Name As String = "m" & Guid.NewGuid().ToString("N").Substring(0, 10)
+    Private ReadOnly Cookies As New CookieContainer
+    Public Location As String
+
+    Public Sub New()
+        Send("/Regsiter.ashx", "type=register&UserName=" & Name & "&Nick=" & Name & "&Password=pass123456&Password2=pass123456&PasswordQuestion=question&PasswordAnswer=answer1&Email=" & Name & "@example.org")
+        Assert.Contains("登录成功", Send("/login.ashx", "type=login&userName=" & Name & "&pwd=pass123456"))
+    End Sub
+
+    Public Function Send(ByVal url As String, Optional ByVal form As String = Nothing, Optional ByVal contentType As String = "application/x-www-form-urlencoded", Optional ByVal body As Byte() = Nothing) As String
+        Dim req = DirectCast(WebRequest.Create(If(url.StartsWith("http"), url, Site & url)), HttpWebRequest)
+        req.CookieContainer = Cookies
+        req.AllowAutoRedirect = False
+        If form IsNot Nothing Then body = Encoding.UTF8.GetBytes(form)
+        If body IsNot Nothing Then
+            req.Method = "POST"
+            req.ContentType = contentType
+            Using s = req.GetRequestStream() : s.Write(body, 0, body.Length) : End Using
+        End If
+        Using res = DirectCast(req.GetResponse(), HttpWebResponse), r As New StreamReader(res.GetResponseStream())
+            Location = res.Headers("Location")
+            Return r.ReadToEnd()
+        End Using
+    End Function
+
+    ''' <summary>Posts a page back with its view state and the given name=value fields.</summary>
+    Public Function PostBack(ByVal url As String, ParamArray fields As String()) As String
+        Dim vs = Regex.Match(Send(url), "id=""__VIEWSTATE"" value=""([^""]*)""").Groups(1).Value
+        Dim form As New StringBuilder("__VIEWSTATE=" & Uri.EscapeDataString(vs))
+        For Each f In fields
+            Dim i = f.IndexOf("="c)
+            form.Append("&" & Uri.EscapeDataString(f.Substring(0, i)) & "=" & Uri.EscapeDataString(f.Substring(i + 1)))
+        Next
+        Return Send(url, form.ToString())
+    End Function
+
+    ''' <summary>Calls a page's AjaxMethod as its client proxy does; answers the JSON.</summary>
+    Public Function Ajax(ByVal page As String, ByVal method As String, ByVal argsJson As String) As String
+        Return Send("/ajax/Zenvanex.Website." & page & ",Zenvanex.Website.ashx", "_method=" & method & "&_args=" & Uri.EscapeDataString(argsJson))
+    End Function
+
+    Public Shared Function Sql(ByVal text As String, ParamArray values As Object()) As Object
+        Using c As New SqlConnection(Conn), cmd As New SqlCommand(text, c)
+            For i = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            c.Open()
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+End Class
+
+Public Class MemberTests
+
+    <Fact>
+    Public Sub UploadThroughTheFileServerMakesMediaAndConvertRows()
+        Dim m As New SiteMember
+        Dim boundary = "----zv" & Guid.NewGuid().ToString("N")
+        Dim body As New MemoryStream
+        Dim head = Encoding.UTF8.GetBytes("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""file""; filename=""clip.mp4""" & vbCrLf & "Content-Type: video/mp4" & vbCrLf & vbCrLf)
+        body.Write(head, 0, head.Length)
+        body.Write(New Byte() {0, 0, 0, 24, 102, 116, 121, 112}, 0, 8)
+        Dim tail = Encoding.UTF8.GetBytes(vbCrLf & "--" & boundary & "--" & vbCrLf)
+        body.Write(tail, 0, tail.Length)
+        m.Send("/FileServer/Upload.axd?returnurl=" & Uri.EscapeDataString(SiteMember.Site & "/Upload.axd"), Nothing, "multipart/form-data; boundary=" & boundary, body.ToArray())
+        Dim files = m.Location.Substring(m.Location.IndexOf("files=") + 6)
+        Assert.Matches("^[0-9a-f]{32}\.mp4$", files)
+        Assert.Contains("__doSubmit('" & files & "')", m.Send(m.Location))
+
+        Assert.Contains("上传成功", m.PostBack("/My/Upload2.aspx", "__EVENTTARGET=aspnetForm", "__EVENTARGUMENT=" & files,
+            SiteMember.P & "txtName=clip", SiteMember.P & "selChannel=" & Guid.Empty.ToString(), SiteMember.P & "selAlbum=" & Guid.Empty.ToString(), SiteMember.P & "second=7"))
+        Dim fileName = files.Substring(0, 32)
+        Assert.Equal(m.Name, SiteMember.Sql("SELECT UserName FROM DT_Media_List WHERE FileName = @p0 AND FileExt = '.mp4'", fileName))
+        Assert.Equal(7, CInt(SiteMember.Sql("SELECT ImageTime FROM DT_Media_Convert WHERE FileName = @p0 AND IsConverted = 0", fileName)))
+        Assert.Contains("clip<br", m.Send("/My/MyUserVideos.aspx"))
+    End Sub
+
+    <Fact>
+    Public Sub AlbumsAreAddedAndDeletedOnlyWhenEmpty()
+        Dim m As New SiteMember
+        Dim chan = Guid.NewGuid()
+        SiteMember.Sql("INSERT INTO DT_Media_Channels (ID, Name) VALUES (@p0, @p1)", chan, "c" & m.Name)
+        Assert.Contains("添加成功", m.PostBack("/My/MyAlbumAdd.aspx", SiteMember.P & "txtAlbName=a" & m.Name, SiteMember.P & "rpdChan=" & chan.ToString(),
+            SiteMember.P & "txtImgUrl=", SiteMember.P & "txtTag=t", SiteMember.P & "txtDetail=d", SiteMember.P & "imgbtUpdate.x=1", SiteMember.P & "imgbtUpdate.y=1"))
+        Dim id = SiteMember.Sql("SELECT ID FROM DT_Media_Albums WHERE UserName = @p0", m.Name).ToString()
+        Assert.Contains("a" & m.Name, m.Send("/My/MyAlbum.aspx"))
+        SiteMember.Sql("INSERT INTO DT_Media_List (ID2, UserName, AlbumID) VALUES (@p0, @p1, @p2)", Guid.NewGuid(), m.Name, New Guid(id))
+        Assert.Contains("""value"":false", m.Ajax("MyAlbum", "DelAlm", "[""" & id & """,false]"))
+        SiteMember.Sql("DELETE FROM DT_Media_List WHERE UserName = @p0", m.Name)
+        Assert.Contains("""value"":true", m.Ajax("MyAlbum", "DelAlm", "[""" & id & """,false]"))
+        Assert.Equal(0, CInt(SiteMember.Sql("SELECT COUNT(*) FROM DT_Media_Albums WHERE UserName = @p0", m.Name)))
+    End Sub
+
+    <Fact>
+    Public Sub ReplyGoesToTheSenderAndMessagesAreDeleted()
+        Dim m As New SiteMember
+        Dim first = Guid.NewGuid(), second = Guid.NewGuid()
+        For Each id In {first, second}
+            SiteMember.Sql("INSERT INTO DT_Messages (ID, Title, Context, SendUserName, ReceiveUserName) VALUES (@p0, 'hello', 'text', 'admin', @p1)", id, m.Name)
+        Next
+        Assert.Contains("hello", m.Send("/My/Message.aspx?id=" & first.ToString()))
+        m.PostBack("/My/Message.aspx?id=" & first.ToString(), SiteMember.P & "receive=reply")
+        Assert.Contains("/My/AddMessage.aspx?t=r&id=" & first.ToString(), m.Location)
+        Assert.Contains("发送成功", m.PostBack(m.Location, SiteMember.P & "txtTitle=re", SiteMember.P & "txtContext=answer", SiteMember.P & "btnSend=send"))
+        Assert.Equal("admin", SiteMember.Sql("SELECT ReceiveUserName FROM DT_Messages WHERE SendUserName = @p0 AND ParentID = @p1", m.Name, first))
+        Assert.Contains("""value"":true", m.Ajax("MessageList", "DelMsgs", "[[""" & first.ToString() & """,""" & second.ToString() & """]]"))
+        Assert.Equal(0, CInt(SiteMember.Sql("SELECT COUNT(*) FROM DT_Messages WHERE ReceiveUserName = @p0", m.Name)))
+    End Sub
+
+    <Fact>
+    Public Sub FavouriteIsDeletedThroughAjax()
+        Dim m As New SiteMember
+        Dim id = Guid.NewGuid()
+        SiteMember.Sql("INSERT INTO DT_Pack (ID, Title, Url, UserName) VALUES (@p0, 'fav', '/html/x.htm', @p1)", id, m.Name)
+        Assert.Contains("/html/x.htm", m.Send("/My/MyProfile.aspx"))
+        Assert.Contains("""value"":true", m.Ajax("MyProfile", "Delpa", "[""" & id.ToString() & """]"))
+        Assert.Equal(0, CInt(SiteMember.Sql("SELECT COUNT(*) FROM DT_Pack WHERE UserName = @p0", m.Name)))
+    End Sub
+
+    <Fact>
+    Public Sub VisitToAnotherMembersSpaceIsRecorded()
+        Dim host As New SiteMember, visitor As New SiteMember
+        visitor.Send("/My/Member.aspx?UserName=" & host.Name)
+        Assert.Equal(1, CInt(SiteMember.Sql("SELECT COUNT(*) FROM DT_Passport_VisitList WHERE HostName = @p0 AND VisitorName = @p1", host.Name, visitor.Name)))
+        Assert.Contains("UserName=" & visitor.Name, host.Send("/My/Member.aspx"))
+        visitor.Send("/My/Member.aspx?UserName=" & visitor.Name)
+        Assert.Equal(0, CInt(SiteMember.Sql("SELECT COUNT(*) FROM DT_Passport_VisitList WHERE HostName = @p0", visitor.Name)))
+    End Sub
+
+End Class
