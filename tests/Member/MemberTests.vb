@@ -64,6 +64,12 @@ Friend Class SiteMember
     End Function
 End Class
 
+''' <summary>The site's services share one instance each: these run alone, after the parallel tests.</summary>
+<CollectionDefinition("Member", DisableParallelization:=True)>
+Public Class MemberCollection
+End Class
+
+<Collection("Member")>
 Public Class MemberTests
 
     <Fact>
