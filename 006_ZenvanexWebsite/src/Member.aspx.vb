@@ -83,6 +83,7 @@ Public Class Member
                 For Each dr As Object In dtAlbum.Rows
                     albumId = dr("ID").ToString
                 Next
+                If albumId Is Nothing Then Return
                 where = New SqlWhereParam("AlbumID", New Guid(albumId), SqlWhereType.Equal, LogicType.And)
                 whereList.Add(where)
             Case 6
@@ -91,6 +92,7 @@ Public Class Member
                 For Each dr As Object In dtAlbum.Rows
                     albumId = dr("ID").ToString
                 Next
+                If albumId Is Nothing Then Return
                 where = New SqlWhereParam("AlbumID", New Guid(albumId), SqlWhereType.Equal, LogicType.And)
                 whereList.Add(where)
         End Select
@@ -142,11 +144,11 @@ Public Class Member
 
     Protected Sub LinkButton6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LinkButton6.Click
         selectStatic = 5
-        Response.Redirect("/My/AllAlbum.aspx?sele=" + selectStatic.ToString + "&userName=" + _VisitedUserName)
+        Response.Redirect("/My/Member.aspx?sele=" + selectStatic.ToString + "&userName=" + _VisitedUserName)
     End Sub
     Protected Sub LinkButton7_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LinkButton7.Click
         selectStatic = 6
-        Response.Redirect("/My/AllAlbum.aspx?sele=" + selectStatic.ToString + "&userName=" + _VisitedUserName)
+        Response.Redirect("/My/Member.aspx?sele=" + selectStatic.ToString + "&userName=" + _VisitedUserName)
     End Sub
 
     Public Function getImgPath(ByVal id As String) As String
