@@ -101,49 +101,49 @@ Public Class PathCollection
 
     Public Shared ReadOnly Property SiteMap() As String
         Get
-            Return PathCollection.HtmlRoot & "SiteMap.htm"
+            Return PathCollection.HtmlRoot & "sitemap.htm"
         End Get
 
     End Property
 
     Public Shared ReadOnly Property Services() As String
         Get
-            Return PathCollection.HtmlRoot & "Services.htm"
+            Return PathCollection.HtmlRoot & "services.htm"
         End Get
 
     End Property
 
     Public Shared ReadOnly Property Duty() As String
         Get
-            Return PathCollection.HtmlRoot & "Duty.htm"
+            Return PathCollection.HtmlRoot & "duty.htm"
         End Get
 
     End Property
 
     Public Shared ReadOnly Property Clause() As String
         Get
-            Return PathCollection.HtmlRoot & "Clause.htm"
+            Return PathCollection.HtmlRoot & "clause.htm"
         End Get
 
     End Property
 
     Public Shared ReadOnly Property Ad() As String
         Get
-            Return PathCollection.HtmlRoot & "Ad.htm"
+            Return PathCollection.HtmlRoot & "ad.htm"
         End Get
 
     End Property
 
     Public Shared ReadOnly Property ContactUs() As String
         Get
-            Return PathCollection.HtmlRoot & "ContactUs.htm"
+            Return PathCollection.HtmlRoot & "contactus.htm"
         End Get
 
     End Property
 
     Public Shared ReadOnly Property ForgetPassword() As String
         Get
-            Return PathCollection.HtmlRoot & "ForgetPassword.htm"
+            Return PathCollection.HtmlRoot & "forgetpassword.htm"
         End Get
 
     End Property
