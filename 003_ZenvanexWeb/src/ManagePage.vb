@@ -4,19 +4,7 @@ Imports Zenvanex.DAL
 ''' 后台管理页面基类：需登录且为管理员
 ''' </summary>
 Public Class ManagePage
-    Inherits Page
-
-    Protected PageCount As Integer = 0
-    Protected CurrentPage As Integer = 1
-    Protected PageSize As Integer = 20
-    Protected DT_Data As DataTable
-
-    Protected Overrides Sub OnPreInit(ByVal e As System.EventArgs)
-        MyBase.OnPreInit(e)
-        If Not Zenvanex.Web.Page.__AdminDebug Then
-            Me.OnAuthenticate()
-        End If
-    End Sub
+    Inherits UserPage
 
     ''' <summary>
     ''' 身份验证：未登录或不是管理员时抛出 UserException
