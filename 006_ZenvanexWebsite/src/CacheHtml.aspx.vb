@@ -11,6 +11,8 @@ Partial Class CacheHtml
     ''' selector it needs on this instance before calling the publish method.
     ''' </summary>
     Dim cache_Ins As New Zenvanex.Output.Items.Cache_New
+    ' The other system pages every published page links to (login.htm, register.htm, search.htm ...).
+    Private Shared ReadOnly OtherSystemPages As Zenvanex.Output.Items.TemplateType() = {Zenvanex.Output.Items.TemplateType.Login, Zenvanex.Output.Items.TemplateType.Register, Zenvanex.Output.Items.TemplateType.Search, Zenvanex.Output.Items.TemplateType.Help, Zenvanex.Output.Items.TemplateType.Clause, Zenvanex.Output.Items.TemplateType.ForgetPassword, Zenvanex.Output.Items.TemplateType.ContactUs, Zenvanex.Output.Items.TemplateType.Ad, Zenvanex.Output.Items.TemplateType.Duty, Zenvanex.Output.Items.TemplateType.Services, Zenvanex.Output.Items.TemplateType.SiteMap, Zenvanex.Output.Items.TemplateType.AboutUs, Zenvanex.Output.Items.TemplateType.allPinot, Zenvanex.Output.Items.TemplateType.allhdList, Zenvanex.Output.Items.TemplateType.ChanList}
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Lists are filled only on the first request. On a postback their items come back from
@@ -621,6 +623,9 @@ Partial Class CacheHtml
         '微博客列表
         b = cache_Ins.CacheHtmlSingle(Zenvanex.Output.Items.TemplateType.MicroBlogList)
         bResult = cache_Ins.updateProc(15, 16)
+        For Each other As Zenvanex.Output.Items.TemplateType In OtherSystemPages
+            b = b AndAlso cache_Ins.CacheHtmlSingle(other)
+        Next
         If b = False Then
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType, "数据处理错误！")
             Exit Sub
@@ -805,6 +810,9 @@ Partial Class CacheHtml
 
         '自定义模板
         b = cache_Ins.CacheCustomMulti()
+        For Each other As Zenvanex.Output.Items.TemplateType In OtherSystemPages
+            b = b AndAlso cache_Ins.CacheHtmlSingle(other)
+        Next
         If b = False Then
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType, "数据处理错误！")
             Exit Sub
