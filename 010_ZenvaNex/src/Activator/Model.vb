@@ -158,9 +158,12 @@ Public MustInherit Class ProviderBase
 
         ' A Nothing result is stored as is, and BaseGet still reports Nothing for it, so the next
         ' call creates again.
-        If Me.BaseGet(CTypeFull) Is Nothing Then
-            Me.BaseAdd(CTypeFull, NewInstance(Of T)(className))
-        End If
+        ' One request at a time: the first requests after a start (a frameset's frames) come together.
+        SyncLock Me
+            If Me.BaseGet(CTypeFull) Is Nothing Then
+                Me.BaseAdd(CTypeFull, NewInstance(Of T)(className))
+            End If
+        End SyncLock
 
         Return Me.BaseGet(CTypeFull)
 
