@@ -6,7 +6,7 @@
     <title>后台管理</title>
 </head>
 <body>
-    <form id="form1" runat="server">
+    <form id="form1" runat="server" target="_top">
         <b>后台管理</b> | <%= HttpUtility.HtmlEncode(User.Identity.Name) %>
         | <asp:LinkButton ID="LinkButton1" runat="server">退出</asp:LinkButton>
     </form>
