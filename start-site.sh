@@ -11,7 +11,7 @@ port=${SITE_PORT:-8080}; fcgi=${FASTCGI_PORT:-9000}; sql=${SQL_PORT:-1433}
 run=${SITE_RUN:-/tmp/zenvanex-site-$port-$(echo "$root" | md5sum | cut -c1-8)}
 export MONO_IOMAP=all
 listening() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
-stop() { for p in nginx fastcgi sql; do [ -f "$run/$p.pid" ] && i=$(cat "$run/$p.pid") && kill "$i" 2>/dev/null && while kill -0 "$i" 2>/dev/null; do sleep 0.2; done; rm -f "$run/$p.pid"; done; }
+stop() { for p in nginx fastcgi sql; do [ -f "$run/$p.pid" ] && kill "$(cat "$run/$p.pid")" 2>/dev/null; rm -f "$run/$p.pid"; done; }
 if [ "${1:-start}" = stop ]; then stop; exit 0; fi
 stop; mkdir -p "$run"
 if ! listening "$sql"; then
