@@ -31,7 +31,7 @@ cat > "$exe/DT_ConvertServer.Config" <<CONFIG
   <add key="DgvPath" value="$media/Dgv/" />
   <add key="DgpPath" value="$media/Dgp/" />
   <add key="MP4Path" value="$media/MP4/" />
-  <add key="DgvUrl" value="${DGV_URL:-http://127.0.0.1:8080/Uploads/Dgv/}" />
+  <add key="DgvUrl" value="${DGV_URL:-http://127.0.0.1:8080/FileServer/Dgv/}" />
   <add key="IsTo3GP" value="1" />
   <add key="IsToDGV" value="1" />
   <add key="IsToMP4" value="1" />
