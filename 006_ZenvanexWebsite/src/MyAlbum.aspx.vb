@@ -47,6 +47,13 @@ Public Class MyAlbum
     End Sub
 
     Public Function getChanNameByID(ByVal id As String) As String
+        If isHd Then
+            Dim hdc As Zenvanex.BLL.HDMediaChannels.HDMediaChannels = Zenvanex.BLL.HDMediaChannels.Provider.NewHDMediaChannels
+            hdc.ID = New Guid(id)
+            Zenvanex.BLL.HDMediaChannels.Provider.HDMediaChannelsService.Data = hdc
+            Zenvanex.BLL.HDMediaChannels.Provider.HDMediaChannelsService.SelectSingleInstance()
+            Return hdc.Name
+        End If
         Dim hdChan As Zenvanex.BLL.MediaChannels.MediaChannels = Zenvanex.BLL.MediaChannels.Provider.NewMediaChannels
         hdChan.ID = New Guid(id)
         hdChanService.Data = hdChan
