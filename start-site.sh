@@ -14,6 +14,7 @@ listening() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
 stop() { for p in nginx fastcgi sql; do [ -f "$run/$p.pid" ] && kill "$(cat "$run/$p.pid")" 2>/dev/null; rm -f "$run/$p.pid"; done; }
 if [ "${1:-start}" = stop ]; then stop; exit 0; fi
 stop; mkdir -p "$run"
+for i in $(seq 50); do listening "$fcgi" || listening "$port" || break; sleep 0.2; done
 if ! listening "$sql"; then
   mono stubs/SqlServer/bin/SqlServer.exe "$sql" >"$run/sql.log" 2>&1 & echo $! >"$run/sql.pid"
 fi
