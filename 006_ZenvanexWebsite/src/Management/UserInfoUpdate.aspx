@@ -12,15 +12,6 @@
                 if (res.value) location.reload(); else alert('操作失败！' + (res.error || ''));
             });
         }
-        // The code's startup script calls setValue with the stored Province and City: they become the selected options, so a save posts them back.
-        function setValue(province, city) {
-            var pick = function (id, v) {
-                var s = document.getElementById(id); if (!s || !v) return;
-                for (var i = 0; i < s.options.length; i++) if (s.options[i].value == v) { s.selectedIndex = i; return; }
-                s.options.add(new Option(v, v)); s.selectedIndex = s.options.length - 1;
-            };
-            pick('ctl00_ContentPlaceHolder1_Province', province); pick('ctl00_ContentPlaceHolder1_City', city);
-        }
     </script>
 </head>
 <body>

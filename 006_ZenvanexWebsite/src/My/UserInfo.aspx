@@ -1,16 +1,6 @@
 <%@ Page Language="VB" AutoEventWireup="false" MasterPageFile="~/User.Master" Inherits="Zenvanex.Website.UserInfo" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
-    <script type="text/javascript">
-        // Province and City are filled on the client: the stored values become the selected options.
-        function setValue(province, city) {
-            var pick = function (id, v) {
-                var s = Zenvanex.$(id); if (!s || !v) return;
-                for (var i = 0; i < s.options.length; i++) if (s.options[i].value == v) { s.selectedIndex = i; return; }
-                s.options.add(new Option(v, v)); s.selectedIndex = s.options.length - 1;
-            };
-            pick('<%= Province.ClientID %>', province); pick('<%= City.ClientID %>', city);
-        }
-    </script>
+    <script type="text/javascript" src="/JS/User/UserInfo.js"></script>
     <asp:ScriptManager ID="ScriptManager1" runat="server" />
     <h3>个人资料</h3>
     <table>
