@@ -25,6 +25,12 @@ VALUES ('1D0E5B7A-3C2F-4A18-9E6D-5B4A3C2D1E03', N'结束广告', N'', '2000-01-0
 INSERT INTO dbo.DT_Media_Servers (ID, Type, Domain, Path, FMSPath, Running)
 VALUES ('2E4F6A8B-1C3D-4E5F-8A7B-9C0D1E2F3A40', 3, N'http://127.0.0.1:8080/FileServer/', N'', N'', 1);
 
+-- Two HD channels: the member's HD album form and HD uploads list these (no page adds one).
+INSERT INTO dbo.DT_HDMedia_Channels (ID, Name, ShowHome)
+VALUES ('3A5C7E9B-2D4F-4A6B-8C0D-1E2F3A4B5C01', N'高清电影', 1);
+INSERT INTO dbo.DT_HDMedia_Channels (ID, Name, ShowHome)
+VALUES ('3A5C7E9B-2D4F-4A6B-8C0D-1E2F3A4B5C02', N'高清纪录片', 1);
+
 -- Publishing progress (one row).
 INSERT INTO dbo.DT_Progress (IndexPage, CountPage) VALUES (0, 0);
 GO

@@ -111,6 +111,9 @@ INSERT INTO DT_Tag (CreateTime, UpdateTime, IsSys, Name, TempID, TSql, Type) SEL
 INSERT INTO DT_Tag (CreateTime, UpdateTime, IsSys, Name, TempID, TSql, Type) SELECT '2024-01-01 00:00:00', '2024-01-01 00:00:00', 1, 'ID', ID, '', 0 FROM DT_Template WHERE Name = 'hdplayer';
 INSERT INTO DT_Tag (CreateTime, UpdateTime, IsSys, Name, TempID, TSql, Type) SELECT '2024-01-01 00:00:00', '2024-01-01 00:00:00', 1, 'AboatHdMedia', ID, '', 0 FROM DT_Template WHERE Name = 'hdplayer';
 INSERT INTO DT_Tag (CreateTime, UpdateTime, IsSys, Name, TempID, TSql, Type) SELECT '2024-01-01 00:00:00', '2024-01-01 00:00:00', 1, 'ID', ID, '', 0 FROM DT_Template WHERE Name = 'userhome';
+INSERT INTO DT_Tag (CreateTime, UpdateTime, IsSys, Name, TempID, TSql, Type) SELECT '2024-01-01 00:00:00', '2024-01-01 00:00:00', 1, 'Title', ID, '', 0 FROM DT_Template WHERE Name = 'userhome';
+INSERT INTO DT_Tag (CreateTime, UpdateTime, IsSys, Name, TempID, TSql, Type) SELECT '2024-01-01 00:00:00', '2024-01-01 00:00:00', 1, 'User', ID, '', 0 FROM DT_Template WHERE Name = 'userhome';
+INSERT INTO DT_Tag (CreateTime, UpdateTime, IsSys, Name, TempID, TSql, Type) SELECT '2024-01-01 00:00:00', '2024-01-01 00:00:00', 1, 'UserMedia', ID, '', 0 FROM DT_Template WHERE Name = 'userhome';
 INSERT INTO DT_Tag (CreateTime, UpdateTime, IsSys, Name, TempID, TSql, Type) SELECT '2024-01-01 00:00:00', '2024-01-01 00:00:00', 1, 'Title', ID, '', 0 FROM DT_Template WHERE Name = 'allPinot';
 INSERT INTO DT_Tag (CreateTime, UpdateTime, IsSys, Name, TempID, TSql, Type) SELECT '2024-01-01 00:00:00', '2024-01-01 00:00:00', 1, 'Title', ID, '', 0 FROM DT_Template WHERE Name = 'ChanList';
 

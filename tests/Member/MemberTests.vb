@@ -111,6 +111,15 @@ Public Class MemberTests
         Assert.Equal(0, CInt(SiteMember.Sql("SELECT COUNT(*) FROM DT_Media_Albums WHERE UserName = @p0", m.Name)))
     End Sub
 
+    ''' <summary>db/ seeds the HD channels: the HD album form lists them and saves the album in one.</summary>
+    <Fact>
+    Public Sub HDAlbumIsAddedInASeededHDChannel()
+        Dim m As New SiteMember
+        Assert.Contains("添加成功", m.PostBack("/My/MyAlbumAdd.aspx", SiteMember.P & "chkIsHD=on", SiteMember.P & "txtAlbName=h" & m.Name, SiteMember.P & "txtImgUrl=",
+            SiteMember.P & "txtTag=t", SiteMember.P & "txtDetail=d", SiteMember.P & "imgbtUpdate.x=1", SiteMember.P & "imgbtUpdate.y=1"))
+        Assert.NotNull(SiteMember.Sql("SELECT c.Name FROM DT_HDMedia_Albums a JOIN DT_HDMedia_Channels c ON c.ID = a.ChannelID WHERE a.UserName = @p0", m.Name))
+    End Sub
+
     <Fact>
     Public Sub ReplyGoesToTheSenderAndMessagesAreDeleted()
         Dim m As New SiteMember

@@ -37,6 +37,16 @@ Namespace Publish
                              End Function)
         End Function
 
+        ''' <summary>Publishes as CacheHtml's date buttons do.</summary>
+        Public Function PublishByDate(ByVal type As TemplateType, ByVal start As Date, ByVal [end] As Date) As Boolean
+            Return InRequest(Function()
+                                 Dim cache As New Cache_New
+                                 cache.StartDate = start
+                                 cache.EndDate = [end]
+                                 Return cache.CacheHtmlMultiple(type, CacheType.ByDate)
+                             End Function)
+        End Function
+
         Public Function PlayerPath(ByVal id As String) As String
             Return InRequest(Function() Cache_New.GetPagePath(id))
         End Function
@@ -111,6 +121,40 @@ Namespace Publish
             ' A page of the AllOtherSystem button, through the generic branch.
             Assert.True(h.Publish(TemplateType.Link, Nothing))
             Assert.Contains("<h1>友情链接</h1>", File.ReadAllText(Path.Combine(_site, "html", "link.htm")))
+        End Sub
+
+        <Fact>
+        Public Sub MissingVideoIsNotPublished()
+            Assert.False(Host().Publish(TemplateType.VedioPlayer, "999999"))
+            Assert.False(Host().Publish(TemplateType.HDPlayer, "999999"))
+        End Sub
+
+        ''' <summary>No HD videos in the suite's database: the first page is written all the same.</summary>
+        <Fact>
+        Public Sub EmptyAllVideosListWritesItsFirstPage()
+            Assert.True(Host().Publish(TemplateType.HDAllVedioList, Nothing))
+            Assert.True(File.Exists(Path.Combine(_site, "html", "hd", "all", "Default_0_1.htm")))
+        End Sub
+
+        ''' <summary>UserDate: the members who joined in the range get their pages, with name and videos.</summary>
+        <Fact>
+        Public Sub UsersOfADateRangeGetPagesWithNameAndVideos()
+            Dim mark = Guid.NewGuid.ToString("N").Substring(0, 8)
+            Dim ids = {Guid.NewGuid, Guid.NewGuid}
+            Using con As New SqlClient.SqlConnection("Data Source=127.0.0.1," & SqlPort & ";Initial Catalog=Zenvanex;User ID=sa;Password=Zenvanex!2026;Encrypt=false")
+                con.Open()
+                For i = 0 To 1
+                    Sql(con, "INSERT INTO DT_Passport_Users (ID, UserName, Nick, CreationDate) VALUES (@i, @n, @n, @d)", "@i", ids(i), "@n", "u" & i & mark, "@d", New Date(2001, 2, 3, 10 + i, 0, 0))
+                Next
+                Sql(con, "INSERT INTO DT_Media_List (ID2, ChannelID, AlbumID, Name, UserName, Tag, IsApproved, IsConverted, UploadDate) VALUES (@m, @c, @c, @n, @u, @n, 1, 1, @d)",
+                    "@m", Guid.NewGuid, "@c", Guid.Empty, "@n", "video-" & mark, "@u", "u1" & mark, "@d", Date.Now)
+            End Using
+            Assert.True(Host().PublishByDate(TemplateType.UserIndex, New Date(2001, 2, 3), New Date(2001, 2, 4)))
+            For i = 0 To 1
+                Dim page = File.ReadAllText(Path.Combine(_site, "html", "user", "UserHome_" & ids(i).ToString & ".htm"))
+                Assert.Contains("<h1>u" & i & mark & "</h1>", page)
+            Next
+            Assert.Contains("video-" & mark, File.ReadAllText(Path.Combine(_site, "html", "user", "UserHome_" & ids(1).ToString & ".htm")))
         End Sub
 
         <Fact>

@@ -261,16 +261,21 @@ Namespace Output.Items
                     Next
                     Return returnValue
                 Case TemplateType.普通播放器
+                    ' No row with this ID (no upload date): the video does not exist.
+                    If BLL.Media.Provider.Medias.GetUploadDateByID(_ID) = "" Then Return False
                     dtHelper.SysTag = New Analysis.DataBind.Items.Player
                     SetSysTagParams(dtHelper.SysTag)
                     DT_StringBuild = dtHelper.GetTemplate("player")
 
                 Case TemplateType.高清播放器
+                    If BLL.HDMedia.Provider.HDMedias.GetUploadDateByID(_ID) = "" Then Return False
                     dtHelper.SysTag = New Analysis.DataBind.Items.HDPlayer
                     SetSysTagParams(dtHelper.SysTag)
                     DT_StringBuild = dtHelper.GetTemplate("hdplayer")
 
                 Case TemplateType.用户首页
+                    ' An empty ID: no user has the name CacheHtml looked up.
+                    If String.IsNullOrEmpty(_ID) Then Return False
                     dtHelper.SysTag = New Analysis.DataBind.Items.UserHome
                     SetSysTagParams(dtHelper.SysTag)
                     DT_StringBuild = dtHelper.GetTemplate("userhome")
@@ -379,7 +384,8 @@ Namespace Output.Items
                 Case TemplateType.全部视频列表
 
                     dtHelper.SysTag = New Analysis.DataBind.Items.All
-                    Dim pageCount As Integer = BLL.Media.Provider.Medias.GetPageCount(16)
+                    ' Clamped to at least 1, so an empty list still gets page 1.
+                    Dim pageCount As Integer = Math.Max(BLL.Media.Provider.Medias.GetPageCount(16), 1)
                     _PageCount = pageCount
 
                     Dim listPageOutPut As PageOutput.PageOutput = Me.getPageOutByTempName("all")
@@ -422,7 +428,7 @@ Namespace Output.Items
                 Case TemplateType.高清全部视频列表
 
                     dtHelper.SysTag = New Analysis.DataBind.Items.AllHD
-                    Dim pageCount As Integer = BLL.HDMedia.Provider.HDMedias.GetPageCount(dtHelper.SysTag.PageSize)
+                    Dim pageCount As Integer = Math.Max(BLL.HDMedia.Provider.HDMedias.GetPageCount(dtHelper.SysTag.PageSize), 1)
                     _PageCount = pageCount
 
                     Dim listPageOutPut As PageOutput.PageOutput = Me.getPageOutByTempName("allhd")
@@ -582,7 +588,7 @@ Namespace Output.Items
                 Case TemplateType.用户首页
                     Select Case multiType
                         Case CacheType.ByDateTime
-                            table = New DataTable()
+                            table = BLL.User.Provider.Users.GetUserByTimeSpan(_StartDate, _EndDate)
                         Case CacheType.All
                             table = BLL.User.Provider.Users.SelectAllInstance
                         Case Else
@@ -616,7 +622,7 @@ Namespace Output.Items
 
             ' _ID is taken from each row's ID column before rendering, so every table above must
             ' have an ID column. An empty table writes nothing and returns True. That includes
-            ' 用户首页 by date, and any page type or multiType not listed. The first failure stops the
+            ' any page type or multiType not listed. The first failure stops the
             ' run, and pages already written stay on disk.
             For Each row As DataRow In table.Rows
                 _ID = row(pageKey).ToString
