@@ -22,6 +22,7 @@ PATH=$root/stubs:$PATH nohup fastcgi-mono-server4 "/applications=/:$site/,/FileS
   /printlog=true >"$run/fastcgi.log" 2>&1 & echo $! >"$run/fastcgi.pid"
 sed -e "s#SITE_ROOT#$site#; s#FILESERVER_ROOT#$root/stubs/FileServer#; s#127.0.0.1:8080#127.0.0.1:$port#; s#127.0.0.1:9000#127.0.0.1:$fcgi#" \
   stubs/nginx/zenvanex.conf >"$run/nginx.conf"
-nginx -p "$run" -c "$run/nginx.conf" -g "daemon off;" >"$run/nginx.log" 2>&1 & echo $! >"$run/nginx.pid"
+# nginx's workers run as this user, who can read the checkout (root's default worker user may not)
+nginx -p "$run" -c "$run/nginx.conf" -g "daemon off; user $(id -un) $(id -gn);" >"$run/nginx.log" 2>&1 & echo $! >"$run/nginx.pid"
 for i in $(seq 60); do listening "$port" && listening "$fcgi" && listening "$sql" && exit 0; sleep 1; done
 echo "start-site.sh: the site did not come up; see $run/*.log" >&2; exit 1

@@ -29,7 +29,7 @@ Public MustInherit Class AjaxPage
         If TypeOf (val) Is Integer Then
             str.Append(val).Append("")
         Else
-            str.Append("""").Append(val).Append("""")
+            str.Append("""").Append(Convert.ToString(val).Replace("\", "\\").Replace("""", "\""").Replace(vbCr, "\r").Replace(vbLf, "\n")).Append("""")
         End If
     End Sub
 

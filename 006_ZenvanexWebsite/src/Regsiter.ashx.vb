@@ -17,6 +17,7 @@ Public Class Regsiter
         Select Case (type.ToLower)
             Case "register"
                 message = Me.RegisterUser()
+                status = (message = "注册成功")
                 Exit Select
             Case "username"
                 Dim str As String = Request.Params("UserName").ToString()

@@ -121,5 +121,18 @@ Namespace Publish
                 "/html/channels/Default_0_1.htm", "/html/hd/albums/Default_0_1.htm",
                 "/html/ChanList.htm?action=GetPageData&PageNo=1&type=HDmedia&oder=Point&id=7"}, Host().Paths())
         End Sub
+
+        ''' <summary>The published pages' member links name the files in their case: after a start the site answers 404 to another case.</summary>
+        <Fact>
+        Public Sub MemberLinksNameTheSitesFiles()
+            Dim src = AppDomain.CurrentDomain.BaseDirectory
+            While Not File.Exists(Path.Combine(src, "Zenvanex.sln"))
+                src = Path.GetDirectoryName(src.TrimEnd(Path.DirectorySeparatorChar))
+            End While
+            src = Path.Combine(src, "006_ZenvanexWebsite", "src")
+            Dim pages = Directory.GetFiles(src, "*.aspx", SearchOption.AllDirectories).Select(Function(f) f.Substring(src.Length).Replace(Path.DirectorySeparatorChar, "/"c))
+            Assert.Contains(CStr(Zenvanex.Analysis.DataBind.Items.PathCollection.MemberCenter), pages)
+            Assert.Contains(Zenvanex.Analysis.DataBind.Items.PathCollection.Upload, pages)
+        End Sub
     End Class
 End Namespace

@@ -45,6 +45,7 @@ Public Class SiteTests
     Public Sub AdministratorSignsInSeesTheFramesAndSignsOut()
         Using wrong = PostLogin("wrong-password")
             Assert.Equal(HttpStatusCode.OK, wrong.StatusCode)
+            Assert.Equal("text/html; charset=utf-8", wrong.ContentType)
         End Using
         Using r = PostLogin("admin888")
             Assert.Equal(HttpStatusCode.Found, r.StatusCode)
@@ -68,7 +69,7 @@ Public Class SiteTests
         Dim name As String = "u" & Guid.NewGuid.ToString("N").Substring(0, 12)
         Dim fields As String = Form("UserName", name, "Nick", name, "Password", "secret123", "Password2", "secret123", "PasswordQuestion", "question", "PasswordAnswer", "answer", "Email", name & "@example.com")
         Assert.Contains("""status"":""True""", Text("/Regsiter.ashx?type=username&UserName=" & name))
-        Assert.Contains("注册成功", Text("/Regsiter.ashx", "type=register&" & fields))
+        Assert.Contains("""msg"":""注册成功"",""status"":""True""", Text("/Regsiter.ashx", "type=register&" & fields))
         Assert.Contains("""status"":""False""", Text("/Regsiter.ashx?type=username&UserName=" & name))
         Assert.DoesNotContain("登录成功", Text("/login.ashx", Form("type", "login", "userName", name, "pwd", "wrong123")))
         Dim login As String = Text("/login.ashx", Form("type", "login", "userName", name, "pwd", "secret123"))
@@ -101,8 +102,8 @@ Public Class SiteTests
         Assert.Contains("""Dig"":1", init)
         Assert.Contains("""TotalView"":1", init)
 
-        Assert.Equal("1", Text("/SubmitCommentHandler.ashx", Form("type", "player", "id", id, "name", "admin", "msg", "好看 " & name, "pageSize", "10")))
-        Assert.Contains("好看 " & name, Text("/playerCommentdataservice.ashx?type=player&page=1&pageSize=10&id=" & id))
+        Assert.Equal("1", Text("/SubmitCommentHandler.ashx", Form("type", "player", "id", id, "name", "admin", "msg", "好看 ""\" & vbLf & name, "pageSize", "10")))
+        Assert.Contains("好看 \""\\\n" & name, Text("/playerCommentdataservice.ashx?type=player&page=1&pageSize=10&id=" & id))
 
         Assert.Contains("""Name"":""" & name & """", Text("/playerdataservice.ashx?action=GetPageData&PageNo=1&oder=ID"))
         Assert.Matches("^\d+$", Text("/jinDu.ashx"))

@@ -34,7 +34,7 @@ Public Class PathCollection
 
     Public Shared ReadOnly Property MemberRoot() As String
         Get
-            Return "/my/"
+            Return "/My/"
         End Get
 
     End Property
@@ -191,17 +191,17 @@ Public Class PathCollection
 
 
     ''' <summary>
-    ''' Declared without As, so the property type is Object. The value is "/my/member.aspx".
+    ''' Declared without As, so the property type is Object. The value is "/My/Member.aspx".
     ''' </summary>
     Public Shared ReadOnly Property MemberCenter()
         Get
-            Return MemberRoot & "member.aspx"
+            Return MemberRoot & "Member.aspx"
         End Get
     End Property
 
     Public Shared ReadOnly Property Upload() As String
         Get
-            Return MemberRoot & "uploadlist.aspx"
+            Return MemberRoot & "UploadList.aspx"
         End Get
     End Property
 
