@@ -1,5 +1,6 @@
 ''' <summary>
-''' 回复短消息 (AddMessage.aspx?t=r&amp;id=原消息): 发给原发件人, ParentID 为原消息
+''' 回复短消息 (AddMessage.aspx?t=r&amp;id=原消息): 发给原发件人, ParentID 为原消息;
+''' 发短消息 (AddMessage.aspx?UserName=收件人): 发给该会员
 ''' </summary>
 Public Class AddMessage
     Inherits Zenvanex.Web.UserPage
@@ -11,6 +12,7 @@ Public Class AddMessage
     Private _parent As Zenvanex.BLL.Message.Message
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        If Request.Params("t") <> "r" Then Return
         _parent = Zenvanex.BLL.Message.Provider.NewMessage
         _parent.ID = New Guid(Request.Params("id"))
         Zenvanex.BLL.Message.Provider.Messages.Data = _parent
@@ -26,8 +28,8 @@ Public Class AddMessage
         If __AdminDebug Then name = __AdminName
         Dim msg As Zenvanex.BLL.Message.Message = Zenvanex.BLL.Message.Provider.NewMessage
         msg.SendUserName = name
-        msg.ReceiveUserName = _parent.SendUserName
-        msg.ParentID = _parent.ID
+        msg.ReceiveUserName = If(_parent Is Nothing, Request.Params("UserName"), _parent.SendUserName)
+        If _parent IsNot Nothing Then msg.ParentID = _parent.ID
         msg.Title = txtTitle.Text
         msg.Context = txtContext.Text
         Zenvanex.BLL.Message.Provider.Messages.Data = msg

@@ -128,6 +128,31 @@ Public Class MemberTests
     End Sub
 
     <Fact>
+    Public Sub MessageIsSentFromTheReceiversSpace()
+        Dim sender As New SiteMember, receiver As New SiteMember
+        Dim url = Regex.Match(sender.Send("/My/Member.aspx?UserName=" & receiver.Name), "href=""(AddMessage\.aspx\?UserName=[^""]+)"">发短消息").Groups(1).Value
+        Assert.Contains("发送成功", sender.PostBack("/My/" & url, SiteMember.P & "txtTitle=hi", SiteMember.P & "txtContext=text", SiteMember.P & "btnSend=send"))
+        Assert.Equal(sender.Name, SiteMember.Sql("SELECT SendUserName FROM DT_Messages WHERE ReceiveUserName = @p0 AND Title = 'hi'", receiver.Name))
+    End Sub
+
+    <Fact>
+    Public Sub UploaderItemsKeepTheirOwnPathsAfterADelete()
+        Dim m As New SiteMember
+        Dim boundary = "----zv" & Guid.NewGuid().ToString("N")
+        Dim body As New StringBuilder
+        For Each name In {"a.gif", "b.gif"}
+            body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & name & """; filename=""" & name & """" & vbCrLf & vbCrLf & "GIF89a" & vbCrLf)
+        Next
+        m.Send("/Uploader.axd?uploadId=1&t=images", Nothing, "multipart/form-data; boundary=" & boundary, Encoding.UTF8.GetBytes(body.ToString() & "--" & boundary & "--" & vbCrLf))
+        Dim files = Regex.Matches(m.Send("/My/UserInfo.aspx"), "updel(/Uploads/[^&]+)&#39;")
+        Assert.Equal(2, files.Count)
+        Dim page = m.PostBack("/My/UserInfo.aspx", "__EVENTTARGET=" & SiteMember.P & "UploaderPanel", "__EVENTARGUMENT=updel" & files(0).Groups(1).Value)
+        ' The deleted image is gone from the list, and from the remaining item's select and hover script.
+        Assert.DoesNotContain(files(0).Groups(1).Value, page)
+        Assert.Contains("__show(this,&#39;" & files(1).Groups(1).Value, page)
+    End Sub
+
+    <Fact>
     Public Sub FavouriteIsDeletedThroughAjax()
         Dim m As New SiteMember
         Dim id = Guid.NewGuid()

@@ -174,6 +174,7 @@ Public Class Uploader
         List.Style.Add("float", "left")
         List.Style.Add("width", "100%")
         List.Style.Add("height", "200px")
+        List.EnableViewState = False
         ListDiv.Controls.Add(List)
 
         Submit = New WebControl

@@ -1,6 +1,6 @@
 <%@ Page Language="VB" AutoEventWireup="false" MasterPageFile="~/User.Master" Inherits="Zenvanex.Website.AddMessage" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
-    <h3>回复短消息</h3>
+    <h3>发短消息</h3>
     <table>
         <tr><td>标题</td><td><asp:TextBox ID="txtTitle" runat="server" /></td></tr>
         <tr><td>内容</td><td><asp:TextBox ID="txtContext" runat="server" TextMode="MultiLine" /></td></tr>

@@ -1,6 +1,7 @@
 <%@ Page Language="VB" AutoEventWireup="false" MasterPageFile="~/User.Master" Inherits="Zenvanex.Website.Member" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
     <h3>个人空间</h3>
+    <% If Not EnableAutenticated Then %><p><a href="AddMessage.aspx?UserName=<%= Server.UrlEncode(Request.Params("UserName")) %>">发短消息</a></p><% End If %>
     <p>
         <asp:LinkButton ID="LinkButton1" runat="server">全部</asp:LinkButton> |
         <asp:LinkButton ID="LinkButton2" runat="server">好友的视频</asp:LinkButton> |

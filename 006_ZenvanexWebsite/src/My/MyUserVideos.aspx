@@ -19,7 +19,7 @@
                         <a href="javascript:videoDo('DelMedia',<%# Eval("ID") %>)">删除</a>
                         <a href="javascript:videoDo('IsUserBest',<%# Eval("ID") %>)">推荐</a>
                         <a href="javascript:videoDo('IsUserTop',<%# Eval("ID") %>)">置顶</a>
-                        <a href="input.aspx?id=<%# Eval("ID") %>&amp;type=<%# Eval("MediaType") %>&amp;ishd=False" target="mediaFrame">封面</a>
+                        <asp:PlaceHolder runat="server" Visible='<%# Eval("MediaType") = 2 %>'><a href="input.aspx?id=<%# Eval("ID") %>&amp;type=<%# Eval("MediaType") %>&amp;ishd=False" target="mediaFrame">封面</a></asp:PlaceHolder>
                         <a href="media_timer_Imgs.aspx?id=<%# Eval("ID") %>&amp;type=<%# Eval("MediaType") %>&amp;ishd=False" target="mediaFrame">截图</a>
                     </td>
                 </tr>
