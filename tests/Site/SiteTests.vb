@@ -103,9 +103,48 @@ Public Class SiteTests
 
         Assert.Equal("1", Text("/SubmitCommentHandler.ashx", Form("type", "player", "id", id, "name", "admin", "msg", "好看 " & name, "pageSize", "10")))
         Assert.Contains("好看 " & name, Text("/playerCommentdataservice.ashx?type=player&page=1&pageSize=10&id=" & id))
+        Assert.Equal("2", Text("/SubmitCommentHandler.ashx", Form("type", "player", "id", id, "name", "admin", "msg", "再看", "pageSize", "1")))
+        Assert.Contains("{""pageCount"":2}", Text("/playerCommentdataservice.ashx?type=player&page=2&pageSize=1&id=" & id))
 
         Assert.Contains("""Name"":""" & name & """", Text("/playerdataservice.ashx?action=GetPageData&PageNo=1&oder=ID"))
         Assert.Matches("^\d+$", Text("/jinDu.ashx"))
+    End Sub
+
+    ''' <summary>Adds a media row by SQL (the BLL's log needs a web request) and answers its ID.</summary>
+    Private Shared Function AddMedia(ByVal owner As String, ByVal name As String, ByVal approved As Boolean, ByVal album As Guid, ByVal views As Integer) As String
+        Using c As New SqlClient.SqlConnection(System.Configuration.ConfigurationManager.ConnectionStrings("LocalSqlServer").ConnectionString)
+            c.Open()
+            Dim cmd As New SqlClient.SqlCommand("INSERT INTO dbo.DT_Media_List (ID2, UserName, Name, AlbumID, TotalView, IsApproved, IsConverted) VALUES (@ID2, @UserName, @Name, @AlbumID, @TotalView, @IsApproved, 1); SELECT ID FROM dbo.DT_Media_List WHERE ID2 = @ID2", c)
+            cmd.Parameters.AddWithValue("@ID2", Guid.NewGuid) : cmd.Parameters.AddWithValue("@UserName", owner) : cmd.Parameters.AddWithValue("@Name", name)
+            cmd.Parameters.AddWithValue("@AlbumID", album) : cmd.Parameters.AddWithValue("@TotalView", views) : cmd.Parameters.AddWithValue("@IsApproved", approved)
+            Return cmd.ExecuteScalar().ToString()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub PlayerPageRefusesAnUnapprovedPlayAndTakesAMembersCollectFriendAndPoint()
+        Dim owner As String = "o" & Guid.NewGuid.ToString("N").Substring(0, 9)
+        Dim p As String = "/PlayerHandler.ashx?type=player&id=" & AddMedia(owner, owner, False, Guid.Empty, 0)
+        Assert.Equal("视频未审核,不能播放!", Text(p))
+        Assert.Equal("True", Text(p & "&func=collect&username=admin&url=%2Fhtml%2Fplayer%2Fp.htm"))
+        Assert.Equal("该视频您已经收藏过了!", Text(p & "&func=collect&username=admin&url=%2Fhtml%2Fplayer%2Fp.htm"))
+        Assert.Equal("您不能添加自己为好友!", Text(p & "&func=friend&username=" & owner))
+        Assert.Equal("True", Text(p & "&func=friend&username=admin"))
+        Assert.Equal("True", Text(p & "&func=point&val=4&username=admin"))
+        Assert.Equal("您已经对此视频打过分了!", Text(p & "&func=point&val=5&username=admin"))
+        Assert.Contains("""Point"":4,""PointCount"":1", Text(p & "&func=init"))
+    End Sub
+
+    <Fact>
+    Public Sub AlbumVideosArePagedAndOrderedThroughAml()
+        Dim album As Guid = Guid.NewGuid
+        For i = 1 To 17
+            AddMedia("admin", "a" & i, True, album, i)
+        Next
+        Dim aml As String = "/aml.ashx?type=media&id=" & album.ToString()
+        Assert.Equal("2", Text(aml & "&action=GetPageCount"))
+        Assert.StartsWith("[{""Name"":""a17"",", Text(aml & "&action=GetPageData&PageNo=1&oder=TotalView"))
+        Assert.StartsWith("[{""Name"":""a1"",", Text(aml & "&action=GetPageData&PageNo=2&oder=TotalView"))
     End Sub
 
 End Class

@@ -7,7 +7,7 @@
 </head>
 <body>
     <form id="form1" runat="server">
-        <h3>生成静态页 <asp:Label ID="Label1" runat="server" /></h3>
+        <h3>生成静态页 <asp:Label ID="Label1" runat="server" /> <span id="progress"></span></h3>
         <table border="1" cellspacing="0" cellpadding="3">
             <tr><td>首页</td><td><asp:ImageButton ID="imgBtn_Index" runat="server" ImageUrl="~/Skins/default/images/nothing.jpg" AlternateText="发布首页" />
                 <asp:ImageButton ID="imgBtn_HDIndex" runat="server" ImageUrl="~/Skins/default/images/nothing.jpg" AlternateText="发布高清首页" /></td></tr>
@@ -55,5 +55,18 @@
                 <asp:ImageButton ID="imgBtn_TemplateByID" runat="server" ImageUrl="~/Skins/default/images/nothing.jpg" AlternateText="发布该模板" /></td></tr>
         </table>
     </form>
+    <script type="text/javascript">
+        // While a publish runs (a button posts the form), the progress of jinDu.ashx.
+        document.getElementById("form1").onclick = function (e) {
+            var t = e.target;
+            if (t.type != "image" && t.tagName != "A") return;
+            setInterval(function () {
+                var x = new XMLHttpRequest();
+                x.open("GET", "/jinDu.ashx?t=" + new Date().getTime(), true);
+                x.onload = function () { document.getElementById("progress").textContent = "进度 " + x.responseText + "%"; };
+                x.send();
+            }, 500);
+        };
+    </script>
 </body>
 </html>
