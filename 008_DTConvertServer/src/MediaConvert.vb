@@ -108,9 +108,9 @@ Public Class MediaConvert
             tCmd.StartInfo.FileName = xConvertProviderPath & "FFMPEG.exe"
             If inMediaInfo Is Nothing Then
                 If isAudio Then
-                    tCmd.StartInfo.Arguments = "-y -i """ & inVideoFilePath & """ -ab 56 -ar 22050 """ & inFlvFilePath & """"
+                    tCmd.StartInfo.Arguments = "-y -i """ & inVideoFilePath & """ -ab 56k -ar 22050 """ & inFlvFilePath & """"
                 Else
-                    tCmd.StartInfo.Arguments = "-y -i """ & inVideoFilePath & """ -ab 56 -ar 22050 -b 500 -r 15 """ & inFlvFilePath & """"
+                    tCmd.StartInfo.Arguments = "-y -i """ & inVideoFilePath & """ -ab 56k -ar 22050 -b 500k -r 15 """ & inFlvFilePath & """"
                 End If
             Else
                 ' Every option is appended before the output path, which is added last, because
@@ -138,7 +138,7 @@ Public Class MediaConvert
                     If inMediaInfo.BIT > 0 Then
                         tCmd.StartInfo.Arguments &= " -b " & inMediaInfo.BIT & "k"
                     Else
-                        tCmd.StartInfo.Arguments &= " -b 5000"
+                        tCmd.StartInfo.Arguments &= " -b 5000k"
                     End If
 
                     '帧数设置，高 25 CD 30 低 15

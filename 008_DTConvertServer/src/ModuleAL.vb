@@ -58,21 +58,23 @@ Public Module ModuleAL
                     If keyAttribute IsNot Nothing AndAlso valueAttribute IsNot Nothing Then cfg(keyAttribute.Value) = valueAttribute.Value
                 End If
             Next
+            ' DT_Setting writes Windows folders ("\"); they are read as this system's paths.
+            Dim folder = Function(key As String) cfg(key).Replace("\"c, IO.Path.DirectorySeparatorChar)
 
             TimerInterval = CDbl(cfg("TimerInterval")) * 1000
             MaxThread = CInt(cfg("MaxThread"))
             IsDebug = CInt(cfg("IsDebug"))
             ConnStr = cfg("ConnStr")
-            xVideoFilePath = cfg("VideoFilePath")
-            xImageFilePath = cfg("ImageFilePath")
-            xFlvPath = cfg("FlvPath")
-            x3gpPath = cfg("3gpPath")
-            xDgvPath = cfg("DgvPath")
-            xDgpPath = cfg("DgpPath")
-            xmp4Path = cfg("MP4Path")
+            xVideoFilePath = folder("VideoFilePath")
+            xImageFilePath = folder("ImageFilePath")
+            xFlvPath = folder("FlvPath")
+            x3gpPath = folder("3gpPath")
+            xDgvPath = folder("DgvPath")
+            xDgpPath = folder("DgpPath")
+            xmp4Path = folder("MP4Path")
             xDgvURL = cfg("DgvUrl")
-            xConvertProviderPath = cfg("ConvertProviderPath")
-            xDgvConvertProviderPath = cfg("DgvConvertProviderPath")
+            xConvertProviderPath = folder("ConvertProviderPath")
+            xDgvConvertProviderPath = folder("DgvConvertProviderPath")
             xIsTo3GP = cfg("IsTo3GP") = "1"
             xIsToDGV = cfg("IsToDGV") = "1"
             xIsToMP4 = cfg("IsToMP4") = "1"

@@ -2,6 +2,8 @@ Imports System.Data.SqlClient
 Imports System.IO
 Imports DT_ConvertServer
 
+' One collection with DTSettingTests, whose Run closes every message box that is open.
+<Collection("DTSetting")>
 Public Class ConvertServerTests
     Private Shared ReadOnly RepoRoot As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", ".."))
 
@@ -28,7 +30,7 @@ Public Class ConvertServerTests
     Private Shared Function SetUp() As String
         Dim dir = TempDir()
         Run("bash", """" & Path.Combine(RepoRoot, "008_DTConvertServer", "setup-converter.sh") & """",
-            New Dictionary(Of String, String) From {{"EXE_DIR", dir}, {"MEDIA_DIR", Path.Combine(dir, "Uploads")}})
+            New Dictionary(Of String, String) From {{"EXE_DIR", dir}, {"MEDIA_DIR", Path.Combine(dir, "FileServer")}})
         Return dir
     End Function
 
@@ -83,6 +85,23 @@ Public Class ConvertServerTests
         Assert.False(ModuleAL.LoadConfig(file))
         IO.File.WriteAllText(file, "<appSettings><add key=""TimerInterval"" value=""5"" /></appSettings>")
         Assert.False(ModuleAL.LoadConfig(file))
+    End Sub
+
+    ' DT_Setting's 一键设置 with the root folder setup made, then save: the service reads the tool's
+    ' Windows folders as this system's paths, which are setup's converter and file-server folders.
+    <Fact>
+    Public Sub ServiceReadsTheFoldersOfTheSettingsToolsOneKeySetting()
+        Dim dir = SetUp()
+        Using form As New DT_Setting.FormMain()
+            Assert.Empty(DTSettingTests.Run(form, dir, "ConfigLoad"))
+            Assert.Empty(DTSettingTests.Run(form, dir, "InitOtherPathByWebRoot", Path.Combine(dir, "SiteRoot")))
+            DTSettingTests.Run(form, dir, "ConfigSave")
+        End Using
+        Assert.True(ModuleAL.LoadConfig(Path.Combine(dir, "DT_ConvertServer.Config")))
+        Dim sep = Path.DirectorySeparatorChar
+        Assert.Equal(Path.Combine(dir, "SiteRoot", "Zenvanex.ServerSite", "Medias", "Uploads", "streams", "_definst_", "MP4") & sep, xmp4Path)
+        Assert.Equal(Path.Combine(dir, "FFMPEG") & sep, xConvertProviderPath)
+        Assert.True(File.Exists(xConvertProviderPath & "FFMPEG.exe") AndAlso Directory.Exists(xmp4Path) AndAlso Directory.Exists(xImageFilePath))
     End Sub
 
     <Fact>

@@ -7,11 +7,12 @@ Imports DT_Setting
 ''' FormMain's own ConfigSave, ConfigLoad and InitOtherPathByWebRoot and FormDbSetting's test of the
 ''' connection, on forms that are built but not shown (Mono's Windows Forms needs an X display: test.sh starts Xvfb when none is set).
 ''' </summary>
+<Collection("DTSetting")>
 Public Class DTSettingTests
 
     ' Calls a private method of the form in folder dir; closes every message box it shows and
     ' returns "caption|text" of each.
-    Private Shared Function Run(form As Form, dir As String, method As String, ParamArray args() As Object) As List(Of String)
+    Friend Shared Function Run(form As Form, dir As String, method As String, ParamArray args() As Object) As List(Of String)
         Dim shown As New List(Of String)
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()

@@ -2,9 +2,10 @@
 ' which is not in the repo. Served as a second application by the site's fastcgi-mono-server4.
 ' Upload.axd?returnurl=  takes the files Zenvanex.Web.Controls.FileUpload posts (field "file"), saves
 '                        each into Uploads/ as <new name>.<ext> and redirects to returnurl?files=a.ext,b.ext
-' Image.axd?file=<name>  the thumbnails DT_ConvertServer made of a media (Uploads/Images/<name>*.jpg), comma-separated
-' Delete.axd?file=/Images/<n>&returnurl=  deletes Uploads/Images/<n> and redirects to returnurl
-' nginx serves the converted files of Uploads/ (Images/, Flv/, 3GP/, MP4/) under /FileServer/.
+' Image.axd?file=<name>  the thumbnails DT_ConvertServer made of a media (Images/<name>*.jpg), comma-separated
+' Delete.axd?file=/Images/<n>&returnurl=  deletes Images/<n> and redirects to returnurl
+' Its folders are those of DT_Setting's Zenvanex.ServerSite (setup-converter.sh makes them): Uploads/, Images/,
+' Medias/Uploads/streams/_definst_/ (FLV) with 3GP/ and MP4/, and Dgv/, Dgp/; nginx serves them under /FileServer/.
 Imports System.IO
 
 Namespace FileServer
@@ -38,7 +39,7 @@ Namespace FileServer
 
         Public Sub ProcessRequest(ByVal context As HttpContext) Implements IHttpHandler.ProcessRequest
             Dim name As String = Path.GetFileName(context.Request.QueryString("file"))
-            Dim folder As String = context.Server.MapPath("~/Uploads/Images/")
+            Dim folder As String = context.Server.MapPath("~/Images/")
             Dim images As New List(Of String)
             If name <> "" AndAlso Directory.Exists(folder) Then
                 For Each f As String In Directory.GetFiles(folder)
@@ -63,8 +64,8 @@ Namespace FileServer
 
         Public Sub ProcessRequest(ByVal context As HttpContext) Implements IHttpHandler.ProcessRequest
             Dim file As String = context.Request.QueryString("file")
-            Dim full As String = Path.GetFullPath(context.Server.MapPath("~/Uploads/") & file.TrimStart("/"c))
-            If full.StartsWith(context.Server.MapPath("~/Uploads/")) AndAlso IO.File.Exists(full) Then IO.File.Delete(full)
+            Dim full As String = Path.GetFullPath(context.Server.MapPath("~/") & file.TrimStart("/"c))
+            If full.StartsWith(context.Server.MapPath("~/Images/")) AndAlso IO.File.Exists(full) Then IO.File.Delete(full)
             context.Response.Redirect(context.Request.QueryString("returnurl"), False)
         End Sub
 
