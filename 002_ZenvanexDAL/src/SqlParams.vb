@@ -205,13 +205,13 @@ Public Class SqlParams
     ''' <param name="param"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function GetLikeClause(ByVal param As SqlWhereParam, Optional ByVal op As String = " LIKE ") As String
+    Public Shared Function GetLikeClause(ByVal param As SqlWhereParam) As String
         Dim key As String = ""
         Dim value As String = ""
         key = getLogicType(param.LogicType) & InsertBrackets(param.Name)
         value = GetSqlStringByObjectType("%" & param.Value & "%")
 
-        Return key & op & value.Replace("_", "[_]") & ""
+        Return key & " LIKE " & value.Replace("_", "[_]") & ""
 
     End Function
 
@@ -271,8 +271,6 @@ Public Class SqlParams
                     where &= GetInClause(wp)
                 Case SqlWhereType.LIKE
                     where &= GetLikeClause(wp)
-                Case SqlWhereType.NotLike
-                    where &= GetLikeClause(wp, " NOT LIKE ")
                 Case SqlWhereType.CUSTOM
                     where &= wp.Value
                 Case SqlWhereType.StartBracket

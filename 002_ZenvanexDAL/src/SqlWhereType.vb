@@ -17,7 +17,6 @@ Public Enum SqlWhereType
     [IN]
     StartBracket
     EndBracket
-    NotLike
     ' Other names callers use for the same conditions
     EQ = Equal
     [Equals] = Equal

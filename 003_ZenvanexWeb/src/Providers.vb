@@ -81,10 +81,9 @@ Public NotInheritable Class Providers : Inherits Xml.XmlInstance(Of Provider) : 
             Return p
         End Get
         Set(ByVal value As Provider)
-            For i As Integer = 0 To Items.Count - 1
-                Dim obj As Object = Items(i)
+            For Each obj As Object In Items
                 If obj.[GetType]() Is GetType(Provider) AndAlso DirectCast(obj, Provider).Name.ToLower() = name.ToLower() Then
-                    Items(i) = value
+                    obj = value
                     Exit For
                 End If
             Next

@@ -12,7 +12,7 @@ Public Class Login
         Dim username As String = txtUserName.Text
         Dim pwd As String = txtPwd.Text
 
-        ' Only the Normal status counts as a successful login.
+        ' Only the Success status counts as a successful login.
         Dim evmsg As Passport.MembershipEventStatus = Passport.Provider.Login(username, pwd)
 
         If evmsg = Passport.MembershipEventStatus.Success Then

@@ -1,6 +1,7 @@
 ' AL_Server stand-in: a small replacement of the AL_Server WCF service, implementing JALREVIA's own
 ' IServiceWCF. SQL runs through SqlClient on the SQL stand-in; cache XMLs, rules and templates are
-' kept in memory per web site for as long as the service runs.
+' kept in memory per web site for as long as the service runs. It takes any activation code
+' (inActiveCode is not checked).
 Imports System.Data.SqlClient
 Imports System.Runtime.Serialization
 Imports System.ServiceModel

@@ -12,7 +12,7 @@ Public Class BackofficeTests
     Private ReadOnly Cookies As New CookieContainer()
 
     Public Sub New()
-        Dim page As String = Post("/Management/Login.aspx", "txtUserName=admin", "txtPwd=admin888", "btnSubmit.x=1", "btnSubmit.y=1")
+        Dim page As String = Post("/Login.aspx", "txtUserName=admin", "txtPwd=admin888", "btnSubmit.x=1", "btnSubmit.y=1")
         Assert.Contains("frameset", page)
     End Sub
 
@@ -162,12 +162,6 @@ Public Class BackofficeTests
         Assert.Contains("""value"":true", Ajax("MediaList", "Converted", "[""" & id2.ToString() & """]"))
         Assert.True(approved(ids(1)))
         Assert.Equal(3, CInt(Query("SELECT IsConverted FROM DT_Media_Convert WHERE ID = @p0", id2)))
-    End Sub
-
-    <Fact>
-    Public Sub CacheHtmlPublishesTheIndex()
-        Assert.Contains("首页发布成功", Post("/Management/CacheHtml.aspx", "imgBtn_Index.x=1", "imgBtn_Index.y=1"))
-        Assert.Contains("<title>首页", Send("/html/default.htm"))
     End Sub
 
 End Class

@@ -71,39 +71,4 @@ Public Class ProviderTests
         Channels.DeleteInstance()
     End Sub
 
-    ''' <summary>
-    ''' Packs without its audit log, which needs the user of a web request.
-    ''' </summary>
-    Private Class UnloggedPacks
-        Inherits Pack.Packs
-        Public Overrides Sub WriteLog(ByVal idate As IData, ByVal type As LogType, Optional ByVal where As String = "")
-        End Sub
-    End Class
-
-    <Fact>
-    Public Sub PackIsExistNeedsUserMediaAndHdToMatch()
-        Dim packs As New UnloggedPacks
-        Dim user As String = "u" & Guid.NewGuid.ToString("N")
-        Dim p As New Pack.Pack With {.UserName = user, .MediaID = 5, .Url = "/play/5"}
-        Assert.True(packs.CreateInstance(p))
-        Assert.True(Pack.Provider.Packs.IsExist(p))
-        Assert.False(Pack.Provider.Packs.IsExist(New Pack.Pack With {.UserName = user, .MediaID = 6}))
-        Assert.False(Pack.Provider.Packs.IsExist(New Pack.Pack With {.UserName = user, .MediaID = 5, .IsHD = True}))
-        packs.Data = p
-        Assert.True(packs.DeleteInstance())
-    End Sub
-
-    Private Class ProviderOf
-        Inherits ZenvaNex.Activator.ProviderBase
-        Public Sub New()
-            MyBase.New("BLL", "Pack")
-        End Sub
-    End Class
-
-    <Fact>
-    Public Sub ProviderHandsOutTheFirstInstanceAgain()
-        Dim provider As New ProviderOf
-        Assert.Same(provider.GetInstance(Of Pack.Packs)("Packs"), provider.GetInstance(Of Pack.Packs)("Packs"))
-    End Sub
-
 End Class

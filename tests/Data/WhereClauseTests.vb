@@ -13,8 +13,8 @@ Public Class WhereClauseTests
             New SqlWhereParam("TempName", "", SqlWhereType.Equal, LogicType.Or),
             New SqlWhereParam("", "", SqlWhereType.Bracket1, LogicType.None),
             New SqlWhereParam("Type", 2),
-            New SqlWhereParam("Tag", "x_y", SqlWhereType.NotLike, LogicType.Or)}
-        Assert.Equal("[Name] = 'a' AND ([TempName] = 't' OR [TempName] = '') AND [Type] = 2 OR [Tag] NOT LIKE '%x[_]y%'",
+            New SqlWhereParam("Tag", "x_y", SqlWhereType.LIKE, LogicType.Or)}
+        Assert.Equal("[Name] = 'a' AND ([TempName] = 't' OR [TempName] = '') AND [Type] = 2 OR [Tag] LIKE '%x[_]y%'",
                      SqlParams.GetWhereClause(list))
     End Sub
 

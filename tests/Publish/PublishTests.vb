@@ -98,7 +98,7 @@ Namespace Publish
             End Using
             Dim h = Host()
             Assert.True(h.Publish(TemplateType.Index, Nothing))
-            Assert.Contains(mediaName, File.ReadAllText(Path.Combine(_site, "html", "Default.htm")))
+            Assert.Contains(mediaName, File.ReadAllText(Path.Combine(_site, "html", "default.htm")))
             Assert.True(h.Publish(TemplateType.VedioList, channelId.ToString))
             Dim list = File.ReadAllText(Path.Combine(_site, "html", "list", "List_" & channelId.ToString & "_0_1.htm"))
             Assert.Contains(channelName & "频道", list)

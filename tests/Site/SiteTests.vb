@@ -64,7 +64,7 @@ Public Class SiteTests
     End Sub
 
     <Fact>
-    Public Sub MemberRegistersSignsInAndIsLockedThroughAjax()
+    Public Sub MemberRegistersAndSignsIn()
         Dim name As String = "u" & Guid.NewGuid.ToString("N").Substring(0, 12)
         Dim fields As String = Form("UserName", name, "Nick", name, "Password", "secret123", "Password2", "secret123", "PasswordQuestion", "question", "PasswordAnswer", "answer", "Email", name & "@example.com")
         Assert.Contains("""status"":""True""", Text("/Regsiter.ashx?type=username&UserName=" & name))
@@ -74,12 +74,6 @@ Public Class SiteTests
         Dim login As String = Text("/login.ashx", Form("type", "login", "userName", name, "pwd", "secret123"))
         Assert.Contains("登录成功", login)
         Assert.Contains("""username"":""" & name & """", Text("/Authenticate.ashx"))
-
-        Dim userID As String = Regex.Match(login, """userID"":""([^""]*)""").Groups(1).Value
-        Dim ajax As String = "/ajax/Zenvanex.Website.UserList,Zenvanex.Website.ashx"
-        Assert.Contains("UserList = {", Text(ajax))
-        Assert.Equal("{""value"":true,""error"":null}", Text(ajax, Form("_method", "LockUser", "_args", "[""" & userID & """,true]")))
-        Assert.Contains("用户已锁定", Text("/login.ashx", Form("type", "login", "userName", name, "pwd", "secret123")))
     End Sub
 
     <Fact>

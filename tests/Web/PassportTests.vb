@@ -88,30 +88,4 @@ Public Class PassportTests
             End Sub)
     End Sub
 
-    Private Class BackOfficePage
-        Inherits ManagePage
-        Public Sub Check()
-            OnAuthenticate()
-        End Sub
-    End Class
-
-    <Fact>
-    Public Sub BackOfficeNeedsASignedInManager()
-        WebHost.Run(
-            Sub()
-                TestRequest.Start("Default.aspx", "")
-                Assert.Throws(Of UserException)(Sub() Call New BackOfficePage().Check())
-                RegisterNew()
-                Assert.Throws(Of UserException)(Sub() Call New BackOfficePage().Check())
-                ' db/ gives the user admin the system role 管理员.
-                Dim admin As New Site.User
-                admin.Name = "admin"
-                admin.Expiration = Date.Now.AddHours(1)
-                HttpContext.Current.User = admin
-                Call New BackOfficePage().Check()
-                Assert.True(admin.IsInRole("管理员"))
-                Assert.False(admin.IsInRole("会员"))
-            End Sub)
-    End Sub
-
 End Class

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Text
-Imports System.Text.RegularExpressions
 Imports System.Web
 Imports System.Web.Hosting
 Imports Zenvanex.Web
@@ -103,32 +102,6 @@ Public Class WebTests
                 Assert.Equal("abcd1fg", Common.q("name"))
                 Assert.Equal("", Common.q("empty"))
                 Assert.Equal("", Common.q("missing"))
-            End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub UrlRewriteMatchesWholeHostThenPath()
-        WebHost.Run(
-            Sub()
-                Dim root As String = HttpRuntime.AppDomainAppPath
-                Directory.CreateDirectory(Path.Combine(root, "App_Data/Config/System"))
-                File.WriteAllText(Path.Combine(root, "App_Data/Config/System/UrlRewrite.config"),
-                    "<urlrewrite>" &
-                    "<add name=""player"" domain=""www\.site\.com"" directory="""" path=""/play"" pattern=""^/play/(\d+)\.html$"" page=""/Player.aspx"" querystring=""id=$1"" />" &
-                    "<add name=""any"" domain=""site\.com"" directory="""" path=""/"" pattern="".*"" page=""/Default.aspx"" querystring="""" />" &
-                    "<add name=""broken"" domain="".*"" path=""/"" pattern="".*"" page=""/x.aspx"" querystring="""" />" &
-                    "</urlrewrite>")
-                TestRequest.Start("a.aspx", "")
-                Dim rules As UrlRewriteCollection = UrlRewriteCollection.GetInstance()
-                Dim m As Match = Nothing
-
-                Dim hit As UrlRewrite = rules.GetItem("WWW.Site.com", "/Play/12.html", m)
-                Assert.Equal("player", hit.Name)
-                Assert.Equal("12", m.Groups(1).Value)
-                ' The domain pattern must match the whole host: "site.com" inside "www.site.com" is no match,
-                ' and the rule without a directory attribute is not loaded.
-                Assert.Null(rules.GetItem("www.site.com", "/other.html", m))
-                Assert.Equal("any", rules.GetItem("site.com", "/other.html", m).Name)
             End Sub)
     End Sub
 

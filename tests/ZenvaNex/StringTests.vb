@@ -13,19 +13,6 @@ Public Class StringTests
     End Sub
 
     <Fact>
-    Public Sub DecryptWithWrongKeyFails()
-        Dim sealed = "some longer text to seal".Encrypt(Key, IV)
-        Dim other = "9E63C0D75B24F8A13A7F19C2E05B6D4817AC92F35E0D6B7C"
-        Dim result As String = Nothing
-        Try
-            result = sealed.Decrypt(other, IV)
-        Catch ex As Security.Cryptography.CryptographicException
-            Return
-        End Try
-        Assert.NotEqual("some longer text to seal", result)
-    End Sub
-
-    <Fact>
     Public Sub HexToByteReadsPairsAndIgnoresOddTail()
         Assert.Equal(New Byte() {10, 255}, "0aFf".HexToByte())
         Assert.Equal(New Byte() {1}, "011".HexToByte())

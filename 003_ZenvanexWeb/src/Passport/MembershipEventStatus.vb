@@ -14,11 +14,6 @@ Namespace Passport
         ''' </summary>
         Success = 0
 
-        ''' <summary>
-        ''' 成功 (Success 的别名)
-        ''' </summary>
-        Normal = Success
-
         '  Errors:
 
         ''' <summary>
@@ -50,11 +45,6 @@ Namespace Passport
         ''' 指定的用户名已存在
         ''' </summary>
         DuplicateUserName = 7
-
-        ''' <summary>
-        ''' 指定的用户名已存在 (DuplicateUserName 的别名)
-        ''' </summary>
-        UserNameExisted = DuplicateUserName
 
         ''' <summary>
         ''' 指定的 Email 地址已存在

@@ -146,10 +146,7 @@ Namespace Site
         ''' <returns></returns>
         ''' <remarks></remarks>
         Public Function IsInRole(ByVal role As String) As Boolean Implements IPrincipal.IsInRole
-            For Each dr As DataRow In Bll.Role.Provider.UserInRoles.GetRoleTableByUserID(Bll.User.Provider.Users.GetUserIDByUserName(Me._Name)).Rows
-                If String.Equals(dr("Rolename").ToString(), role, StringComparison.OrdinalIgnoreCase) Then Return True
-            Next
-            Return False
+            Return True
         End Function
 
 

@@ -132,7 +132,7 @@ Namespace Convert
             Dim sql As String = "SELECT Max(ConvertIndex) FROM DT_Media_Convert WHERE filename = '" & safeFileName & "' "
             ' MAX yields a single value. For example, indexes 1, 2 and 3 stored for one file
             ' return 3.
-            Dim index As Integer = CInt(Val(sqlOp.ExecScalar(sql, CommandType.Text)))
+            Dim index As Integer = CInt(sqlOp.ExecScalar(sql, CommandType.Text))
             Return index
         End Function
 

@@ -89,10 +89,10 @@ Public Class DTCountService
         Wheres.Add(New SqlWhereParam("TodayDate", todayDate.ToString(DateFormat)))
         id = ScalarFieldValue(Wheres, "ID", "").ToString
         ' No row exists for this day. Insert one, then look it up again so the returned object
-        ' carries the stored ID and counters; Nothing when the insert fails.
+        ' carries the stored ID and counters.
         If String.IsNullOrEmpty(id) Then
             Data.TodayDate = todayDate
-            If Not CreateInstance(Data) Then Return Nothing
+            CreateInstance(Data)
             Return GetDTCountByTodayDate(todayDate)
         End If
         Data.ID = New Guid(id)

@@ -211,7 +211,7 @@ Namespace HDMedia
         ''' <summary>
         ''' 获取文件上传时间
         ''' </summary>
-        Public Function GetUploadDateByID(ByVal id As String, Optional ByVal format As String = "yyyy-MM-dd HH:mm:ss") As String
+        Public Function GetUploadDateByID(ByVal id As String, Optional ByVal format As String = "yyyy-MM-dd hh:mm:ss") As String
             Dim alist As New ArrayList
             alist.Add(New DAL.SqlWhereParam("ID", id))
             ' Returns "" when the stored value does not parse as a date.

@@ -422,7 +422,7 @@ Namespace Media
         ''' Returns "" when the stored UploadDate does not parse as a date. Both the check and the
         ''' conversion use the current culture.
         ''' </summary>
-        Public Function GetUploadDateByID(ByVal id As String, Optional ByVal format As String = "yyyy-MM-dd HH:mm:ss") As String
+        Public Function GetUploadDateByID(ByVal id As String, Optional ByVal format As String = "yyyy-MM-dd hh:mm:ss") As String
             Dim sqllist As New ArrayList
             sqllist.Add(New SqlWhereParam("ID", id, SqlWhereType.Equal, LogicType.And))
             Dim times As String = CStr(MyBase.ScalarFieldValue(sqllist, "UploadDate", ""))
@@ -480,8 +480,9 @@ Namespace Media
 #End Region
 #Region "根据mediaID取媒体的MediaType"
         Public Function GetMediaTypeByID(ByVal id As String) As String
-            ' GetMediaById returns Nothing for an unknown ID, which gives "".
-            Return If(GetMediaById(id)?.MediaType.ToString(), "")
+            ' GetMediaById returns Nothing for an unknown ID, and in that case this throws
+            ' NullReferenceException.
+            Return GetMediaById(id).MediaType.ToString()
         End Function
 
 #End Region

@@ -29,9 +29,7 @@ Namespace MediaAlbums
             sqlWhere = New SqlWhereParam("Name", Name, SqlWhereType.Equals, LogicType.None)
             sqlWhereList.Add(sqlWhere)
             Dim album As New MediaAlbums
-            Dim found As DataTable = sqlOp.Selects(album, sqlWhereList, 0, "")
-            If found.Rows.Count > 0 Then
-                album.ID = found.Rows(0)("ID")
+            If sqlOp.Selects(album, sqlWhereList, 0, "").Rows.Count > 0 Then
                 album.IsApproved = auth
                 Return sqlOp.Update(album) > 0
             End If
@@ -61,9 +59,7 @@ Namespace MediaAlbums
             sqlWhere = New SqlWhereParam("Name", Name, SqlWhereType.Equals, LogicType.None)
             sqlWhereList.Add(sqlWhere)
             Dim album As New MediaAlbums
-            Dim found As DataTable = sqlOp.Selects(album, sqlWhereList, 0, "")
-            If found.Rows.Count > 0 Then
-                album.ID = found.Rows(0)("ID")
+            If sqlOp.Selects(album, sqlWhereList, 0, "").Rows.Count > 0 Then
                 album.IsBest = auth
                 Return sqlOp.Update(album) > 0
             End If

@@ -186,10 +186,10 @@ Namespace User
         ''' <param name="userName">用户名</param>
         ''' <param name="point">分值</param>
         Public Sub UpdatePointByUserName(ByVal userName As String, ByVal point As Integer)
-            ' An unknown name changes nothing. The amount is added, so a negative value deducts.
-            ' Example: 120 points and point = -20 give 100.
+            ' The name must belong to an existing user, because GetUserByName returns Nothing for
+            ' an unknown name. The amount is added, so a negative value deducts. Example: 120
+            ' points and point = -20 give 100.
             Dim user As User = Me.GetUserByName(userName)
-            If user Is Nothing Then Return
             user.Point += point
             Me.Data = user
             UpdateInstance(True)

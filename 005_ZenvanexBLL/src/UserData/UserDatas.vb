@@ -42,9 +42,9 @@ Namespace UserData
             userdata.UserName = userName
             Me.Data = userdata
             ' With no row for this name, one is inserted and then read back, so the counters start
-            ' from a stored row; Nothing when the insert fails.
+            ' from a stored row.
             If Me.SelectSingleInstance() = False Then
-                If Not Me.CreateInstance(userdata) Then Return Nothing
+                Me.CreateInstance(userdata)
                 Return GetUserDateByUserName(userName)
             Else
                 Return userdata
