@@ -18,11 +18,13 @@ sqlpid=$!
 for i in $(seq 150); do (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null && break; sleep 0.2; done
 # The web site (nginx on 127.0.0.1:8080, with the SQL stand-in above) for the tests in tests/Site.
 bash start-site.sh || echo "test.sh: the web site did not start" >&2
-mono "$runner/xunit.console.exe" tests/bin/Zenvanex.Tests.dll -noshadow "$@" | tee /tmp/zenvanex-tests.log
+# One test class at a time: the site's services are shared objects, so parallel sign-ins can interfere.
+mono "$runner/xunit.console.exe" tests/bin/Zenvanex.Tests.dll -noshadow -parallel none "$@" | tee "$sqldir/tests.log"
 rc=${PIPESTATUS[0]}
 bash start-site.sh stop
 [ -n "${xvfb_pid:-}" ] && kill $xvfb_pid && rm -f /tmp/zenvanex-xvfb.$$
-kill $sqlpid 2>/dev/null; rm -rf "$sqldir"
+kill $sqlpid 2>/dev/null
 # The plain closing line: N passed, N failed
-awk '/Total: [0-9]+,/ { gsub(",", ""); t=$3; f=$7+$5; s=$9 } END { if (t != "") printf "tests: %d passed, %d failed, %d skipped\n", t-f-s, f, s }' /tmp/zenvanex-tests.log
+awk '/Total: [0-9]+,/ { gsub(",", ""); t=$3; f=$7+$5; s=$9 } END { if (t != "") printf "tests: %d passed, %d failed, %d skipped\n", t-f-s, f, s }' "$sqldir/tests.log"
+rm -rf "$sqldir"
 exit $rc
