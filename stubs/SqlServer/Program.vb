@@ -4,49 +4,35 @@
 ' translating only the T-SQL this project sends. On first start it builds the SQLite file from the
 ' T-SQL scripts in db/. User sa, password Zenvanex!2026, database Zenvanex.
 '
-'   mono SqlServer.exe [port] [--db=<folder of *.sql>] [--file=<SQLite file>] [--user=<name>] [--password=<text>]
-'
-' The same settings may be given as appSettings (Port, DbFolder, DataFile, User, Password) in SqlServer.exe.config.
-Imports System.Configuration
+'   mono SqlServer.exe [port] [--file=<SQLite file>]
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Threading
 
 Module Program
     Sub Main(args As String())
-        Dim setting = Function(key As String, def As String) If(ConfigurationManager.AppSettings(key), def)
         Dim exeDir = AppDomain.CurrentDomain.BaseDirectory
-        Dim port = CInt(setting("Port", "1433")), dbFolder = setting("DbFolder", Nothing), file = setting("DataFile", Nothing)
-        Dim user = setting("User", "sa"), password = setting("Password", "Zenvanex!2026")
+        Dim port = 1433, dbFolder As String = Nothing, file As String = Nothing
         For Each a In args
-            Dim v = a.Substring(a.IndexOf("="c) + 1)
-            If a.StartsWith("--db=") Then
-                dbFolder = v
-            ElseIf a.StartsWith("--file=") Then
-                file = v
-            ElseIf a.StartsWith("--user=") Then
-                user = v
-            ElseIf a.StartsWith("--password=") Then
-                password = v
+            If a.StartsWith("--file=") Then
+                file = a.Substring(7)
             ElseIf Not Integer.TryParse(a, port) Then
                 Console.Error.WriteLine("unknown argument: " & a)
                 Environment.Exit(2)
             End If
         Next
-        If dbFolder Is Nothing Then
-            Dim d = New DirectoryInfo(exeDir)
-            While d IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(d.FullName, "db"))
-                d = d.Parent
-            End While
-            If d IsNot Nothing Then dbFolder = Path.Combine(d.FullName, "db")
-        End If
+        Dim d = New DirectoryInfo(exeDir)
+        While d IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(d.FullName, "db"))
+            d = d.Parent
+        End While
+        If d IsNot Nothing Then dbFolder = Path.Combine(d.FullName, "db")
         If file Is Nothing Then file = Path.Combine(exeDir, "Zenvanex.sqlite")
         Dim store As New Store(Path.GetFullPath(file), dbFolder)
         Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()
         Console.WriteLine("SQL Server stand-in on 127.0.0.1:" & port & ", data in " & Path.GetFullPath(file))
         Do
-            Dim session As New Session(listener.AcceptTcpClient(), store, user, password)
+            Dim session As New Session(listener.AcceptTcpClient(), store, "sa", "Zenvanex!2026")
             Dim th As New Thread(AddressOf session.Serve) With {.IsBackground = True}
             th.Start()
         Loop

@@ -74,7 +74,6 @@ Public Class Store
     Public ReadOnly Lock As New Object
     Private ReadOnly conn As SqliteConnection
     Private ReadOnly columnTypes As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-    Private ReadOnly procs As New Dictionary(Of String, List(Of Tok))(StringComparer.OrdinalIgnoreCase)
 
     Public Sub New(file As String, dbFolder As String)
         SqliteFunction.RegisterFunction(GetType(SqlDateCollation))
@@ -84,7 +83,7 @@ Public Class Store
         conn.Open()
         Exec("PRAGMA synchronous = OFF")
         Dim scripts As String() = {}
-        If dbFolder IsNot Nothing AndAlso Directory.Exists(dbFolder) Then
+        If fresh AndAlso dbFolder IsNot Nothing AndAlso Directory.Exists(dbFolder) Then
             scripts = Directory.GetFiles(dbFolder, "*.sql")
             Array.Sort(scripts, StringComparer.Ordinal)
         End If
@@ -92,13 +91,8 @@ Public Class Store
             If fresh Then Exec("BEGIN")
             For Each f In scripts
                 For Each batch In Batches(IO.File.ReadAllText(f))
-                    If fresh Then
-                        RunBatch(batch, Nothing, Sub(r)
-                                                 End Sub)
-                    Else
-                        Dim toks = Tokenize(batch)
-                        If IsProc(toks) Then DefineProc(toks)
-                    End If
+                    RunBatch(batch, Nothing, Sub(r)
+                                             End Sub)
                 Next
             Next
             If fresh Then Exec("COMMIT")
@@ -137,45 +131,10 @@ Public Class Store
         Next
     End Sub
 
-    ''' <summary>Calls a procedure defined in db/ (CREATE PROCEDURE) with named parameters.</summary>
-    Public Sub CallProc(name As String, params As IDictionary(Of String, Object), emit As Action(Of Result))
-        name = name.Replace("[", "").Replace("]", "")
-        If name.StartsWith("dbo.", StringComparison.OrdinalIgnoreCase) Then name = name.Substring(4)
-        Dim body As List(Of Tok) = Nothing
-        If Not procs.TryGetValue(name, body) Then Throw New SqlFailure(2812, "Could not find stored procedure '" & name & "'.")
-        For Each stmt In Split(body)
-            Run(stmt, params, emit)
-        Next
-    End Sub
-
-    Private Function IsProc(t As List(Of Tok)) As Boolean
-        Return t.Count > 2 AndAlso (t(0).Is("CREATE") OrElse t(0).Is("ALTER")) AndAlso (t(1).Is("PROC") OrElse t(1).Is("PROCEDURE"))
-    End Function
-
-    Private Sub DefineProc(t As List(Of Tok))
-        Dim i = 2
-        If t(i + 1).Text = "." Then i += 2
-        Dim name = t(i).Name
-        While Not t(i).Is("AS") : i += 1 : End While
-        procs(name) = t.GetRange(i + 1, t.Count - i - 1)
-    End Sub
-
     Private Sub Run(stmt As List(Of Tok), params As IDictionary(Of String, Object), emit As Action(Of Result))
         Dim first = stmt(0).Text.ToUpperInvariant()
         Select Case first
             Case "SET", "BEGIN", "END", "PRINT", "USE", "COMMIT", "ROLLBACK", "GO"
-                Return
-            Case "CREATE", "ALTER"
-                If IsProc(stmt) Then DefineProc(stmt) : Return
-            Case "EXEC", "EXECUTE"
-                Dim args As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
-                For k = 2 To stmt.Count - 3
-                    If stmt(k).Kind = "p"c AndAlso stmt(k + 1).Text = "=" Then
-                        Dim v = stmt(k + 2)
-                        args(stmt(k).Text) = If(v.Kind = "q"c, v.Value, If(v.Kind = "p"c AndAlso params IsNot Nothing AndAlso params.ContainsKey(v.Text), params(v.Text), CObj(Val(v.Text))))
-                    End If
-                Next
-                CallProc(stmt(1).Text & If(stmt.Count > 3 AndAlso stmt(2).Text = ".", "." & stmt(3).Text, ""), args, emit)
                 Return
         End Select
         Dim truncated As String = Nothing
@@ -292,7 +251,7 @@ Public Class Store
     End Sub
 
     ''' <summary>The SQL Server type of a result column: its declared type, or for an expression the
-    ''' type SQL Server gives it (MAX/MIN of a column: that column's; COUNT: int; identity: numeric).</summary>
+    ''' type SQL Server gives it (MAX/MIN of a column: that column's; COUNT: int).</summary>
     Private Sub SetType(c As Column, decl As String, rows As List(Of Object()), i As Integer)
         If String.IsNullOrEmpty(decl) Then
             Dim name = c.Name
@@ -300,8 +259,6 @@ Public Class Store
             Dim m = Text.RegularExpressions.Regex.Match(name, "^(max|min)\s*\(\s*(?:\w+\s*\.\s*)?\[?(\w+)\]?\s*\)$", Text.RegularExpressions.RegexOptions.IgnoreCase)
             If m.Success AndAlso columnTypes.ContainsKey(m.Groups(2).Value) Then
                 decl = columnTypes(m.Groups(2).Value)
-            ElseIf name.Contains("last_insert_rowid") Then
-                decl = "decimal(38,0)"
             ElseIf name.StartsWith("row_number", StringComparison.OrdinalIgnoreCase) Then
                 decl = "bigint"
             Else

@@ -1,6 +1,6 @@
 ' Part of the SQL Server stand-in (stubs/SqlServer): splits a T-SQL batch into statements and turns
 ' the T-SQL this project sends into SQLite's dialect (TOP n, dbo., N'', LIKE [_], DELETE without FROM,
-' TRUNCATE TABLE, GETDATE(), NEWID(), ISNULL, LEN, SCOPE_IDENTITY(), OFFSET/FETCH, CREATE TABLE types).
+' TRUNCATE TABLE, GETDATE(), NEWID(), CREATE TABLE types).
 
 ''' <summary>One token: w word, q string literal, b [name], n number, p @param, s symbol.</summary>
 Public Class Tok
@@ -83,7 +83,7 @@ Public Module TSql
         Dim all As New List(Of List(Of Tok)), cur As New List(Of Tok)
         Dim depth = 0, sawValues = False
         For Each t In toks
-            If depth = 0 AndAlso cur.Count > 0 AndAlso Not IsBlock(cur) AndAlso (t.Text = ";" OrElse StartsStatement(t, cur, sawValues)) Then
+            If depth = 0 AndAlso cur.Count > 0 AndAlso (t.Text = ";" OrElse StartsStatement(t, cur, sawValues)) Then
                 all.Add(cur)
                 cur = New List(Of Tok)
                 depth = 0
@@ -99,12 +99,6 @@ Public Module TSql
         Return all
     End Function
 
-    ''' <summary>CREATE PROCEDURE/TRIGGER/VIEW/FUNCTION take the rest of the batch.</summary>
-    Private Function IsBlock(cur As List(Of Tok)) As Boolean
-        If cur.Count < 2 OrElse Not (cur(0).Is("CREATE") OrElse cur(0).Is("ALTER")) Then Return False
-        Return cur(1).Is("PROC") OrElse cur(1).Is("PROCEDURE") OrElse cur(1).Is("TRIGGER") OrElse cur(1).Is("VIEW") OrElse cur(1).Is("FUNCTION")
-    End Function
-
     Private Function StartsStatement(t As Tok, cur As List(Of Tok), sawValues As Boolean) As Boolean
         If t.Kind <> "w"c Then Return False
         Dim prev = cur(cur.Count - 1), first = cur(0)
@@ -117,7 +111,7 @@ Public Module TSql
                 Return Not first.Is("UPDATE")
             Case "END"
                 Return cur.FindAll(Function(x) x.Is("CASE")).Count <= cur.FindAll(Function(x) x.Is("END")).Count
-            Case "INSERT", "UPDATE", "DELETE", "TRUNCATE", "DECLARE", "EXEC", "EXECUTE", "PRINT", "IF", "BEGIN", "COMMIT", "ROLLBACK", "DROP", "CREATE", "ALTER", "USE"
+            Case "INSERT", "UPDATE", "DELETE", "TRUNCATE", "DECLARE", "PRINT", "IF", "BEGIN", "COMMIT", "ROLLBACK", "DROP", "CREATE", "ALTER", "USE"
                 Return True
         End Select
         Return False
@@ -153,37 +147,19 @@ Public Module TSql
             ElseIf k.Is("SELECT") Then
                 o.Add(k.Text)
                 i += 1
-                If at(i).Is("DISTINCT") OrElse at(i).Is("ALL") Then o.Add(at(i).Text) : i += 1
                 If at(i).Is("TOP") Then
-                    If at(i + 1).Text = "(" Then
-                        limits.Push(New KeyValuePair(Of Integer, String)(depth, at(i + 2).Text))
-                        i += 4
-                    Else
-                        limits.Push(New KeyValuePair(Of Integer, String)(depth, at(i + 1).Text))
-                        i += 2
-                    End If
-                    If at(i).Is("PERCENT") Then i += 1
+                    limits.Push(New KeyValuePair(Of Integer, String)(depth, at(i + 1).Text))
+                    i += 2
                 End If
-            ElseIf (k.Is("GETDATE") OrElse k.Is("NEWID") OrElse k.Is("SCOPE_IDENTITY")) AndAlso at(i + 1).Text = "(" AndAlso at(i + 2).Text = ")" Then
-                o.Add(If(k.Is("GETDATE"), NowExpr, If(k.Is("NEWID"), GuidExpr, "last_insert_rowid()")))
+            ElseIf (k.Is("GETDATE") OrElse k.Is("NEWID")) AndAlso at(i + 1).Text = "(" AndAlso at(i + 2).Text = ")" Then
+                o.Add(If(k.Is("GETDATE"), NowExpr, GuidExpr))
                 i += 3
-            ElseIf k.Kind = "p"c AndAlso k.Text.Equals("@@IDENTITY", StringComparison.OrdinalIgnoreCase) Then
-                o.Add("last_insert_rowid()")
-                i += 1
-            ElseIf (k.Is("ISNULL") OrElse k.Is("LEN")) AndAlso at(i + 1).Text = "(" Then
-                o.Add(If(k.Is("LEN"), "length", "ifnull"))
-                i += 1
-            ElseIf k.Is("WITH") AndAlso at(i + 1).Text = "(" AndAlso at(i + 2).Is("NOLOCK") Then
-                i += 4
             ElseIf k.Is("CLUSTERED") OrElse k.Is("NONCLUSTERED") Then
                 i += 1
             ElseIf k.Is("LIKE") AndAlso at(i + 1).Kind = "q"c Then
                 o.Add("LIKE")
                 o.Add(LikePattern(at(i + 1).Value))
                 i += 2
-            ElseIf k.Is("OFFSET") AndAlso (at(i + 2).Is("ROWS") OrElse at(i + 2).Is("ROW")) AndAlso at(i + 3).Is("FETCH") Then
-                o.Add("LIMIT " & at(i + 5).Text & " OFFSET " & at(i + 1).Text)
-                i += 8
             Else
                 If k.Text = "(" Then depth += 1
                 If k.Text = ")" Then

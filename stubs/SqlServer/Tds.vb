@@ -1,6 +1,6 @@
 ' Part of the SQL Server stand-in (stubs/SqlServer): one client connection speaking the part of TDS 7.4
 ' that System.Data.SqlClient uses: PRELOGIN (no encryption), LOGIN7, SQL batches, RPC (sp_executesql
-' and procedures by name), attention, the reset flag of pooled connections; and the tokens it answers
+' only), attention, the reset flag of pooled connections; and the tokens it answers
 ' with (ENVCHANGE, LOGINACK, COLMETADATA, ROW, ERROR, RETURNSTATUS, DONE, DONEINPROC, DONEPROC).
 Imports System.Net.Sockets
 
@@ -167,8 +167,7 @@ Public Class Session
                 Dim text = CStr(ps(0).Value)
                 Execute(w, Sub(emit) store.RunBatch(text, args, emit), True)
             Else
-                For Each p In ps : args(p.Key) = p.Value : Next
-                Execute(w, Sub(emit) store.CallProc(name, args, emit), True)
+                Execute(w, Sub(emit) Throw New SqlFailure(2812, "Could not find stored procedure '" & name & "'."), True)
             End If
         End While
     End Sub

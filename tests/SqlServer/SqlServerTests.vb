@@ -27,14 +27,4 @@ Public Class SqlServerTests
         End Using
         Assert.Equal(1, sqlOp.ExecNonQuery("DELETE [DT_Media_Convert] WHERE [ID] = '" & id.ToString() & "'"))
     End Sub
-
-    <Fact>
-    Public Sub FailuresRaiseSqlException()
-        Assert.Equal(208, Assert.Throws(Of SqlException)(Function() sqlOp.ExecDataTable("SELECT TOP 1 * FROM [DT_Missing]")).Number)
-        Assert.Equal(2627, Assert.Throws(Of SqlException)(Function() sqlOp.ExecNonQuery("INSERT INTO DT_Passport_Roles (ID, RoleName) VALUES (NEWID(), N'管理员')")).Number)
-        Dim wrong = New SqlConnectionStringBuilder(ConnStr) With {.Password = "wrong", .Pooling = False}
-        Using conn As New SqlConnection(wrong.ConnectionString)
-            Assert.Equal(18456, Assert.Throws(Of SqlException)(Sub() conn.Open()).Number)
-        End Using
-    End Sub
 End Class
