@@ -1,7 +1,8 @@
 ' A small replacement of the NVelocity template engine, which no package registry serves. It has
 ' only the members 009's Handle_New calls (Velocity.Init/GetTemplate, ExtendedProperties,
 ' Template.Merge, VelocityContext) and the part of the Velocity template language the project's
-' templates use: $var ${var} $!var, $a.b, $a.M(args), #foreach, #if/#elseif/#else, #set.
+' templates use: $var, $a.b, $a.M(args) (arguments: references, whole numbers, true, false),
+' #foreach, #if with a comparison (== != < > <= >=), #set with + and -.
 Imports System.IO
 Imports System.Text
 

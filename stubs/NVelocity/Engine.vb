@@ -19,17 +19,16 @@ Namespace NVelocity
         End Sub
     End Class
 
-    ''' <summary>$a, ${a}, $!a, $a.b, $a.M(args): rendered as its value, or as written when it has none.</summary>
+    ''' <summary>$a, $a.b, $a.M(args): rendered as its value, or as written when it has none.</summary>
     Friend Class RefNode
         Inherits Node
         Public Root As String
-        Public Quiet As Boolean
         Public Source As String
         Public Parts As New List(Of KeyValuePair(Of String, List(Of Expr)))
         Public Overrides Sub Render(ByVal ctx As IContext, ByVal w As TextWriter)
             Dim v = Eval(ctx)
             If v Is Nothing Then
-                If Not Quiet Then w.Write(Source)
+                w.Write(Source)
             Else
                 w.Write(v.ToString)
             End If
@@ -61,16 +60,10 @@ Namespace NVelocity
 
     Friend Class IfNode
         Inherits Node
-        Public Branches As New List(Of KeyValuePair(Of Expr, List(Of Node)))
-        Public ElseBody As List(Of Node)
+        Public Condition As Expr
+        Public Body As List(Of Node)
         Public Overrides Sub Render(ByVal ctx As IContext, ByVal w As TextWriter)
-            For Each b In Branches
-                If Expr.IsTrue(b.Key.Eval(ctx)) Then
-                    RenderAll(b.Value, ctx, w)
-                    Return
-                End If
-            Next
-            If ElseBody IsNot Nothing Then RenderAll(ElseBody, ctx, w)
+            If Expr.IsTrue(Condition.Eval(ctx)) Then RenderAll(Body, ctx, w)
         End Sub
         Public Shared Sub RenderAll(ByVal nodes As List(Of Node), ByVal ctx As IContext, ByVal w As TextWriter)
             For Each n In nodes
@@ -79,7 +72,7 @@ Namespace NVelocity
         End Sub
     End Class
 
-    ''' <summary>#foreach($x in list): any IEnumerable (a DataTable's Rows, an array...); $velocityCount counts from 1.</summary>
+    ''' <summary>#foreach($x in list): any IEnumerable (a DataTable's Rows, an array...).</summary>
     Friend Class ForeachNode
         Inherits Node
         Public Name As String
@@ -88,16 +81,12 @@ Namespace NVelocity
         Public Overrides Sub Render(ByVal ctx As IContext, ByVal w As TextWriter)
             Dim values = TryCast(Items.Eval(ctx), IEnumerable)
             If values Is Nothing OrElse TypeOf values Is String Then Return
-            Dim oldItem = ctx.Get(Name), oldCount = ctx.Get("velocityCount")
-            Dim i = 0
+            Dim oldItem = ctx.Get(Name)
             For Each item In values
-                i += 1
-                ctx.Put("velocityCount", i)
                 ctx.Put(Name, item)
                 IfNode.RenderAll(Body, ctx, w)
             Next
             ctx.Put(Name, oldItem)
-            ctx.Put("velocityCount", oldCount)
         End Sub
     End Class
 
@@ -137,56 +126,11 @@ Namespace NVelocity
         End Function
     End Class
 
-    ''' <summary>A double-quoted string: references inside it are rendered.</summary>
-    Friend Class InterpolatedExpr
-        Inherits Expr
-        Public Nodes As List(Of Node)
-        Public Overrides Function Eval(ByVal ctx As IContext) As Object
-            Dim sw As New StringWriter
-            IfNode.RenderAll(Nodes, ctx, sw)
-            Return sw.ToString
-        End Function
-    End Class
-
-    Friend Class ListExpr
-        Inherits Expr
-        Public Items As New List(Of Expr)
-        Public RangeTo As Expr
-        Public Overrides Function Eval(ByVal ctx As IContext) As Object
-            If RangeTo IsNot Nothing Then
-                Dim a = CLng(Expr.ToNumber(Items(0).Eval(ctx))), b = CLng(Expr.ToNumber(RangeTo.Eval(ctx)))
-                Dim r As New ArrayList
-                For i = a To b Step If(a <= b, 1, -1)
-                    r.Add(CInt(i))
-                Next
-                Return r
-            End If
-            Return New ArrayList(Items.Select(Function(e) e.Eval(ctx)).ToArray)
-        End Function
-    End Class
-
-    Friend Class UnaryExpr
-        Inherits Expr
-        Public Op As String
-        Public Operand As Expr
-        Public Overrides Function Eval(ByVal ctx As IContext) As Object
-            Dim v = Operand.Eval(ctx)
-            If Op = "!" Then Return Not IsTrue(v)
-            Return BinaryExpr.Arith("-", 0, v)
-        End Function
-    End Class
-
     Friend Class BinaryExpr
         Inherits Expr
         Public Op As String
         Public Left, Right As Expr
         Public Overrides Function Eval(ByVal ctx As IContext) As Object
-            Select Case Op
-                Case "&&"
-                    Return IsTrue(Left.Eval(ctx)) AndAlso IsTrue(Right.Eval(ctx))
-                Case "||"
-                    Return IsTrue(Left.Eval(ctx)) OrElse IsTrue(Right.Eval(ctx))
-            End Select
             Dim a = Left.Eval(ctx), b = Right.Eval(ctx)
             Select Case Op
                 Case "==" : Return AreEqual(a, b)
@@ -215,33 +159,11 @@ Namespace NVelocity
             If x.HasValue AndAlso y.HasValue Then Return x.Value.CompareTo(y.Value)
             Return Nothing
         End Function
-        Friend Shared Function Arith(ByVal op As String, ByVal a As Object, ByVal b As Object) As Object
+        ''' <summary>+ and - of two whole numbers; Nothing when either is no number.</summary>
+        Private Shared Function Arith(ByVal op As String, ByVal a As Object, ByVal b As Object) As Object
             Dim x = ToNumber(a), y = ToNumber(b)
-            If Not x.HasValue OrElse Not y.HasValue Then
-                If op = "+" AndAlso a IsNot Nothing AndAlso b IsNot Nothing Then Return a.ToString & b.ToString
-                Return Nothing
-            End If
-            Dim whole = IsWhole(a) AndAlso IsWhole(b)
-            Dim r As Decimal
-            Select Case op
-                Case "+" : r = x + y
-                Case "-" : r = x - y
-                Case "*" : r = x * y
-                Case "/"
-                    If y = 0 Then Return Nothing
-                    r = If(whole, Decimal.Truncate(x / y), x / y)
-                Case "%"
-                    If y = 0 Then Return Nothing
-                    r = x Mod y
-            End Select
-            If whole AndAlso r >= Integer.MinValue AndAlso r <= Integer.MaxValue Then Return CInt(r)
-            If whole Then Return CLng(r)
-            Return CDbl(r)
-        End Function
-        Private Shared Function IsWhole(ByVal v As Object) As Boolean
-            If TypeOf v Is Double OrElse TypeOf v Is Single OrElse TypeOf v Is Decimal Then Return False
-            If TypeOf v Is String Then Return Not v.ToString.Contains(".")
-            Return True
+            If Not x.HasValue OrElse Not y.HasValue Then Return Nothing
+            Return CInt(If(op = "+", x + y, x - y))
         End Function
     End Class
 
@@ -260,7 +182,7 @@ Namespace NVelocity
             Return nodes
         End Function
 
-        ''' <summary>Reads nodes up to the end or to #end/#else/#elseif, whose name goes back in stopWord.</summary>
+        ''' <summary>Reads nodes up to the end or to #end, whose name goes back in stopWord.</summary>
         Private Function ParseBlock(ByRef stopWord As String) As List(Of Node)
             Dim nodes As New List(Of Node)
             Dim text As New StringBuilder
@@ -278,22 +200,13 @@ Namespace NVelocity
                         Continue While
                     End If
                 ElseIf c = "#"c Then
-                    If At("##") Then
-                        Dim e = s.IndexOf(ControlChars.Lf, p)
-                        p = If(e < 0, s.Length, e + 1)
-                        Continue While
-                    ElseIf At("#*") Then
-                        Dim e = s.IndexOf("*#", p + 2)
-                        p = If(e < 0, s.Length, e + 2)
-                        Continue While
-                    End If
                     Dim start = p
                     Dim name = DirectiveName()
                     Select Case name
-                        Case "end", "else", "elseif"
+                        Case "end"
                             flush()
                             stopWord = name
-                            If name <> "elseif" Then EatLineEnd()
+                            EatLineEnd()
                             Return nodes
                         Case "if"
                             flush()
@@ -337,40 +250,24 @@ Namespace NVelocity
 
         Private Function ParseIf() As IfNode
             Dim n As New IfNode
-            Dim word = "if"
-            Do
-                If word = "else" Then
-                    Dim sw As String = Nothing
-                    n.ElseBody = ParseBlock(sw)
-                    If sw <> "end" Then Throw Fail("#end expected")
-                    Return n
-                End If
-                Open()
-                Dim cond = ParseExpr()
-                Close()
-                EatLineEnd()
-                Dim body = ParseBlock(word)
-                n.Branches.Add(New KeyValuePair(Of Expr, List(Of Node))(cond, body))
-                If word = "end" Then Return n
-                If word Is Nothing Then Throw Fail("#end expected")
-            Loop
+            Open()
+            n.Condition = ParseExpr()
+            Close()
+            EatLineEnd()
+            Dim sw As String = Nothing
+            n.Body = ParseBlock(sw)
+            If sw <> "end" Then Throw Fail("#end expected")
+            Return n
         End Function
 
         ' --- directives ---
         Private Function DirectiveName() As String
             p += 1
-            Dim braced = At("{")
-            If braced Then p += 1
             Dim st = p
             While p < s.Length AndAlso Char.IsLetter(s(p))
                 p += 1
             End While
-            Dim name = s.Substring(st, p - st)
-            If braced Then
-                If Not At("}") Then Return ""
-                p += 1
-            End If
-            Return name
+            Return s.Substring(st, p - st)
         End Function
         Private Sub Open()
             SkipWs()
@@ -394,12 +291,8 @@ Namespace NVelocity
             SkipWs()
             If Not At("$") Then Throw Fail("'$' expected")
             p += 1
-            If At("!") Then p += 1
-            Dim braced = At("{")
-            If braced Then p += 1
             Dim name = Ident()
             If name = "" Then Throw Fail("name expected")
-            If braced Then p += 1
             Return name
         End Function
 
@@ -408,9 +301,6 @@ Namespace NVelocity
             Dim start = p
             p += 1
             Dim r As New RefNode
-            If At("!") Then r.Quiet = True : p += 1
-            Dim braced = At("{")
-            If braced Then p += 1
             r.Root = Ident()
             If r.Root = "" Then p = start : Return Nothing
             While At(".") AndAlso p + 1 < s.Length AndAlso IsIdentStart(s(p + 1))
@@ -432,10 +322,6 @@ Namespace NVelocity
                 End If
                 r.Parts.Add(New KeyValuePair(Of String, List(Of Expr))(name, args))
             End While
-            If braced Then
-                If Not At("}") Then p = start : Return Nothing
-                p += 1
-            End If
             r.Source = s.Substring(start, p - start)
             Return r
         End Function
@@ -453,27 +339,8 @@ Namespace NVelocity
             Return s.Substring(st, p - st)
         End Function
 
-        ' --- expressions: || && ! comparisons + - * / % ---
+        ' --- expressions: comparisons, + and -, references, whole numbers, true and false ---
         Private Function ParseExpr() As Expr
-            Dim l = ParseAnd()
-            While TakeOp("||")
-                l = New BinaryExpr With {.Op = "||", .Left = l, .Right = ParseAnd()}
-            End While
-            Return l
-        End Function
-        Private Function ParseAnd() As Expr
-            Dim l = ParseNot()
-            While TakeOp("&&")
-                l = New BinaryExpr With {.Op = "&&", .Left = l, .Right = ParseNot()}
-            End While
-            Return l
-        End Function
-        Private Function ParseNot() As Expr
-            SkipWs()
-            If At("!") AndAlso Not At("!=") Then
-                p += 1
-                Return New UnaryExpr With {.Op = "!", .Operand = ParseNot()}
-            End If
             Dim l = ParseAdd()
             For Each op In {"==", "!=", "<=", ">=", "<", ">"}
                 If TakeOp(op) Then Return New BinaryExpr With {.Op = op, .Left = l, .Right = ParseAdd()}
@@ -481,89 +348,32 @@ Namespace NVelocity
             Return l
         End Function
         Private Function ParseAdd() As Expr
-            Dim l = ParseMul()
+            Dim l = ParsePrimary()
             Do
                 Dim op = If(TakeOp("+"), "+", If(TakeOp("-"), "-", Nothing))
                 If op Is Nothing Then Return l
-                l = New BinaryExpr With {.Op = op, .Left = l, .Right = ParseMul()}
+                l = New BinaryExpr With {.Op = op, .Left = l, .Right = ParsePrimary()}
             Loop
-        End Function
-        Private Function ParseMul() As Expr
-            Dim l = ParseUnary()
-            Do
-                Dim op = If(TakeOp("*"), "*", If(TakeOp("/"), "/", If(TakeOp("%"), "%", Nothing)))
-                If op Is Nothing Then Return l
-                l = New BinaryExpr With {.Op = op, .Left = l, .Right = ParseUnary()}
-            Loop
-        End Function
-        Private Function ParseUnary() As Expr
-            SkipWs()
-            If At("-") Then
-                p += 1
-                Return New UnaryExpr With {.Op = "-", .Operand = ParseUnary()}
-            End If
-            Return ParsePrimary()
         End Function
         Private Function ParsePrimary() As Expr
             SkipWs()
             If p >= s.Length Then Throw Fail("value expected")
             Dim c = s(p)
-            If c = "("c Then
-                p += 1
-                Dim e = ParseExpr()
-                Close()
-                Return e
-            ElseIf c = "$"c Then
+            If c = "$"c Then
                 Dim r = TryReference()
                 If r Is Nothing Then Throw Fail("reference expected")
                 Return New RefExpr With {.Ref = r}
-            ElseIf c = """"c OrElse c = "'"c Then
-                Dim e = s.IndexOf(c, p + 1)
-                If e < 0 Then Throw Fail("unclosed string")
-                Dim str = s.Substring(p + 1, e - p - 1)
-                p = e + 1
-                If c = "'"c Then Return New ConstExpr With {.Value = str}
-                Return New InterpolatedExpr With {.Nodes = New Parser(str).ParseAll()}
             ElseIf Char.IsDigit(c) Then
                 Dim st = p
                 While p < s.Length AndAlso Char.IsDigit(s(p))
                     p += 1
                 End While
-                If At(".") AndAlso p + 1 < s.Length AndAlso Char.IsDigit(s(p + 1)) Then
-                    p += 1
-                    While p < s.Length AndAlso Char.IsDigit(s(p))
-                        p += 1
-                    End While
-                    Return New ConstExpr With {.Value = Double.Parse(s.Substring(st, p - st), Globalization.CultureInfo.InvariantCulture)}
-                End If
-                Dim n = Long.Parse(s.Substring(st, p - st))
-                Return New ConstExpr With {.Value = If(n <= Integer.MaxValue, CObj(CInt(n)), n)}
-            ElseIf c = "["c Then
-                p += 1
-                Dim l As New ListExpr
-                SkipWs()
-                If Not At("]") Then
-                    l.Items.Add(ParseExpr())
-                    SkipWs()
-                    If At("..") Then
-                        p += 2
-                        l.RangeTo = ParseExpr()
-                    Else
-                        While TakeOp(",")
-                            l.Items.Add(ParseExpr())
-                        End While
-                    End If
-                    SkipWs()
-                End If
-                If Not At("]") Then Throw Fail("']' expected")
-                p += 1
-                Return l
+                Return New ConstExpr With {.Value = Integer.Parse(s.Substring(st, p - st))}
             End If
             Dim w = Ident()
             Select Case w
                 Case "true" : Return New ConstExpr With {.Value = True}
                 Case "false" : Return New ConstExpr With {.Value = False}
-                Case "null" : Return New ConstExpr With {.Value = Nothing}
             End Select
             Throw Fail("value expected")
         End Function
@@ -571,8 +381,8 @@ Namespace NVelocity
         Private Function TakeOp(ByVal op As String) As Boolean
             SkipWs()
             If Not At(op) Then Return False
-            ' "<" must not take the first character of "<=", nor "!" of "!=".
-            If op.Length = 1 AndAlso p + 1 < s.Length AndAlso s(p + 1) = "="c AndAlso "<>!=".Contains(op) Then Return False
+            ' "<" must not take the first character of "<=".
+            If op.Length = 1 AndAlso p + 1 < s.Length AndAlso s(p + 1) = "="c AndAlso "<>".Contains(op) Then Return False
             p += op.Length
             Return True
         End Function

@@ -5,71 +5,20 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' A member of the running site (test.sh starts it: ZENVANEX_SITE_URL, ZENVANEX_SQL_PORT): registers
-''' and signs in through the front end, then uses the /My/ pages as a browser does.
+''' A member of the running site: registers and signs in through the front end, then uses the /My/
+''' pages as a browser does.
 ''' </summary>
 Friend Class SiteMember
-    Friend Shared ReadOnly Site As String = If(Environment.GetEnvironmentVariable("ZENVANEX_SITE_URL"), "http://127.0.0.1:8080")
-    Friend Shared ReadOnly Conn As String = "Data Source=127.0.0.1," & If(Environment.GetEnvironmentVariable("ZENVANEX_SQL_PORT"), "1433") & ";Initial Catalog=Zenvanex;User ID=sa;Password=Zenvanex!2026;Encrypt=false"
+    Inherits SiteClient
     Public Const P As String = "ctl00$ContentPlaceHolder1$"
     Public ReadOnly Name As String = "m" & Guid.NewGuid().ToString("N").Substring(0, 10)
-    Private ReadOnly Cookies As New CookieContainer
-    Public Location As String
 
     Public Sub New()
         Send("/Regsiter.ashx", "type=register&UserName=" & Name & "&Nick=" & Name & "&Password=pass123456&Password2=pass123456&PasswordQuestion=question&PasswordAnswer=answer1&Email=" & Name & "@example.org")
         Assert.Contains("登录成功", Send("/login.ashx", "type=login&userName=" & Name & "&pwd=pass123456"))
     End Sub
-
-    Public Function Send(ByVal url As String, Optional ByVal form As String = Nothing, Optional ByVal contentType As String = "application/x-www-form-urlencoded", Optional ByVal body As Byte() = Nothing) As String
-        Dim req = DirectCast(WebRequest.Create(If(url.StartsWith("http"), url, Site & url)), HttpWebRequest)
-        req.CookieContainer = Cookies
-        req.AllowAutoRedirect = False
-        If form IsNot Nothing Then body = Encoding.UTF8.GetBytes(form)
-        If body IsNot Nothing Then
-            req.Method = "POST"
-            req.ContentType = contentType
-            Using s = req.GetRequestStream() : s.Write(body, 0, body.Length) : End Using
-        End If
-        Using res = DirectCast(req.GetResponse(), HttpWebResponse), r As New StreamReader(res.GetResponseStream())
-            Location = res.Headers("Location")
-            Return r.ReadToEnd()
-        End Using
-    End Function
-
-    ''' <summary>Posts a page back with its view state and the given name=value fields.</summary>
-    Public Function PostBack(ByVal url As String, ParamArray fields As String()) As String
-        Dim vs = Regex.Match(Send(url), "id=""__VIEWSTATE"" value=""([^""]*)""").Groups(1).Value
-        Dim form As New StringBuilder("__VIEWSTATE=" & Uri.EscapeDataString(vs))
-        For Each f In fields
-            Dim i = f.IndexOf("="c)
-            form.Append("&" & Uri.EscapeDataString(f.Substring(0, i)) & "=" & Uri.EscapeDataString(f.Substring(i + 1)))
-        Next
-        Return Send(url, form.ToString())
-    End Function
-
-    ''' <summary>Calls a page's AjaxMethod as its client proxy does; answers the JSON.</summary>
-    Public Function Ajax(ByVal page As String, ByVal method As String, ByVal argsJson As String) As String
-        Return Send("/ajax/Zenvanex.Website." & page & ",Zenvanex.Website.ashx", "_method=" & method & "&_args=" & Uri.EscapeDataString(argsJson))
-    End Function
-
-    Public Shared Function Sql(ByVal text As String, ParamArray values As Object()) As Object
-        Using c As New SqlConnection(Conn), cmd As New SqlCommand(text, c)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            c.Open()
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
 End Class
 
-''' <summary>The site's services share one instance each: these run alone, after the parallel tests.</summary>
-<CollectionDefinition("Member", DisableParallelization:=True)>
-Public Class MemberCollection
-End Class
-
-<Collection("Member")>
 Public Class MemberTests
 
     <Fact>

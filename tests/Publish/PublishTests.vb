@@ -53,7 +53,7 @@ Namespace Publish
     End Class
 
     Public Class PublishTests
-        Friend Shared ReadOnly SqlPort As String = If(Environment.GetEnvironmentVariable("ZENVANEX_SQL_PORT"), "1433")
+        Friend Shared ReadOnly Conn As String = System.Configuration.ConfigurationManager.ConnectionStrings("LocalSqlServer").ConnectionString
         Private Shared _site As String
         Private Shared _host As PublishHost
 
@@ -79,7 +79,7 @@ Namespace Publish
             File.Copy(Path.Combine(src, "App_Data", "Config", "System", "CachableConfigs.config"), Path.Combine(_site, "App_Data", "Config", "System", "CachableConfigs.config"))
             File.WriteAllText(Path.Combine(_site, "web.config"),
                 "<configuration><appSettings><add key=""Name"" value=""Zenvanex""/><add key=""Debug"" value=""false""/><add key=""CacheModel"" value=""standard""/><add key=""DataType"" value=""SqlServer""/></appSettings>" &
-                "<connectionStrings><clear/><add name=""LocalSqlServer"" connectionString=""Data Source=127.0.0.1," & SqlPort & ";Initial Catalog=Zenvanex;User ID=sa;Password=Zenvanex!2026;Encrypt=false""/></connectionStrings></configuration>")
+                "<connectionStrings><clear/><add name=""LocalSqlServer"" connectionString=""" & Conn & """/></connectionStrings></configuration>")
             _host = CType(ApplicationHost.CreateApplicationHost(GetType(PublishHost), "/", _site), PublishHost)
             Return _host
         End Function
@@ -99,7 +99,7 @@ Namespace Publish
             Dim mark = Guid.NewGuid.ToString("N").Substring(0, 8)
             Dim channelId = Guid.NewGuid, channelName = "channel-" & mark, mediaName = "media-" & mark
             Dim mediaId As String
-            Using con As New SqlClient.SqlConnection("Data Source=127.0.0.1," & SqlPort & ";Initial Catalog=Zenvanex;User ID=sa;Password=Zenvanex!2026;Encrypt=false")
+            Using con As New SqlClient.SqlConnection(Conn)
                 con.Open()
                 Sql(con, "INSERT INTO DT_Media_Channels (ID, Name, IsBest, ShowHome, LastUpdate) VALUES (@c, @n, 1, 1, @d)", "@c", channelId, "@n", channelName, "@d", Date.Now)
                 Sql(con, "INSERT INTO DT_Media_List (ID2, ChannelID, AlbumID, Name, UserName, Tag, IsApproved, IsConverted, UploadDate) VALUES (@m, @c, @a, @n, 'admin', @n, 1, 1, @d)",
@@ -141,7 +141,7 @@ Namespace Publish
         Public Sub UsersOfADateRangeGetPagesWithNameAndVideos()
             Dim mark = Guid.NewGuid.ToString("N").Substring(0, 8)
             Dim ids = {Guid.NewGuid, Guid.NewGuid}
-            Using con As New SqlClient.SqlConnection("Data Source=127.0.0.1," & SqlPort & ";Initial Catalog=Zenvanex;User ID=sa;Password=Zenvanex!2026;Encrypt=false")
+            Using con As New SqlClient.SqlConnection(Conn)
                 con.Open()
                 For i = 0 To 1
                     Sql(con, "INSERT INTO DT_Passport_Users (ID, UserName, Nick, CreationDate) VALUES (@i, @n, @n, @d)", "@i", ids(i), "@n", "u" & i & mark, "@d", New Date(2001, 2, 3, 10 + i, 0, 0))
