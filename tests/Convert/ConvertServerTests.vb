@@ -138,11 +138,12 @@ Public Class ConvertServerTests
             Sql("INSERT INTO DT_Media_List (ID2, Name, Detail, FileName, FileExt, IsConverted) VALUES (@p0, 'Clip', 'About it', @p1, '.avi', 0)", ids(i), If(i = 0, name, name & "-missing"))
         Next
 
-        ServiceAL.Execute()
+        ' Polled as the service's timer does: other tests' queued rows may take the threads first.
         Dim done = Function(id As Guid) CInt(Sql("SELECT IsConverted FROM DT_Media_Convert WHERE ID=@p0", id)) >= 3
-        Dim until = DateTime.Now.AddSeconds(60)
-        Do Until (done(ids(0)) AndAlso done(ids(1))) OrElse DateTime.Now > until
-            Threading.Thread.Sleep(200)
+        Dim until = DateTime.Now.AddSeconds(120)
+        Do Until (done(ids(1)) AndAlso CBool(Sql("SELECT IsConverted FROM DT_Media_List WHERE ID2=@p0", ids(0)))) OrElse DateTime.Now > until
+            ServiceAL.Execute()
+            Threading.Thread.Sleep(1000)
         Loop
 
         Assert.Equal(3, CInt(Sql("SELECT IsConverted FROM DT_Media_Convert WHERE ID=@p0", ids(0))))
