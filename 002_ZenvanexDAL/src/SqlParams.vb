@@ -1,4 +1,5 @@
 Imports System
+Imports System.Globalization
 
 Public Class SqlParams
     Implements IEnumerable
@@ -68,7 +69,7 @@ Public Class SqlParams
     ''' <remarks></remarks>
     Public Function GetSqlStatement(Optional ByVal opration As SqlOperationType = SqlOperationType.SELECT) As String
         Dim result As String = ""
-        If _params.Count = 0 And (opration = SqlOperationType.INSERT And opration = SqlOperationType.UPDATE) Then Throw New NullReferenceException("INSERT UPDATE Operation need SQLParam!")
+        If _params.Count = 0 And (opration = SqlOperationType.INSERT Or opration = SqlOperationType.UPDATE) Then Throw New NullReferenceException("INSERT UPDATE Operation need SQLParam!")
         Select Case opration
             Case SqlOperationType.SELECT
                 result = getSelect()
@@ -230,7 +231,10 @@ Public Class SqlParams
                 value &= GetSqlStringByObjectType(t) & ","
             Next
             deleteLastChar(value)
+        Else
+            value = GetSqlStringByObjectType(param.Value)
         End If
+        If value = "" Then value = "NULL"
 
         Return key & " IN (" & value & ")"
 
@@ -321,13 +325,13 @@ Public Class SqlParams
             Return result
         End If
         If TypeOf obj Is Integer Or TypeOf obj Is Decimal Or TypeOf obj Is Long Or TypeOf obj Is Single Then
-            result = obj.ToString
+            result = Convert.ToString(obj, CultureInfo.InvariantCulture)
         ElseIf TypeOf obj Is DateTime Or TypeOf obj Is Date Then
             Dim dtnull As New Date(0)
             If obj.ToString = dtnull.ToString Then
-                result = "'" & Date.Now.ToString.Replace("'", "''") & "'"
+                result = "'" & Date.Now.ToString("yyyy-MM-dd'T'HH:mm:ss.fff", CultureInfo.InvariantCulture) & "'"
             Else
-                result = "'" & obj.ToString.Replace("'", "''") & "'"
+                result = "'" & CDate(obj).ToString("yyyy-MM-dd'T'HH:mm:ss.fff", CultureInfo.InvariantCulture) & "'"
             End If
 
         ElseIf TypeOf obj Is String Then
