@@ -52,7 +52,7 @@ Public Class Common
     ''' </summary>
     ''' <param name="str"></param>
     Public Shared Function CheckBadWord(ByVal str As String) As Boolean
-        Dim pattern As String = "select|insert|delete|from|count\(|drop table|update|truncate|asc\(|mid\(|char\(|xp_cmdshell|exec   master|netlocalgroup administrators|:|net user|" & Chr(34) & "|or|and"
+        Dim pattern As String = "select|insert|delete|from|count\(|drop table|update|truncate|asc\(|mid\(|char\(|xp_cmdshell|exec   master|netlocalgroup administrators|:|net user|" & Chr(34) & "|\bor\b|\band\b"
         If Regex.IsMatch(str, pattern, RegexOptions.IgnoreCase) OrElse Regex.IsMatch(str, "[-|;|,|\/|\(|\)|\[|\]|\}|\{|%|@|\*|!|\']") Then
             Return True
         End If
@@ -78,10 +78,11 @@ Public Class Common
     ''' </summary>
     Public Shared Function ReadFile(ByVal tempDir As String) As String
         Try
-            Dim sr As New StreamReader(HttpContext.Current.Request.PhysicalApplicationPath + tempDir, Encoding.UTF8)
-            Dim str As String = sr.ReadToEnd()
-            sr.Close()
-            Return str
+            Using sr As New StreamReader(HttpContext.Current.Request.PhysicalApplicationPath + tempDir, Encoding.UTF8)
+                Dim str As String = sr.ReadToEnd()
+                sr.Close()
+                Return str
+            End Using
         Catch ex As Exception
             Throw ex
         End Try
@@ -92,9 +93,10 @@ Public Class Common
     ''' </summary>
     Public Shared Sub SaveFile(ByVal TxtStr As String, ByVal tempDir As String)
         Try
-            Dim sw As New StreamWriter(HttpContext.Current.Request.PhysicalApplicationPath + tempDir, False, Encoding.UTF8)
-            sw.Write(TxtStr)
-            sw.Close()
+            Using sw As New StreamWriter(HttpContext.Current.Request.PhysicalApplicationPath + tempDir, False, Encoding.UTF8)
+                sw.Write(TxtStr)
+                sw.Close()
+            End Using
         Catch ex As Exception
             Throw ex
         End Try
