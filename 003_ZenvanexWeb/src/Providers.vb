@@ -83,7 +83,7 @@ Public NotInheritable Class Providers : Inherits Xml.XmlInstance(Of Provider) : 
         Set(ByVal value As Provider)
             For Each obj As Object In Items
                 If obj.[GetType]() Is GetType(Provider) AndAlso DirectCast(obj, Provider).Name.ToLower() = name.ToLower() Then
-                    obj = value
+                    Items(Items.IndexOf(DirectCast(obj, Provider))) = value
                     Exit For
                 End If
             Next
@@ -110,7 +110,9 @@ Public NotInheritable Class Providers : Inherits Xml.XmlInstance(Of Provider) : 
 
         If HttpContext.Current.Application(_CacheName) Is Nothing Then
             SyncLock lockHelper
-                HttpContext.Current.Application(_CacheName) = New Providers()
+                If HttpContext.Current.Application(_CacheName) Is Nothing Then
+                    HttpContext.Current.Application(_CacheName) = New Providers()
+                End If
             End SyncLock
         End If
         Return DirectCast(HttpContext.Current.Application(_CacheName), Providers)
