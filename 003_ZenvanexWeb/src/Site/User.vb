@@ -146,7 +146,7 @@ Namespace Site
         ''' <returns></returns>
         ''' <remarks></remarks>
         Public Function IsInRole(ByVal role As String) As Boolean Implements IPrincipal.IsInRole
-            Return True
+            Return Me.IsAuthenticated AndAlso Bll.Role.Provider.UserInRoles.GetRoleTableByUserID(Bll.User.Provider.Users.GetUserIDByUserName(Me._Name)).Select("Rolename = '" & role.Replace("'", "''") & "'").Length > 0
         End Function
 
 
