@@ -104,7 +104,9 @@ Public Class Strings
     Public Overloads Shared Function GetInstance() As Strings
         If HttpContext.Current.Application(_CacheName) Is Nothing Then
             SyncLock lockHelper
-                HttpContext.Current.Application(_CacheName) = New Strings()
+                If HttpContext.Current.Application(_CacheName) Is Nothing Then
+                    HttpContext.Current.Application(_CacheName) = New Strings()
+                End If
             End SyncLock
         End If
         Return DirectCast(HttpContext.Current.Application(_CacheName), Strings)
