@@ -35,7 +35,7 @@ Public NotInheritable Class StringsItem
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Overrides Function ToString() As String
-        Return "<add value=""" & Me._Value & """ />"
+        Return "<add value=""" & System.Security.SecurityElement.Escape(Me._Value) & """ />"
     End Function
 
 End Class
