@@ -126,9 +126,9 @@ Public NotInheritable Class UrlRewrite
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Overrides Function ToString() As String
-        Return "<add domain=""" & Me._Domain & """ name=""" & Me._Name & """ path=""" & _
-        Me._Path & """ pattern = """ & Me._Pattern & """  page=""" & _
-        Me._Page & """ querystring=""" & Me._QueryString & """ directory=""" & Me.Directory & """ />"
+        Return "<add domain=""" & System.Security.SecurityElement.Escape(Me._Domain) & """ name=""" & System.Security.SecurityElement.Escape(Me._Name) & """ path=""" & _
+        System.Security.SecurityElement.Escape(Me._Path) & """ pattern = """ & System.Security.SecurityElement.Escape(Me._Pattern) & """  page=""" & _
+        System.Security.SecurityElement.Escape(Me._Page) & """ querystring=""" & System.Security.SecurityElement.Escape(Me._QueryString) & """ directory=""" & System.Security.SecurityElement.Escape(Me.Directory) & """ />"
     End Function
 
 End Class
