@@ -9,7 +9,7 @@ Public NotInheritable Class UploadHandler
         If ZenvaNex.String.IsNullOrEmpty(files) Then
             context.Response.Write(My.Resources.Upload.Replace("{0}", "window.parent.__goBack();"))
         Else
-            context.Response.Write(My.Resources.Upload.Replace("{0}", "window.parent.__doSubmit('" & files & "');"))
+            context.Response.Write(My.Resources.Upload.Replace("{0}", "window.parent.__doSubmit('" & HttpUtility.JavaScriptStringEncode(files) & "');"))
         End If
 
     End Sub
