@@ -25,6 +25,7 @@ Public NotInheritable Class UploaderHandler
         If Not Directory.Exists(dirPath) Then
             Directory.CreateDirectory(dirPath)
         End If
+        Dim userDir As String = Path.GetFullPath(dirPath).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
         Dim type As String = context.Request.QueryString("t")
         If ZenvaNex.String.IsNullOrEmpty(type) Then
             context.Response.Write(My.Resources.Upload.Replace("{0}", "alert('上传类型不能为空');window.history.go(-1);"))
@@ -32,6 +33,10 @@ Public NotInheritable Class UploaderHandler
         End If
         dirPath = "~/Uploads/" & context.User.Identity.Name & "/" & type & "/"
         dirPath = context.Server.MapPath(dirPath)
+        If Not (Path.GetFullPath(dirPath).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(userDir, StringComparison.OrdinalIgnoreCase) Then
+            context.Response.Write(My.Resources.Upload.Replace("{0}", "alert('上传类型不正确');window.history.go(-1);"))
+            Return
+        End If
         If Not Directory.Exists(dirPath) Then
             Directory.CreateDirectory(dirPath)
         End If
