@@ -132,7 +132,10 @@ Namespace Convert
             Dim sql As String = "SELECT Max(ConvertIndex) FROM DT_Media_Convert WHERE filename = '" & safeFileName & "' "
             ' MAX yields a single value. For example, indexes 1, 2 and 3 stored for one file
             ' return 3.
-            Dim index As Integer = CInt(sqlOp.ExecScalar(sql, CommandType.Text))
+            ' ExecScalar gives "" for a NULL, as MAX answers when the file has no rows yet.
+            Dim result As String = sqlOp.ExecScalar(sql, CommandType.Text)
+            Dim index As Integer = 0
+            If result <> "" Then index = CInt(result)
             Return index
         End Function
 
