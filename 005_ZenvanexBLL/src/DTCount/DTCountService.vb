@@ -8,6 +8,7 @@ Public Class DTCountService
     Inherits InstancesBase
     Public Const DateFormat As String = "yyyy-MM-dd"
     Private Count As DTCount
+    Private Shared ReadOnly CountLock As New Object
     ''' <summary>
     ''' Lazily creates an empty DTCount, so reading Data never yields Nothing, even after Nothing
     ''' has been assigned.
@@ -27,6 +28,7 @@ Public Class DTCountService
     ''' 更新登陆点击总数
     ''' </summary>
     Public Function UpdateLoginCount(ByVal todayDate As DateTime) As Boolean
+        SyncLock CountLock
         Dim Data As DTCount
         Data = GetDTCountByTodayDate(todayDate)
         Data.LoginCount += 1
@@ -35,50 +37,59 @@ Public Class DTCountService
         ' first.
         Me.Data = Data
         Return UpdateInstance(False)
+        End SyncLock
     End Function
     ''' <summary>
     ''' 更新注册点击总数
     ''' </summary>
     Public Function UpdateRegisterCount(ByVal todayDate As DateTime) As Boolean
+        SyncLock CountLock
         Dim Data As DTCount
         Data = GetDTCountByTodayDate(todayDate)
         Data.RegisterCount += 1
 
         Me.Data = Data
         Return UpdateInstance(False)
+        End SyncLock
     End Function
     ''' <summary>
     ''' 更新播放点击总数
     ''' </summary>
     Public Function UpdatePlayerCount(ByVal todayDate As DateTime) As Boolean
+        SyncLock CountLock
         Dim Data As DTCount
         Data = GetDTCountByTodayDate(todayDate)
         Data.PlayCount += 1
 
         Me.Data = Data
         Return UpdateInstance(False)
+        End SyncLock
     End Function
     ''' <summary>
     ''' 更新评论点击总数
     ''' </summary>
     Public Function UpdateCommentCount(ByVal todayDate As DateTime) As Boolean
+        SyncLock CountLock
         Dim Data As DTCount
         Data = GetDTCountByTodayDate(todayDate)
         Data.CommentCount += 1
 
         Me.Data = Data
         Return UpdateInstance(False)
+        End SyncLock
     End Function
     ''' <summary>
     ''' 更新视频上传点击总数
     ''' </summary>
     Public Function UpdateUploadCount(ByVal todayDate As DateTime) As Boolean
+        SyncLock CountLock
         Dim Data As DTCount
         Data = GetDTCountByTodayDate(todayDate)
         Data.MediaCount += 1
 
         Me.Data = Data
         Return UpdateInstance(False)
+        End SyncLock
     End Function
     Public Function GetDTCountByTodayDate(ByVal todayDate As DateTime) As DTCount
         Dim Data As DTCount
