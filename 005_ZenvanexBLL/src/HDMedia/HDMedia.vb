@@ -639,7 +639,7 @@ Public Class HDMedia
             Updated(37)
         End Set
     End Property
-    Private _Number As Boolean
+    Private _Number As Integer
 
     <DataAttribute(0)> _
     <EditAttribute(True, "序号", True)> _
