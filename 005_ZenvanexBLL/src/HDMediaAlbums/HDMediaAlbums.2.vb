@@ -131,20 +131,21 @@ Namespace HDMediaAlbums
                 ' now holds the stored last update time, not the current time.
                 Dim now As Date = conItem.LastUpdate
                 Dim today As Date = DateAndTime.Now
-                ' On a new day the old today count moves to YestodayUpdate, however many days have
-                ' passed.
+                ' On a new day the old today count moves to YestodayUpdate if the last update was
+                ' yesterday; otherwise YestodayUpdate becomes 0.
                 If now.Date = today.Date Then
                     conItem.TodayUpdate += 1
                 Else
-                    conItem.YestodayUpdate = conItem.TodayUpdate
+                    conItem.YestodayUpdate = IIf(now.Date = today.Date.AddDays(-1), conItem.TodayUpdate, 0)
                     conItem.TodayUpdate = 1
                 End If
                 ' DayOfWeek formatted with "d" gives its number, Sunday 0 to Saturday 6. On
-                ' Wednesday (3) firstDay is today minus 2 days, the Monday. On Sunday (0) firstDay
-                ' is the next day. firstDay keeps the current time of day.
+                ' Wednesday (3) firstDay is today minus 2 days, the Monday. Sunday (0) counts as 7,
+                ' so firstDay is the Monday before it, at midnight, as the last update's date is.
                 Dim sun As Integer = today.DayOfWeek.ToString("d")
-                Dim firstDay As Date = today.AddDays(1 - sun)
-                Dim suba As TimeSpan = now.Subtract(firstDay)
+                If sun = 0 Then sun = 7
+                Dim firstDay As Date = today.Date.AddDays(1 - sun)
+                Dim suba As TimeSpan = now.Date.Subtract(firstDay)
                 ' The week count goes on only if the last update lies 0 to 6 whole days after
                 ' firstDay; otherwise it restarts at 1.
                 conItem.WeekUpdate = IIf(suba.Days < 7 And suba.Days > -1, conItem.WeekUpdate + 1, 1)
