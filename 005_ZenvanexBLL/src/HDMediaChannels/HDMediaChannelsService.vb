@@ -72,11 +72,13 @@ Namespace HDMediaChannels
             conItem.ID = New Guid(id)
             ' The shared service loads by this key. If no row matches, the ImageUrl of the
             ' key-only record is returned.
-            Provider.HDMediaChannelsService.Data = conItem
+            SyncLock Provider.HDMediaChannelsService
+                Provider.HDMediaChannelsService.Data = conItem
 
-            If Provider.HDMediaChannelsService.SelectSingleInstance Then
-                conItem = Provider.HDMediaChannelsService.Data
-            End If
+                If Provider.HDMediaChannelsService.SelectSingleInstance Then
+                    conItem = Provider.HDMediaChannelsService.Data
+                End If
+            End SyncLock
             Return conItem.ImageUrl
         End Function
 
@@ -104,17 +106,19 @@ Namespace HDMediaChannels
             ' month counters.
             Dim conItem As HDMediaChannels = Provider.NewHDMediaChannels
             conItem.ID = New Guid(artID)
-            Provider.HDMediaChannelsService.Data = conItem
-            ' Returns False when the ID is not found or the update fails.
-            If Me.SelectSingleInstance Then
-                Dim today As Date = DateAndTime.Now
-                conItem.FileCount += 1
-                conItem.NewCount += 1
-                conItem.LastUpdate = today
-                If UpdateInstance(True) Then
-                    Return True
+            SyncLock Provider.HDMediaChannelsService
+                Provider.HDMediaChannelsService.Data = conItem
+                ' Returns False when the ID is not found or the update fails.
+                If Me.SelectSingleInstance Then
+                    Dim today As Date = DateAndTime.Now
+                    conItem.FileCount += 1
+                    conItem.NewCount += 1
+                    conItem.LastUpdate = today
+                    If UpdateInstance(True) Then
+                        Return True
+                    End If
                 End If
-            End If
+            End SyncLock
             Return False
         End Function
 
