@@ -139,8 +139,8 @@ Namespace MediaAlbums
             If SelectSingleInstance() Then
                 ''''''''''''''' 更新今日访问数
                 Dim lastdate As Date
-                ' Day rollover: on the same calendar date today's count rises; on a new date it
-                ' moves to YestodayUpdate and today restarts at 1.
+                ' Day rollover: on the same calendar date today's count rises; on the next date it
+                ' moves to YestodayUpdate, after a longer gap YestodayUpdate becomes 0, and today restarts at 1.
                 lastdate = art.LastUpdate
                 Dim nowDate As Date = Now
 
@@ -148,21 +148,24 @@ Namespace MediaAlbums
                 If lastdate.Date = nowDate.Date Then
                     art.TodayUpdate += 1
 
-                Else
+                ElseIf lastdate.Date = nowDate.Date.AddDays(-1) Then
                     art.YestodayUpdate = art.TodayUpdate
+                    art.TodayUpdate = 1
+                Else
+                    art.YestodayUpdate = 0
                     art.TodayUpdate = 1
 
                 End If
                 ''''''''''''计算周更新
                 Dim today As Integer
                 Dim Allday As Date
-                ' ToString("d") on a DayOfWeek gives its number, Sunday 0 to Saturday 6. On a
-                ' Wednesday, today is 3, so Allday is two days earlier, the Monday, at the current
-                ' time of day.
-                today = CInt(nowDate.DayOfWeek.ToString("d"))
-                Allday = nowDate.AddDays(1 - today)
+                ' ToString("d") on a DayOfWeek gives its number, Sunday 0 to Saturday 6; shifted so
+                ' today counts days since Monday, 0 to 6. On a Wednesday, today is 2, so Allday is
+                ' midnight of the Monday two days earlier.
+                today = (CInt(nowDate.DayOfWeek.ToString("d")) + 6) Mod 7
+                Allday = nowDate.Date.AddDays(-today)
                 Dim mydy As TimeSpan
-                mydy = lastdate.Subtract(Allday)
+                mydy = lastdate.Date.Subtract(Allday)
 
                 ' It is the same week when the last update lies 0 to 6 whole days after Allday;
                 ' otherwise the week count restarts at 1. IIf evaluates both arguments, which has
