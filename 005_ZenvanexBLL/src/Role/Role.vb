@@ -220,7 +220,7 @@ Public Class UsersInRole
             _RoleID = value
         End Set
     End Property
-    <Data(0, DAL.ComponentModel.DataType.Guid)> _
+    <Data(1, DAL.ComponentModel.DataType.Guid)> _
     <Edit(True, "用户ID", True)> _
     Public Property UserID() As Guid Implements IUsersInRole.UserID
         Get
@@ -235,7 +235,7 @@ Public Class UsersInRole
 #Region "数据库属性"
     Public Overrides ReadOnly Property Columns() As Integer
         Get
-            Return 3
+            Return 2
         End Get
     End Property
 
@@ -402,7 +402,7 @@ Public Class UsersInRoles
         Dim para As New DAL.SqlWhereParam("RoleName", RoleName, DAL.SqlWhereType.Equal, DAL.LogicType.And)
         arr.Add(para)
 
-        Return Me.GetCount(arr) > 0
+        Return Provider.Roles.ExistRoleByRoleName(RoleName)
     End Function
 #End Region
 
