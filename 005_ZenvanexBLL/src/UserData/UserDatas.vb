@@ -44,7 +44,9 @@ Namespace UserData
             ' With no row for this name, one is inserted and then read back, so the counters start
             ' from a stored row.
             If Me.SelectSingleInstance() = False Then
-                Me.CreateInstance(userdata)
+                If CBool(Me.CreateInstance(userdata)) = False Then
+                    Return userdata
+                End If
                 Return GetUserDateByUserName(userName)
             Else
                 Return userdata
