@@ -53,9 +53,7 @@ Public Class AddAds
             Return False
         End If
         Dim showTime As Integer = 5
-        If IsNumeric(txtShowTime.Text) Then
-            showTime = txtShowTime.Text
-        Else
+        If Not Integer.TryParse(txtShowTime.Text, showTime) Then
             msg = "播放时长只能为数字!"
             Return False
         End If
