@@ -61,7 +61,7 @@ Public Class AddMediaChannels
         Dim _Number As Integer = 0
         ' IsNumeric also accepts decimals, and the implicit conversion rounds half to even, so
         ' "2.5" is stored as 2.
-        If IsNumeric(txtNumber.Text) Then
+        If IsNumeric(txtNumber.Text) AndAlso Math.Round(CDbl(txtNumber.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(txtNumber.Text)) <= Integer.MaxValue Then
             _Number = txtNumber.Text
         Else
             msg = "排序序号只能为数字!"
