@@ -82,7 +82,7 @@ Partial Public Class MediaAlbumsList
         selceWhere = Convert.ToInt32(selectWhere.SelectedValue)
         ' The filter is carried in the query string, where HdAlbumsDateBind reads it on the next
         ' load.
-        Response.Redirect("/Management/MediaAlbums/MediaAlbumsList.aspx?selceWhere=" + selceWhere.ToString() + "&Name=" + txtWhere.Text)
+        Response.Redirect("/Management/MediaAlbums/MediaAlbumsList.aspx?selceWhere=" + selceWhere.ToString() + "&Name=" + Server.UrlEncode(txtWhere.Text))
     End Sub
 
 End Class
