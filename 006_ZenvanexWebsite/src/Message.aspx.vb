@@ -24,10 +24,10 @@ Public Class Message
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType(), "查询失败！")
             Return
         End If
-        lblTitle.Text = _msg.Title
+        lblTitle.Text = Server.HtmlEncode(_msg.Title)
         lblDate.Text = _msg.CreationDate
         lblSend.Text = _msg.SendUserName
-        lblContext.Text = _msg.Context.Replace(vbCrLf, "<BR />")
+        lblContext.Text = Server.HtmlEncode(_msg.Context).Replace(vbCrLf, "<BR />")
 
         _msg.IsReaded = True
         Zenvanex.BLL.Message.Provider.Messages.Data = _msg
