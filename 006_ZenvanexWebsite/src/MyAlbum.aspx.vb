@@ -63,6 +63,23 @@ Public Class MyAlbum
 
     <Ajax.AjaxMethod()> _
     Public Function DelAlm(ByVal id As String, ByVal isHd As Boolean) As Boolean
+        Dim userName As String = User.Identity.Name
+        If __AdminDebug Then
+            userName = __AdminName
+        End If
+        Dim ownList As New ArrayList
+        ownList.Add(New SqlWhereParam("ID", id))
+        ownList.Add(New SqlWhereParam("UserName", userName, SqlWhereType.Equal, LogicType.And))
+        Dim own As DataTable
+        If isHd Then
+            own = Zenvanex.BLL.HDMediaAlbums.Provider.HDMediaAlbumsService.GetPageInstanceByWhereList(1, 1, PageCount, ownList, "CreateDate DESC")
+        Else
+            own = Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer.GetPageInstanceByWhereList(1, 1, PageCount, ownList, "CreateDate DESC")
+        End If
+        If own Is Nothing OrElse own.Rows.Count = 0 Then
+            Return False
+        End If
+
         Dim meds As New DataTable
         Dim whereList As New ArrayList
         whereList.Add(New SqlWhereParam("AlbumID", id))
