@@ -34,6 +34,16 @@ Public Class MyProfile
     Public Function Delpa(ByVal id As String) As Boolean
         Dim pac As Zenvanex.BLL.Pack.Pack = Zenvanex.BLL.Pack.Provider.NewPack()
         pac.ID = New Guid(id)
+        Dim userName As String = User.Identity.Name
+        If Zenvanex.Web.Page.__AdminDebug Then
+            userName = Zenvanex.Web.Page.__AdminName
+        End If
+        Dim ownList As New ArrayList
+        ownList.Add(New Zenvanex.DAL.SqlWhereParam("ID", pac.ID, Zenvanex.DAL.SqlWhereType.Equal, Zenvanex.DAL.LogicType.None))
+        ownList.Add(New Zenvanex.DAL.SqlWhereParam("UserName", userName, Zenvanex.DAL.SqlWhereType.Equal, Zenvanex.DAL.LogicType.And))
+        PageCount = 0
+        Zenvanex.BLL.Pack.Provider.Packs.GetPageInstanceByWhereList(1, 1, PageCount, ownList, "CreationDate DESC")
+        If Not PageCount > 0 Then Return False
         Zenvanex.BLL.Pack.Provider.Packs.Data = pac
         Return Zenvanex.BLL.Pack.Provider.Packs.DeleteInstance(True)
     End Function
