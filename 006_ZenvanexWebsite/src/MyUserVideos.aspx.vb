@@ -36,7 +36,15 @@ Public Class MyUserVideos
     <Ajax.AjaxMethod()> _
     Public Function DelMedia(ByVal mediaID As Integer) As Boolean
         Dim mediaData As Zenvanex.BLL.Media.Media = Zenvanex.BLL.Media.Provider.NewMedia()
+        Dim userName As String = System.Web.HttpContext.Current.User.Identity.Name
+        If Zenvanex.Web.Page.__AdminDebug Then
+            userName = Zenvanex.Web.Page.__AdminName
+        End If
         mediaData.ID = mediaID
+        Zenvanex.BLL.Media.Provider.Medias.Data = mediaData
+        If Not Zenvanex.BLL.Media.Provider.Medias.SelectSingleInstance OrElse mediaData.UserName <> userName Then
+            Return False
+        End If
         Zenvanex.BLL.Media.Provider.Medias.Data = mediaData
         Return Zenvanex.BLL.Media.Provider.Medias.DeleteInstance(True)
     End Function
