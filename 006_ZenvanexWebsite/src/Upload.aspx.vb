@@ -22,7 +22,7 @@ Public Class Upload
         Dim LogFile As String = System.Web.HttpContext.Current.Request.PhysicalApplicationPath + "" + "Log1.txt"
 
         Dim log As StreamWriter = New StreamWriter(LogFile, True, System.Text.Encoding.UTF8)
-        Dim containt As String = "---------------------------------------" + vbCrLf + "DateTime : " + DateTime.Now.ToString("yyyy-MM-dd hh:mm:ss") + vbCrLf + "path : "
+        Dim containt As String = "---------------------------------------" + vbCrLf + "DateTime : " + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + vbCrLf + "path : "
         _path = containt + Me.Request.Files.Count.ToString()
         _path = _path + vbCrLf
         Try
@@ -53,6 +53,7 @@ Public Class Upload
                 log.Close()
             Catch ex2 As Exception
             End Try
+            Return "0"
         End Try
 
         _path = vbCrLf + fileName + savedName
