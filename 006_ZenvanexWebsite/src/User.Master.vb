@@ -41,7 +41,7 @@ Partial Public Class User
     End Sub
 
     Public Overrides Sub DataBind()
-        lblName.Text = _UserName
+        lblName.Text = Server.HtmlEncode(_UserName)
         UserImg = GetUserImgByUserName(_UserName)
     End Sub
 
