@@ -51,9 +51,14 @@ Partial Public Class UserInfo
         End If
         ' Starts from the stored record so fields not on this form keep their values.
         Dim cur As Zenvanex.BLL.User.User = Zenvanex.BLL.User.Provider.Users.GetUserByName(userName)
-        ' Date.Parse here and Int32.Parse below throw on empty or malformed input before anything
-        ' is saved.
-        cur.Birthday = Date.Parse(birth)
+        ' An empty or malformed birthday shows a message; Int32.Parse below throws on empty or
+        ' malformed input before anything is saved.
+        Dim birthDate As Date
+        If Not Date.TryParse(birth, birthDate) Then
+            Zenvanex.Web.MsgBox.Show(Page, Me.GetType(), "生日格式不正确，请重新填写！")
+            Return
+        End If
+        cur.Birthday = birthDate
         cur.UserName = userName
         cur.TEL = tel
         cur.RealName = name
