@@ -77,7 +77,7 @@ Public Class UserList
 
     Protected Sub imgSumbit_Click(sender As Object, e As System.Web.UI.ImageClickEventArgs) Handles imgSumbit.Click
         Dim userName As String = txtUserName.Text
-        Response.Redirect("UserList.aspx?UserName=" & userName)
+        Response.Redirect("UserList.aspx?UserName=" & Server.UrlEncode(userName))
     End Sub
 
     Protected Sub Repeater1_ItemDataBound(sender As Object, e As System.Web.UI.WebControls.RepeaterItemEventArgs) Handles Repeater1.ItemDataBound
