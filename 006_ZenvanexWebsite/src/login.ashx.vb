@@ -25,7 +25,7 @@ Public Class Login1
             IsError = True
         End If
 
-        Dim strtype = Me.Request.Params("type").ToString
+        Dim strtype As String = If(Me.Request.Params("type"), "")
         ' An empty type skips the Select, so only the error msg is returned.
         If strtype = "" Then
             _msg = "请求类型缺失"
