@@ -23,8 +23,8 @@ Public Class PageService
             Dim pageNo As Integer = Convert.ToInt32(context.Request("PageNo"))
             Dim oder As String = context.Request("oder")
             ' oder is inserted into the sort text, so it may only contain word characters.
-            ' Anything else falls back to ID.
-            If oder IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(oder, "^\w+$") Then
+            ' Anything else, or a missing value, falls back to ID.
+            If oder Is Nothing OrElse Not System.Text.RegularExpressions.Regex.IsMatch(oder, "^\w+$") Then
                 oder = "ID"
             End If
             Dim dt As New DataTable
@@ -52,11 +52,11 @@ Public Class PageService
             jsonBuilder.Append(dt.Columns("Name").ColumnName)
             jsonBuilder.Append(""":""")
             ' Names are cut to their first 10 characters. Double quotes become single quotes so
-            ' they cannot end the JSON string early.
+            ' they cannot end the JSON string early. Backslashes and control characters are escaped.
             If dt.Rows(i)("Name").ToString.Length > 10 Then
-                jsonBuilder.Append(dt.Rows(i)("Name").ToString.Substring(0, 10).Replace("""", "'"))
+                jsonBuilder.Append(HttpUtility.JavaScriptStringEncode(dt.Rows(i)("Name").ToString.Substring(0, 10).Replace("""", "'")))
             Else
-                jsonBuilder.Append(dt.Rows(i)("Name").ToString.Replace("""", "'"))
+                jsonBuilder.Append(HttpUtility.JavaScriptStringEncode(dt.Rows(i)("Name").ToString.Replace("""", "'")))
             End If
             jsonBuilder.Append(""",")
 
