@@ -7,9 +7,9 @@ Public Class FormDbSetting
     Public connStr As String
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        Dim format As String = "Data Source={0};Initial Catalog={1};User ID={2};Password={3};"
         ' This local shadows the field; the field is assigned through Me below.
-        Dim connStr As String = String.Format(format, Txt_Server.Text, Txt_DbName.Text, Txt_UserName.Text, Txt_PassWord.Text)
+        Dim builder As New SqlConnectionStringBuilder With {.DataSource = Txt_Server.Text, .InitialCatalog = Txt_DbName.Text, .UserID = Txt_UserName.Text, .Password = Txt_PassWord.Text}
+        Dim connStr As String = builder.ConnectionString & ";"
         Using conn As New SqlConnection(connStr)
             Try
                 conn.Open()
