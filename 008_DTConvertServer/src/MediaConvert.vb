@@ -99,7 +99,10 @@ Public Class MediaConvert
                 Loop
             Catch ex As Exception
                 ErrorStr = ex.Message
-                tCmd.Kill()
+                Try
+                    If Not tCmd.HasExited Then tCmd.Kill()
+                Catch
+                End Try
                 Return False
             Finally
                 tCmd.Dispose()
@@ -178,7 +181,10 @@ Public Class MediaConvert
                 Loop
             Catch ex As Exception
                 ErrorStr = ex.Message
-                tCmd.Kill()
+                Try
+                    If Not tCmd.HasExited Then tCmd.Kill()
+                Catch
+                End Try
                 Return False
             Finally
                 tCmd.Dispose()
@@ -235,7 +241,10 @@ Public Class MediaConvert
             Loop
         Catch ex As Exception
             ErrorStr = ex.Message
-            tCmd.Kill()
+            Try
+                If Not tCmd.HasExited Then tCmd.Kill()
+            Catch
+            End Try
             Return False
         Finally
             tCmd.Dispose()
@@ -302,7 +311,10 @@ Public Class MediaConvert
             Loop
         Catch ex As Exception
             ErrorStr = ex.Message
-            tCmd.Kill()
+            Try
+                If Not tCmd.HasExited Then tCmd.Kill()
+            Catch
+            End Try
             Return False
         Finally
             tCmd.Dispose()
@@ -390,7 +402,7 @@ Public Class MediaConvert
                 tCmd.StartInfo.FileName = xConvertProviderPath & "FFMPEG.exe"
 
                 If j = 0 Then
-                    tCmd.StartInfo.Arguments = "-i """ & inFlvFilePath & """ -y -f image2 -ss " & inSelectTime & " -t 0.1 """ & inImageFilePath & """"
+                    tCmd.StartInfo.Arguments = "-i """ & inFlvFilePath & """ -y -f image2 -ss " & inSelectTime & " -t 0.1 -s " & inImageSize & " """ & inImageFilePath & """"
                 Else
 
                     ''按照正常模式处理。保留单位后3位。
@@ -399,7 +411,7 @@ Public Class MediaConvert
                     ' becomes "C:\p\a_01.JPG". The path must be at least four characters long, or
                     ' Substring throws.
                     Dim tImageFN As String = inImageFilePath.Substring(0, inImageFilePath.Length - 4) & "_" & CStr(j).PadLeft(2, "0"c) & ".JPG"
-                    tCmd.StartInfo.Arguments = "-i """ & inFlvFilePath & """ -y -f image2 -ss " & tAvrPos & " """ & tImageFN & """"
+                    tCmd.StartInfo.Arguments = "-i """ & inFlvFilePath & """ -y -f image2 -ss " & tAvrPos & " -s " & inImageSize & " """ & tImageFN & """"
                 End If
                 Try
                     If ModuleAL.IsDebug = 1 Then
@@ -439,6 +451,8 @@ Public Class MediaConvert
         ' Reading all output before the loop below lets MPlayer finish writing; ReadToEnd returns
         ' when it closes its output.
         Dim tReturnStr As String = tCmd.StandardOutput.ReadToEnd()
+        tCmd.WaitForExit()
+        tCmd.Dispose()
         Dim cWidth As String = "0"
         Dim cHeight As String = "0"
         Dim cLength As String = "0"
