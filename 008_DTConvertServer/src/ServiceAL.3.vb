@@ -19,7 +19,7 @@ Partial Public Class ServiceAL
             DebugException("Logs", "开始转换队列", "数据库执行方法错误，请查看应用程序授权！", True)
         End Try
 
-        ' The null check and early exit happen only when IsDebug > 0.
+        ' The queue count log happens only when IsDebug > 0.
         If IsDebug > 0 Then
             Dim queueCount As Integer = 0
             If iTable IsNot Nothing Then
@@ -30,12 +30,13 @@ Partial Public Class ServiceAL
                 Exit Sub
             End If
         End If
+        If iTable Is Nothing Then Exit Sub
         Dim Rows As DataRowCollection = iTable.Rows
         For Each Row As DataRow In Rows
             If _CurrentThreadCount < MaxThread Then
                 ' The slot is taken before the lookup. Each path below must give it back, either
                 ' at the failure branch or at the end of ThreadExec.
-                _CurrentThreadCount += 1
+                System.Threading.Interlocked.Increment(_CurrentThreadCount)
                 Dim id As String = Row("ID").ToString()
                 iStr = "SELECT TOP 1  C.ID, C.ImageTime, C.Type, M.FileExt, M.NAME, M.DETAIL, M.FILENAME"
                 ' IsHD picks which list table is joined on ID2.
@@ -51,7 +52,7 @@ Partial Public Class ServiceAL
                     ExecNonQueryWithParams("Update DT_Media_Convert Set IsConverted=4 Where ID=@ID", New SqlParameter("@ID", id))
                     If IsDebug > 0 Then DebugException("Debug", "转换失败", "-- 线程" & _CurrentThreadCount & "  { " & id & " } 没有对应的表关联记录！", True, "-")
                     DebugException("Logs", "文件转换 ID: { " & id & " }", "-- 线程" & _CurrentThreadCount & " 转换失败！没有 DT_MEDIA_CONVERT 与 对应的 MEDIA_LIST 表关联记录！", True)
-                    _CurrentThreadCount -= 1
+                    System.Threading.Interlocked.Decrement(_CurrentThreadCount)
                 Else
                     Dim iModel As New HHModel()
                     iModel.ID = itb.Rows(0)("ID").ToString()
@@ -82,6 +83,7 @@ Partial Public Class ServiceAL
         ' number.
         Dim iNowThreadCount As Integer = _CurrentThreadCount
         Dim iModel As HHModel = CType(inModel, HHModel)
+        Try
         ' Status 2 marks the item as started, so the next poll's IsConverted=0 query skips it.
         ExecNonQueryWithParams("Update DT_Media_Convert Set IsConverted=2 Where ID=@ID", New SqlParameter("@ID", iModel.ID))
 
@@ -102,7 +104,7 @@ Partial Public Class ServiceAL
 
         Select Case iModel.FileExt.ToLower()
             Case ".flv"
-                File.Copy(filePath, flvPath, True)
+                If File.Exists(filePath) Then File.Copy(filePath, flvPath, True)
             Case ".rm"
                 iProvider = ConvertProviderType.Mencoder
             Case ".rmvb"
@@ -251,8 +253,16 @@ Partial Public Class ServiceAL
             If IsDebug > 0 Then DebugException("Debug", "线程" & iNowThreadCount & " 转换完成", "-- 线程" & iNowThreadCount & "  [ " & iModel.FileName & " ]  { " & iModel.ID & " } 尚有 " & _CurrentThreadCount - 1 & " 个线程转换中", True, "-")
         End If
 
-        ' Gives back the slot taken in Execute.
-        _CurrentThreadCount -= 1
+        Catch ex As Exception
+            DebugException("ERR", "文件转换错误 ID: { " & iModel.ID & " }", "捕获错误：" & ex.StackTrace, True)
+            Try
+                ExecNonQueryWithParams("Update DT_Media_Convert Set IsConverted=4 Where ID=@ID", New SqlParameter("@ID", iModel.ID))
+            Catch
+            End Try
+        Finally
+            ' Gives back the slot taken in Execute.
+            System.Threading.Interlocked.Decrement(_CurrentThreadCount)
+        End Try
     End Sub
 
     '更新非查询
