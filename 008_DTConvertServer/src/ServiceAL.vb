@@ -5,6 +5,7 @@ Imports System.Data.SqlClient
 Partial Public Class ServiceAL
     Private Shared _IsDebugWritting As Boolean = False
     Private Shared _Debug As StreamWriter = New StreamWriter(My.Application.Info.DirectoryPath & "\Format.TXT", True)
+    Private Shared ReadOnly _DebugLock As New Object()
     Private Shared _CurrentThreadCount As Integer = 0
     ''' <summary>
     ''' 调试错误到日志文件
@@ -27,9 +28,10 @@ Partial Public Class ServiceAL
             inTitleSeparator.PadRight(6, CChar(inTitleSeparator)) & " " & System.DateTime.Now.ToString() & " " & _
             inTitleSeparator.PadRight(12, CChar(inTitleSeparator))
         Try
-            SyncLock _Debug
+            SyncLock _DebugLock
                 ' The file is opened, written and closed on every call, so no log file stays open
                 ' between entries.
+                If _Debug IsNot Nothing Then _Debug.Close()
                 _Debug = New StreamWriter(iFilePath, True)
                 _Debug.WriteLine(inErrorTitle)
                 _Debug.WriteLine(inErrorStr)
