@@ -22,6 +22,7 @@ Public Class Handle_New
     ''' </summary>
     Private _Con As IContext = New VelocityContext
     Private _cache As New Cache
+    Private Shared ReadOnly _CombineLock As New Object
     'template
     Private _IndexTemp As Template = Nothing
     '模板对应的标记
@@ -58,8 +59,8 @@ Public Class Handle_New
             _IndexTemp = GetTempByName(str)
             HttpContext.Current.Cache().Insert(tempName, _IndexTemp)
         End If
-        ' The tag rows sit under the template name followed by "tags".
-        Dim tagkey As String = tempName + "tags"
+        ' The tag rows sit under the template name followed by "tags" and the system flag.
+        Dim tagkey As String = tempName + "tags" + isSysTemp.ToString()
         _TagsIndex = CType(HttpContext.Current.Cache().Item(tagkey), DataTable)
         If _TagsIndex Is Nothing Then
             _TagsIndex = BLL.Tag.Provider.Tags.GetTagByTemplateName(str, isSysTemp)
@@ -167,6 +168,7 @@ Public Class Handle_New
                 temp = "/template/combine/base_" + tempName + ".html"
                 ' The combined page is written to disk because Velocity loads templates through
                 ' the file loader.
+                SyncLock _CombineLock
                 Zenvanex.Web.Common.SaveFile(sb.ToString, temp)
                 Dim combinedTemplate As Template = Velocity.GetTemplate(temp, "utf-8")
                 If Not combinedTemplate Is Nothing Then
@@ -177,6 +179,7 @@ Public Class Handle_New
                     End If
                     Return combinedTemplate
                 End If
+                End SyncLock
 
         End Select
         Return Nothing
