@@ -67,12 +67,14 @@ Namespace Analysis.DataBind.Items
                 If sInPut.Substring(i, 1) <> sChar Then
                     sDecode &= sInPut.Substring(i, 1)
                 Else
-                    If sInPut.Length - i >= 9 Then
-                        bBuffer(0) = CByte("&H" & sInPut.Substring(i + 1, 2))
-                        bBuffer(1) = CByte("&H" & sInPut.Substring(i + 4, 2))
-                        bBuffer(2) = CByte("&H" & sInPut.Substring(i + 7, 2))
+                    If sInPut.Length - i >= 9 AndAlso sInPut.Substring(i + 3, 1) = sChar AndAlso sInPut.Substring(i + 6, 1) = sChar _
+                        AndAlso Byte.TryParse(sInPut.Substring(i + 1, 2), System.Globalization.NumberStyles.AllowHexSpecifier, System.Globalization.CultureInfo.InvariantCulture, bBuffer(0)) _
+                        AndAlso Byte.TryParse(sInPut.Substring(i + 4, 2), System.Globalization.NumberStyles.AllowHexSpecifier, System.Globalization.CultureInfo.InvariantCulture, bBuffer(1)) _
+                        AndAlso Byte.TryParse(sInPut.Substring(i + 7, 2), System.Globalization.NumberStyles.AllowHexSpecifier, System.Globalization.CultureInfo.InvariantCulture, bBuffer(2)) Then
                         sDecode &= System.Text.Encoding.UTF8.GetString(bBuffer)
                         i += 8
+                    Else
+                        sDecode &= sInPut.Substring(i, 1)
                     End If
                 End If
             Next
