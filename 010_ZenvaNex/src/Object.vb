@@ -54,15 +54,15 @@ Public Module [Object]
                         ' An empty PropertyName means the property's own name is used as the XML
                         ' name.
                         If xmlAttr.PropertyName = "" Then
-                            attr = attr & " " & prp.Name & "=""" & prp.GetValue(self).ToString & """"
+                            attr = attr & " " & prp.Name & "=""" & EscapeXmlValue(prp.GetValue(self)) & """"
                         Else
-                            attr = attr & " " & xmlAttr.PropertyName & "=""" & prp.GetValue(self).ToString & """"
+                            attr = attr & " " & xmlAttr.PropertyName & "=""" & EscapeXmlValue(prp.GetValue(self)) & """"
                         End If
                     Case XmlPropertyType.Tag
                         If xmlAttr.PropertyName = "" Then
-                            str1.AppendLine("<" & prp.Name & ">" & prp.GetValue(self).ToString & "</" & prp.Name & ">")
+                            str1.AppendLine("<" & prp.Name & ">" & EscapeXmlValue(prp.GetValue(self)) & "</" & prp.Name & ">")
                         Else
-                            str1.AppendLine("<" & xmlAttr.PropertyName & ">" & prp.GetValue(self).ToString & "</" & xmlAttr.PropertyName & ">")
+                            str1.AppendLine("<" & xmlAttr.PropertyName & ">" & EscapeXmlValue(prp.GetValue(self)) & "</" & xmlAttr.PropertyName & ">")
                         End If
                     Case XmlPropertyType.TagAttribute
                         ' Fewer than three names replaces the whole array with add/key/value. A
@@ -73,10 +73,10 @@ Public Module [Object]
                         End If
                         If xmlAttr.PropertyName = "" Then
                             str1.AppendLine("<" & tagName(0) & " " & tagName(1) & "=""" & prp.Name & """ " & _
-                                            tagName(2) & "=""" & prp.GetValue(self).ToString & """/>")
+                                            tagName(2) & "=""" & EscapeXmlValue(prp.GetValue(self)) & """/>")
                         Else
                             str1.AppendLine("<" & tagName(0) & " " & tagName(1) & "=""" & xmlAttr.PropertyName & """ " & _
-                                            tagName(2) & "=""" & prp.GetValue(self).ToString & """/>")
+                                            tagName(2) & "=""" & EscapeXmlValue(prp.GetValue(self)) & """/>")
                         End If
 
                 End Select
@@ -95,6 +95,10 @@ Public Module [Object]
         Else
             Return ""
         End If
+    End Function
+
+    Private Function EscapeXmlValue(ByVal value As Object) As String
+        Return System.Security.SecurityElement.Escape(Convert.ToString(value))
     End Function
 
 
