@@ -58,11 +58,7 @@ Partial Public Class UpdateAds
         End If
 
         Dim showtime As Int32 = 5
-        ' IsNumeric also accepts decimals. The conversion to Int32 rounds to even, so 2.5 becomes
-        ' 2 and 3.5 becomes 4.
-        If IsNumeric(txtShowTime.Text) Then
-            showtime = txtShowTime.Text
-        Else
+        If Not Integer.TryParse(txtShowTime.Text, showtime) Then
             msg = "播放时长只能为数字!"
             Return False
         End If
