@@ -83,7 +83,7 @@ Partial Public Class UpdateMediaChannels
         End If
 
         Dim iNumbers As Integer = 0
-        If (IsNumeric(txtNumber.Text)) Then
+        If IsNumeric(txtNumber.Text) AndAlso Math.Round(CDbl(txtNumber.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(txtNumber.Text)) <= Integer.MaxValue Then
             iNumbers = CInt(txtNumber.Text)
         Else
             Me.msg = "排序序号只能为数字!"
