@@ -53,7 +53,7 @@ Public Class SqlDateCollation
     Inherits SqliteFunction
     Public Overrides Function Compare(a As String, b As String) As Integer
         Dim x, y As DateTime
-        If a.Length = 23 AndAlso b.Length = 23 Then Return String.CompareOrdinal(a, b)
+        If a.Length = 23 AndAlso b.Length = 23 AndAlso a(10) = b(10) Then Return String.CompareOrdinal(a, b)
         If Dates.TryParse(a, x) AndAlso Dates.TryParse(b, y) Then Return x.CompareTo(y)
         Return String.CompareOrdinal(a, b)
     End Function
