@@ -488,7 +488,7 @@ Public Class SqlOperation
         Try
             Dim fname As String = System.Web.HttpContext.Current.Request.PhysicalApplicationPath + tempDir + "Log.txt"
             Dim sw As New StreamWriter(fname, True, System.Text.Encoding.UTF8)
-            Dim _heand As String = "---------------------------------------" & vbCrLf & "DateTime : " & DateTime.Now.ToString("yyyy-MM-dd hh:mm:ss") & vbCrLf & "Sql : "
+            Dim _heand As String = "---------------------------------------" & vbCrLf & "DateTime : " & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & vbCrLf & "Sql : "
             TxtStr = _heand & TxtStr
             TxtStr &= vbCrLf
             sw.Write(TxtStr)
