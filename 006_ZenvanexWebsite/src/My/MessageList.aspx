@@ -16,7 +16,7 @@
                 <tr>
                     <td><input type="checkbox" name="msgId" value="<%# Eval("ID") %>" /></td>
                     <td><span id="icon" runat="server"><%# IIf(Eval("IsReaded"), "已读", "未读") %></span></td>
-                    <td><a href="Message.aspx?id=<%# Eval("ID") %>"><%# Eval("Title") %></a></td>
+                    <td><a href="Message.aspx?id=<%# Eval("ID") %>"><%# Server.HtmlEncode(Eval("Title")) %></a></td>
                     <td><%# Eval("SendUserName") %></td>
                     <td><%# Eval("CreationDate") %></td>
                 </tr>
