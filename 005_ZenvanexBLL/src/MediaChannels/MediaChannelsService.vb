@@ -27,8 +27,10 @@ Namespace MediaChannels
             ' id must parse as a Guid; when no row matches, ImageUrl comes from the unloaded
             ' object.
             channel.ID = New Guid(id)
-            Provider.MediaChannelsService.Data = channel
-            If Provider.MediaChannelsService.SelectSingleInstance Then channel = Provider.MediaChannelsService.Data
+            SyncLock Provider.MediaChannelsService
+                Provider.MediaChannelsService.Data = channel
+                If Provider.MediaChannelsService.SelectSingleInstance Then channel = Provider.MediaChannelsService.Data
+            End SyncLock
 
             Return channel.ImageUrl
         End Function
@@ -75,6 +77,7 @@ Namespace MediaChannels
         Public Function UpdateFileCountByID(ByVal artID As String) As Boolean
             Dim art As MediaChannels = Provider.NewMediaChannels
             art.ID = New Guid(artID)
+            SyncLock Provider.MediaChannelsService
             Provider.MediaChannelsService.Data = art
             ' Channels keep no day, week or month counters; only FileCount, NewCount and
             ' LastUpdate change.
@@ -92,6 +95,7 @@ Namespace MediaChannels
                     Return True
                 End If
             End If
+            End SyncLock
             Return False
         End Function
 
