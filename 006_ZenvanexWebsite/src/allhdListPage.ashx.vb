@@ -51,9 +51,9 @@ Public Class allhdListPage
             ' Name is cut to its first 10 characters before quotes are replaced, so the length
             ' stays 10.
             If (dt.Rows(i).Item("Name").ToString.Length > 10) Then
-                sb.Append(dt.Rows(i).Item("Name").ToString.Substring(0, 10).Replace("""", "'"))
+                sb.Append(HttpUtility.JavaScriptStringEncode(dt.Rows(i).Item("Name").ToString.Substring(0, 10).Replace("""", "'")))
             Else
-                sb.Append(dt.Rows(i).Item("Name").ToString.Replace("""", "'"))
+                sb.Append(HttpUtility.JavaScriptStringEncode(dt.Rows(i).Item("Name").ToString.Replace("""", "'")))
             End If
             sb.Append(""",")
             sb.Append("""")

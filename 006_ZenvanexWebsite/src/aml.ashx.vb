@@ -69,7 +69,7 @@ Public Class AmlPage
             sb.Append(""":""")
             ' Double quotes in Name become single quotes so they cannot end the JSON string
             ' early.
-            sb.Append(dt.Rows(i).Item("Name").ToString.Replace("""", "'"))
+            sb.Append(HttpUtility.JavaScriptStringEncode(dt.Rows(i).Item("Name").ToString.Replace("""", "'")))
             sb.Append(""",")
             sb.Append("""")
             sb.Append(dt.Columns("UploadDate").ColumnName)

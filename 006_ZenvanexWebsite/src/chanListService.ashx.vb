@@ -71,9 +71,9 @@ Public Class ChanListPage
             ' Names are cut to 10 characters. Double quotes become single quotes so the JSON
             ' string stays closed.
             If dt.Rows(i)("Name").ToString.Length > 10 Then
-                jsonBuilder.Append(dt.Rows(i)("Name").ToString.Substring(0, 10).Replace("""", "'"))
+                jsonBuilder.Append(HttpUtility.JavaScriptStringEncode(dt.Rows(i)("Name").ToString.Substring(0, 10).Replace("""", "'")))
             Else
-                jsonBuilder.Append(dt.Rows(i)("Name").ToString.Replace("""", "'"))
+                jsonBuilder.Append(HttpUtility.JavaScriptStringEncode(dt.Rows(i)("Name").ToString.Replace("""", "'")))
             End If
             jsonBuilder.Append(""",")
 
