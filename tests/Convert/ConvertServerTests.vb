@@ -132,22 +132,25 @@ Public Class ConvertServerTests
         Assert.True(ModuleAL.LoadConfig(Path.Combine(dir, "DT_ConvertServer.Config")))
         Dim name = "clip" & Guid.NewGuid().ToString("N")
         Run("ffmpeg", "-nostdin -loglevel error -y -f lavfi -i testsrc=duration=2:size=320x240:rate=15 -f lavfi -i sine=duration=2 -shortest -c:v mpeg4 -c:a aac """ & Path.Combine(xVideoFilePath, name & ".avi") & """")
-        Dim ids = {Guid.NewGuid(), Guid.NewGuid()}
-        For i = 0 To 1
-            Sql("INSERT INTO DT_Media_Convert (ID, FileName, CurrentExt, ImageTime, IsConverted, IsHD, MediaType, Type) VALUES (@p0, @p1, '.avi', 1, 0, 0, 0, 0)", ids(i), name & i)
-            Sql("INSERT INTO DT_Media_List (ID2, Name, Detail, FileName, FileExt, IsConverted) VALUES (@p0, 'Clip', 'About it', @p1, '.avi', 0)", ids(i), If(i = 0, name, name & "-missing"))
+        ' The third is an FLV whose source is missing too: its copy must not end the thread.
+        Dim ids = {Guid.NewGuid(), Guid.NewGuid(), Guid.NewGuid()}
+        For i = 0 To 2
+            Dim ext = If(i = 2, ".flv", ".avi")
+            Sql("INSERT INTO DT_Media_Convert (ID, FileName, CurrentExt, ImageTime, IsConverted, IsHD, MediaType, Type) VALUES (@p0, @p1, @p2, 1, 0, 0, 0, 0)", ids(i), name & i, ext)
+            Sql("INSERT INTO DT_Media_List (ID2, Name, Detail, FileName, FileExt, IsConverted) VALUES (@p0, 'Clip', 'About it', @p1, @p2, 0)", ids(i), If(i = 0, name, name & "-missing"), ext)
         Next
 
         ' Polled as the service's timer does: other tests' queued rows may take the threads first.
         Dim done = Function(id As Guid) CInt(Sql("SELECT IsConverted FROM DT_Media_Convert WHERE ID=@p0", id)) >= 3
         Dim until = DateTime.Now.AddSeconds(120)
-        Do Until (done(ids(1)) AndAlso CBool(Sql("SELECT IsConverted FROM DT_Media_List WHERE ID2=@p0", ids(0)))) OrElse DateTime.Now > until
+        Do Until (done(ids(1)) AndAlso done(ids(2)) AndAlso CBool(Sql("SELECT IsConverted FROM DT_Media_List WHERE ID2=@p0", ids(0)))) OrElse DateTime.Now > until
             ServiceAL.Execute()
             Threading.Thread.Sleep(1000)
         Loop
 
         Assert.Equal(3, CInt(Sql("SELECT IsConverted FROM DT_Media_Convert WHERE ID=@p0", ids(0))))
         Assert.Equal(4, CInt(Sql("SELECT IsConverted FROM DT_Media_Convert WHERE ID=@p0", ids(1))))
+        Assert.Equal(4, CInt(Sql("SELECT IsConverted FROM DT_Media_Convert WHERE ID=@p0", ids(2))))
         Assert.True(CBool(Sql("SELECT IsConverted FROM DT_Media_List WHERE ID2=@p0", ids(0))))
         Assert.Equal(New DateTime(2000, 1, 1, 0, 0, 2), CDate(Sql("SELECT FileSize FROM DT_Media_List WHERE ID2=@p0", ids(0))))
         For Each f In {xFlvPath & name & ".flv", xImageFilePath & name & ".jpg", xImageFilePath & name & "_03.JPG",

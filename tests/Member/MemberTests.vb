@@ -42,6 +42,11 @@ Public Class MemberTests
         Assert.Equal(m.Name, SiteMember.Sql("SELECT UserName FROM DT_Media_List WHERE FileName = @p0 AND FileExt = '.mp4'", fileName))
         Assert.Equal(7, CInt(SiteMember.Sql("SELECT ImageTime FROM DT_Media_Convert WHERE FileName = @p0 AND IsConverted = 0", fileName)))
         Assert.Contains("clip<br", m.Send("/My/MyUserVideos.aspx"))
+        ' Only the owner deletes the video.
+        Dim id = SiteMember.Sql("SELECT ID FROM DT_Media_List WHERE FileName = @p0", fileName).ToString()
+        Assert.Contains("""value"":false", New SiteMember().Ajax("MyUserVideos", "DelMedia", "[" & id & "]"))
+        Assert.Contains("""value"":true", m.Ajax("MyUserVideos", "DelMedia", "[" & id & "]"))
+        Assert.Equal(0, CInt(SiteMember.Sql("SELECT COUNT(*) FROM DT_Media_List WHERE FileName = @p0", fileName)))
     End Sub
 
     <Fact>
@@ -56,6 +61,7 @@ Public Class MemberTests
         SiteMember.Sql("INSERT INTO DT_Media_List (ID2, UserName, AlbumID) VALUES (@p0, @p1, @p2)", Guid.NewGuid(), m.Name, New Guid(id))
         Assert.Contains("""value"":false", m.Ajax("MyAlbum", "DelAlm", "[""" & id & """,false]"))
         SiteMember.Sql("DELETE FROM DT_Media_List WHERE UserName = @p0", m.Name)
+        Assert.Contains("""value"":false", New SiteMember().Ajax("MyAlbum", "DelAlm", "[""" & id & """,false]"))
         Assert.Contains("""value"":true", m.Ajax("MyAlbum", "DelAlm", "[""" & id & """,false]"))
         Assert.Equal(0, CInt(SiteMember.Sql("SELECT COUNT(*) FROM DT_Media_Albums WHERE UserName = @p0", m.Name)))
     End Sub
@@ -116,6 +122,7 @@ Public Class MemberTests
         Dim id = Guid.NewGuid()
         SiteMember.Sql("INSERT INTO DT_Pack (ID, Title, Url, UserName) VALUES (@p0, 'fav', '/html/x.htm', @p1)", id, m.Name)
         Assert.Contains("/html/x.htm", m.Send("/My/MyProfile.aspx"))
+        Assert.Contains("""value"":false", New SiteMember().Ajax("MyProfile", "Delpa", "[""" & id.ToString() & """]"))
         Assert.Contains("""value"":true", m.Ajax("MyProfile", "Delpa", "[""" & id.ToString() & """]"))
         Assert.Equal(0, CInt(SiteMember.Sql("SELECT COUNT(*) FROM DT_Pack WHERE UserName = @p0", m.Name)))
     End Sub
