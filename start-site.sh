@@ -1,12 +1,12 @@
 #!/usr/bin/env bash
 # Starts the web site: the SQL stand-in (unless something already listens on its port),
-# fastcgi-mono-server4 with the site (006_ZenvanexWebsite/src) and the file server's stand-in
+# fastcgi-mono-server4 with the site (Zenvanex.Website/src) and the file server's stand-in
 # (stubs/FileServer, at /FileServer/) and nginx on 127.0.0.1:8080.
 # `bash start-site.sh stop` stops what it started. Ports: SITE_PORT, FASTCGI_PORT, SQL_PORT.
 set -uo pipefail
 cd "$(dirname "$0")"
 root=$PWD
-site=$root/006_ZenvanexWebsite/src
+site=$root/Zenvanex.Website/src
 port=${SITE_PORT:-8080}; fcgi=${FASTCGI_PORT:-9000}; sql=${SQL_PORT:-1433}
 run=${SITE_RUN:-/tmp/zenvanex-site-$port-$(echo "$root" | md5sum | cut -c1-8)}
 export MONO_IOMAP=all

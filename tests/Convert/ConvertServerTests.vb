@@ -29,7 +29,7 @@ Public Class ConvertServerTests
     ''' <summary>A folder set up the README's way: converter links, media folders, the config.</summary>
     Private Shared Function SetUp() As String
         Dim dir = TempDir()
-        Run("bash", """" & Path.Combine(RepoRoot, "008_DTConvertServer", "setup-converter.sh") & """",
+        Run("bash", """" & Path.Combine(RepoRoot, "DT_ConvertServer", "setup-converter.sh") & """",
             New Dictionary(Of String, String) From {{"EXE_DIR", dir}, {"MEDIA_DIR", Path.Combine(dir, "FileServer")}})
         Return dir
     End Function

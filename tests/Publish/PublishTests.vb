@@ -64,7 +64,7 @@ Namespace Publish
             While Not File.Exists(Path.Combine(repo, "Zenvanex.sln"))
                 repo = Path.GetDirectoryName(repo.TrimEnd(Path.DirectorySeparatorChar))
             End While
-            Dim src = Path.Combine(repo, "006_ZenvanexWebsite", "src")
+            Dim src = Path.Combine(repo, "Zenvanex.Website", "src")
             _site = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "publish-site")
             If Directory.Exists(_site) Then Directory.Delete(_site, True)
             Directory.CreateDirectory(Path.Combine(_site, "bin"))
@@ -173,7 +173,7 @@ Namespace Publish
             While Not File.Exists(Path.Combine(src, "Zenvanex.sln"))
                 src = Path.GetDirectoryName(src.TrimEnd(Path.DirectorySeparatorChar))
             End While
-            src = Path.Combine(src, "006_ZenvanexWebsite", "src")
+            src = Path.Combine(src, "Zenvanex.Website", "src")
             Dim pages = Directory.GetFiles(src, "*.aspx", SearchOption.AllDirectories).Select(Function(f) f.Substring(src.Length).Replace(Path.DirectorySeparatorChar, "/"c))
             Assert.Contains(CStr(Zenvanex.Analysis.DataBind.Items.PathCollection.MemberCenter), pages)
             Assert.Contains(Zenvanex.Analysis.DataBind.Items.PathCollection.Upload, pages)

@@ -8,7 +8,7 @@
 # stubs/FileServer), CONN_STR, DGV_URL, TIMER_SECONDS.
 set -euo pipefail
 root=$(cd "$(dirname "$0")/.." && pwd)
-exe=${EXE_DIR:-$root/008_DTConvertServer/src/bin/Debug/net48}
+exe=${EXE_DIR:-$root/DT_ConvertServer/src/bin/Debug/net48}
 media=${MEDIA_DIR:-$root/stubs/FileServer}
 conn=${CONN_STR:-Data Source=127.0.0.1,1433;Initial Catalog=Zenvanex;User ID=sa;Password=Zenvanex!2026;Encrypt=false}
 streams=$media/Medias/Uploads/streams/_definst_
@@ -17,7 +17,7 @@ ln -sfn "$(command -v ffmpeg)" "$exe/FFMPEG/FFMPEG.exe"
 ln -sfn "$(command -v mencoder)" "$exe/FFMPEG/Mencoder.exe"
 ln -sfn "$(command -v mplayer)" "$exe/FFMPEG/mplayer.exe"
 ln -sfn "$root/stubs/savMakeCommanline.sh" "$exe/Mencoder/savMakeCommanline.exe"
-ln -sfn "$root/006_ZenvanexWebsite/src" "$exe/SiteRoot/Zenvanex.Website"
+ln -sfn "$root/Zenvanex.Website/src" "$exe/SiteRoot/Zenvanex.Website"
 ln -sfn "$media" "$exe/SiteRoot/Zenvanex.ServerSite"
 cat > "$exe/DT_ConvertServer.Config" <<CONFIG
 <?xml version="1.0" encoding="utf-8"?>
