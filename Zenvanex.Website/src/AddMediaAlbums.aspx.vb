@@ -1,7 +1,7 @@
 Imports Zenvanex.BLL.MediaAlbums
 Partial Public Class AddMediaAlbums
     Inherits Zenvanex.Web.ManagePage
-    Private hdAdbumsService As MediaAlbumsService = Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer
+    Private hdAdbumsService As MediaAlbumsService = Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService
     Dim userName As String
     Dim msg As String
 
@@ -47,7 +47,7 @@ Partial Public Class AddMediaAlbums
         chan = rpdChan.SelectedValue
         ' The duplicate check is scoped to the selected channel, so the same name may exist in
         ' other channels.
-        If Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer.ExistByName(AlbName, chan, "") Then
+        If Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService.ExistByName(AlbName, chan, "") Then
             msg = "专辑名(" & AlbName & ")在频道(" & rpdChan.SelectedItem.Text & ")中已经存在!"
             Return False
         End If

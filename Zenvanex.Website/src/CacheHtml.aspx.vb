@@ -46,7 +46,7 @@ Partial Class CacheHtml
             Me.ddl_HDPlayerChannel.Items.Add(New ListItem(rowAll("Name"), rowAll("ID").ToString))
             Me.ddl_HDListChannel.Items.Add(New ListItem(rowAll("Name"), rowAll("ID").ToString))
         Next
-        Dim dtAlbums As DataTable = Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer.SelectAllInstance()
+        Dim dtAlbums As DataTable = Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService.SelectAllInstance()
         For Each dr As DataRow In dtAlbums.Rows
             Me.ddl_Album.Items.Add(New ListItem(dr("Name"), dr("ID").ToString))
         Next

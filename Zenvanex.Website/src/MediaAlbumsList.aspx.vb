@@ -7,7 +7,7 @@ Imports Ajax
 
 Partial Public Class MediaAlbumsList
     Inherits Web.ManagePage
-    Dim hdAlbumsService As MediaAlbumsService = Provider.mediaAlbusSer
+    Dim albumsService As MediaAlbumsService = Provider.MediaAlbumsService
     Dim selceWhere As Integer
 
 
@@ -17,19 +17,19 @@ Partial Public Class MediaAlbumsList
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Utility.RegisterTypeForAjax(GetType(MediaAlbumsList))
         If Not IsPostBack Then
-            HdAlbumsDateBind()
+            AlbumsDateBind()
         End If
     End Sub
 
-    Protected Sub HdAlbumsDateBind()
-        Dim hdAlbum As MediaAlbums = Provider.NewMediaAlbums
+    Protected Sub AlbumsDateBind()
+        Dim album As MediaAlbums = Provider.NewMediaAlbums
 
 
         Page2._urlPageIndexName = "page"
         Page2._pageSize = PageSize
 
 
-        hdAlbumsService.Data = hdAlbum
+        albumsService.Data = album
 
         Dim dt As DataTable
         Dim strSelectWhere As String
@@ -50,14 +50,14 @@ Partial Public Class MediaAlbumsList
             If Web.Common.q("Name").Length > 0 Then
                 '按名字查询
                 Dim wherestr As String = Web.Common.q("Name")
-                dt = hdAlbumsService.getAlbumsByUserName(CurrentPage, PageSize, PageCount, wherestr, "ID DESC")
+                dt = albumsService.getAlbumsByUserName(CurrentPage, PageSize, PageCount, wherestr, "ID DESC")
             Else
                 selceWhere = 0
-                dt = hdAlbumsService.GetPageInstance(CurrentPage, PageSize, PageCount, "ID DESC")
+                dt = albumsService.GetPageInstance(CurrentPage, PageSize, PageCount, "ID DESC")
             End If
         Else
             selceWhere = 0
-            dt = hdAlbumsService.GetPageInstance(CurrentPage, PageSize, PageCount, "ID DESC")
+            dt = albumsService.GetPageInstance(CurrentPage, PageSize, PageCount, "ID DESC")
         End If
 
         Repeater1.DataSource = dt
@@ -72,15 +72,15 @@ Partial Public Class MediaAlbumsList
         If hdID Is Nothing OrElse hdID.Length = 0 Then
             Return Convert.ToString(False)
         End If
-        Dim hdAlbums As MediaAlbums = Provider.NewMediaAlbums
+        Dim albums As MediaAlbums = Provider.NewMediaAlbums
 
-        hdAlbumsService.Data = hdAlbums
-        Return hdAlbumsService.DeletesIntance(ConvertWhereListByStrings(hdID, "ID"), True)
+        albumsService.Data = albums
+        Return albumsService.DeletesIntance(ConvertWhereListByStrings(hdID, "ID"), True)
     End Function
 
     Protected Sub ImageButton1_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ImageButton1.Click
         selceWhere = Convert.ToInt32(selectWhere.SelectedValue)
-        ' The filter is carried in the query string, where HdAlbumsDateBind reads it on the next
+        ' The filter is carried in the query string, where AlbumsDateBind reads it on the next
         ' load.
         Response.Redirect("/Management/MediaAlbums/MediaAlbumsList.aspx?selceWhere=" + selceWhere.ToString() + "&Name=" + Server.UrlEncode(txtWhere.Text))
     End Sub

@@ -66,7 +66,7 @@ Public Class MediaUpdate
     End Sub
 
     Private Sub AlbumDataBind()
-        Dim dt As DataTable = Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer.SelectAllInstance
+        Dim dt As DataTable = Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService.SelectAllInstance
 
 
         Dim ls1 As New ListItem

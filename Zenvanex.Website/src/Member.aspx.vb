@@ -2,7 +2,7 @@ Public Class Member
     Inherits Zenvanex.Web.UserPage
     Dim userSer As Zenvanex.BLL.User.Users = Zenvanex.BLL.User.Provider.Users
     Dim selectStatic As Integer = 0
-    Dim aml As Zenvanex.BLL.MediaAlbums.MediaAlbumsService = Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer
+    Dim aml As Zenvanex.BLL.MediaAlbums.MediaAlbumsService = Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService
     Dim userFriend As Zenvanex.BLL.UserFriend.UserFriends = Zenvanex.BLL.UserFriend.Provider.UserFriends
     Private _VisitedUserName As String
     Private _LoginUserName As String

@@ -7,7 +7,7 @@ Imports Zenvanex.DAL
 Imports Zenvanex.Web
 Public Class MyAlbum
     Inherits Zenvanex.Web.UserPage
-    Dim hdChanService As MediaChannelsService = Zenvanex.BLL.MediaChannels.Provider.MediaChannelsService
+    Dim chanService As MediaChannelsService = Zenvanex.BLL.MediaChannels.Provider.MediaChannelsService
     Public isHd As Boolean = False
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Ajax.Utility.RegisterTypeForAjax(GetType(MyAlbum))
@@ -38,7 +38,7 @@ Public Class MyAlbum
             DT_Data = Zenvanex.BLL.HDMediaAlbums.Provider.HDMediaAlbumsService.GetPageInstanceByWhereList(CurrentPage, 4, PageCount, whereParamList, "CreateDate DESC")
 
         Else
-            DT_Data = Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer.GetPageInstanceByWhereList(CurrentPage, 4, PageCount, whereParamList, "CreateDate DESC")
+            DT_Data = Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService.GetPageInstanceByWhereList(CurrentPage, 4, PageCount, whereParamList, "CreateDate DESC")
 
         End If
         page2.PageCount = PageCount
@@ -54,11 +54,11 @@ Public Class MyAlbum
             Zenvanex.BLL.HDMediaChannels.Provider.HDMediaChannelsService.SelectSingleInstance()
             Return hdc.Name
         End If
-        Dim hdChan As Zenvanex.BLL.MediaChannels.MediaChannels = Zenvanex.BLL.MediaChannels.Provider.NewMediaChannels
-        hdChan.ID = New Guid(id)
-        hdChanService.Data = hdChan
-        hdChanService.SelectSingleInstance()
-        Return hdChan.Name
+        Dim chan As Zenvanex.BLL.MediaChannels.MediaChannels = Zenvanex.BLL.MediaChannels.Provider.NewMediaChannels
+        chan.ID = New Guid(id)
+        chanService.Data = chan
+        chanService.SelectSingleInstance()
+        Return chan.Name
     End Function
 
     <Ajax.AjaxMethod()> _
@@ -74,7 +74,7 @@ Public Class MyAlbum
         If isHd Then
             own = Zenvanex.BLL.HDMediaAlbums.Provider.HDMediaAlbumsService.GetPageInstanceByWhereList(1, 1, PageCount, ownList, "CreateDate DESC")
         Else
-            own = Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer.GetPageInstanceByWhereList(1, 1, PageCount, ownList, "CreateDate DESC")
+            own = Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService.GetPageInstanceByWhereList(1, 1, PageCount, ownList, "CreateDate DESC")
         End If
         If own Is Nothing OrElse own.Rows.Count = 0 Then
             Return False
@@ -97,8 +97,8 @@ Public Class MyAlbum
         Else
             Dim alm As Zenvanex.BLL.MediaAlbums.MediaAlbums = Zenvanex.BLL.MediaAlbums.Provider.NewMediaAlbums
             alm.ID = New Guid(id)
-            Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer.Data = alm
-            Return Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer.DeleteInstance(True)
+            Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService.Data = alm
+            Return Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService.DeleteInstance(True)
         End If
 
     End Function

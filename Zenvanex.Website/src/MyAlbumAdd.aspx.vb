@@ -45,7 +45,7 @@ Partial Public Class MyAlbumAdd
                 End If
             End If
         Else
-            Dim tmp As MediaAlbumsService = Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer
+            Dim tmp As MediaAlbumsService = Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService
             If tmp.CreateInstance(hdAlbum) = True Then
                 Web.MsgBox.ShowAndRedirect(Page, Me.GetType, "添加成功！", "MyAlbum.aspx")
             End If
@@ -54,10 +54,10 @@ Partial Public Class MyAlbumAdd
 
     Protected Sub ChanDateBind()
 
-        Dim hdChanService As MediaChannelsService = Zenvanex.BLL.MediaChannels.Provider.MediaChannelsService
-        Dim hdChan As Zenvanex.BLL.MediaChannels.MediaChannels = Zenvanex.BLL.MediaChannels.Provider.NewMediaChannels
-        hdChanService.Data = hdChan
-        rpdChan.DataSource = hdChanService.SelectAllInstance()
+        Dim chanService As MediaChannelsService = Zenvanex.BLL.MediaChannels.Provider.MediaChannelsService
+        Dim chan As Zenvanex.BLL.MediaChannels.MediaChannels = Zenvanex.BLL.MediaChannels.Provider.NewMediaChannels
+        chanService.Data = chan
+        rpdChan.DataSource = chanService.SelectAllInstance()
         rpdChan.DataTextField = "Name"
         rpdChan.DataValueField = "ID"
         rpdChan.DataBind()
@@ -76,19 +76,19 @@ Partial Public Class MyAlbumAdd
 
     Private Sub chkIsHD_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkIsHD.CheckedChanged
         If chkIsHD.Checked Then
-            Dim hdChanService As HDMediaChannelsService = Zenvanex.BLL.HDMediaChannels.Provider.HDMediaChannelsService
-            Dim hdChan As Zenvanex.BLL.HDMediaChannels.HDMediaChannels = Zenvanex.BLL.HDMediaChannels.Provider.NewHDMediaChannels
-            hdChanService.Data = hdChan
-            rpdChan.DataSource = hdChanService.SelectAllInstance()
+            Dim chanService As HDMediaChannelsService = Zenvanex.BLL.HDMediaChannels.Provider.HDMediaChannelsService
+            Dim chan As Zenvanex.BLL.HDMediaChannels.HDMediaChannels = Zenvanex.BLL.HDMediaChannels.Provider.NewHDMediaChannels
+            chanService.Data = chan
+            rpdChan.DataSource = chanService.SelectAllInstance()
             rpdChan.DataTextField = "Name"
             rpdChan.DataValueField = "ID"
             rpdChan.DataBind()
 
         Else
-            Dim hdChanService As MediaChannelsService = Zenvanex.BLL.MediaChannels.Provider.MediaChannelsService
-            Dim hdChan As Zenvanex.BLL.MediaChannels.MediaChannels = Zenvanex.BLL.MediaChannels.Provider.NewMediaChannels
-            hdChanService.Data = hdChan
-            rpdChan.DataSource = hdChanService.SelectAllInstance()
+            Dim chanService As MediaChannelsService = Zenvanex.BLL.MediaChannels.Provider.MediaChannelsService
+            Dim chan As Zenvanex.BLL.MediaChannels.MediaChannels = Zenvanex.BLL.MediaChannels.Provider.NewMediaChannels
+            chanService.Data = chan
+            rpdChan.DataSource = chanService.SelectAllInstance()
             rpdChan.DataTextField = "Name"
             rpdChan.DataValueField = "ID"
             rpdChan.DataBind()

@@ -79,7 +79,7 @@ Partial Public Class MyAlbumUpdate
                 rpdChan.Value = data.ChannelID.ToString
             End If
         Else
-            Dim ser As Zenvanex.BLL.MediaAlbums.MediaAlbumsService = Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer
+            Dim ser As Zenvanex.BLL.MediaAlbums.MediaAlbumsService = Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService
             Dim data As Zenvanex.BLL.MediaAlbums.MediaAlbums = Zenvanex.BLL.MediaAlbums.Provider.NewMediaAlbums()
             data.ID = hdId
             ser.Data = data
@@ -113,7 +113,7 @@ Partial Public Class MyAlbumUpdate
             End If
         Else
             Dim cData As Zenvanex.BLL.MediaAlbums.IMediaAlbums = Zenvanex.BLL.MediaAlbums.Provider.NewMediaAlbums()
-            Dim cService As Zenvanex.BLL.MediaAlbums.MediaAlbumsService = Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer
+            Dim cService As Zenvanex.BLL.MediaAlbums.MediaAlbumsService = Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService
             cData.ID = New Guid(Page.Request.QueryString("id"))
             cService.Data = cData
             If cService.SelectSingleInstance() Then

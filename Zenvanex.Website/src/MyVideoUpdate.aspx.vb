@@ -16,7 +16,7 @@ Public Class MyVideoUpdate
     End Sub
     Private Sub AlbumDataBind()
         '专辑模块
-        Dim dt As Data.DataTable = BLL.MediaAlbums.Provider.mediaAlbusSer.SelectAllInstance()
+        Dim dt As Data.DataTable = BLL.MediaAlbums.Provider.MediaAlbumsService.SelectAllInstance()
         Dim lt As New System.Web.UI.WebControls.ListItem()
         lt.Text = "不选择专辑"
         lt.Value = "00000000-0000-0000-0000-000000000000"

@@ -6,7 +6,7 @@ Imports Zenvanex.DALFactory
 Imports Ajax
 Partial Public Class UpdateMediaAlbums
     Inherits Web.ManagePage
-    Dim hdAlbumsService As MediaAlbumsService = Provider.mediaAlbusSer
+    Dim hdAlbumsService As MediaAlbumsService = Provider.MediaAlbumsService
     Dim albumID As String
     Dim hdAlbum As MediaAlbums
     Dim userName As String
@@ -91,7 +91,7 @@ Partial Public Class UpdateMediaAlbums
         Dim chanID As String = rpdChan.SelectedValue
         ' The name must be unique within the chosen channel. The current album's id is passed with
         ' the check.
-        If Provider.mediaAlbusSer.ExistByName(albName, chanID, albumID) Then
+        If Provider.MediaAlbumsService.ExistByName(albName, chanID, albumID) Then
             msg = "专辑名(" + albName + ")在频道(" + rpdChan.SelectedItem.Text + ")中已经存在!"
             Return False
         End If

@@ -81,7 +81,7 @@ Partial Public Class Upload2
         Else
 
 
-            Dim dt = Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer.SelectAllInstance
+            Dim dt = Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService.SelectAllInstance
             Dim item As New ListItem
             item.Text = "不选择专辑"
             item.Value = Guid.Empty.ToString

@@ -54,7 +54,7 @@ Partial Public Class User
 
         listParam.Add(where1)
 
-        count = BLL.MediaAlbums.Provider.mediaAlbusSer.GetCount(listParam)
+        count = BLL.MediaAlbums.Provider.MediaAlbumsService.GetCount(listParam)
 
         Return count
     End Function

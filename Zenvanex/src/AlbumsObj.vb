@@ -4,7 +4,7 @@ Imports Microsoft.VisualBasic
 ''' and returns the service result as is.
 ''' </summary>
 Public Class AlbumsObj
-    Dim aml As Zenvanex.BLL.MediaAlbums.MediaAlbumsService = Zenvanex.BLL.MediaAlbums.Provider.mediaAlbusSer
+    Dim aml As Zenvanex.BLL.MediaAlbums.MediaAlbumsService = Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService
     ''' <summary>
     ''' PageCount is ByRef, so the page count the service writes reaches the caller.
     ''' </summary>

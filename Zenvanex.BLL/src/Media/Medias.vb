@@ -321,7 +321,7 @@ Namespace Media
                 ' The album total and the daily play count change only after the media row saves.
                 ' If the save fails, neither runs and the result is False.
                 If UpdateInstance(True) Then
-                    MediaAlbums.Provider.mediaAlbusSer.UpdateTotalViewByID(_media.AlbumID.ToString())
+                    MediaAlbums.Provider.MediaAlbumsService.UpdateTotalViewByID(_media.AlbumID.ToString())
                     DTCount.Provider.CountService.UpdatePlayerCount(DateTime.Now)
                     Return True
                 End If
@@ -630,7 +630,7 @@ Namespace Media
             ' The album and channel file counts, the user's media count, the daily upload count
             ' and the log entry change only when the insert affects at least one row.
             If sqlResult Then
-                MediaAlbums.Provider.mediaAlbusSer.UpdateFileCountByID(mediaInfo.AlbumID.ToString)
+                MediaAlbums.Provider.MediaAlbumsService.UpdateFileCountByID(mediaInfo.AlbumID.ToString)
                 MediaChannels.Provider.MediaChannelsService.UpdateFileCountByID(mediaInfo.ChannelID.ToString)
                 UserData.Provider.UserDatas.UpdateMedaiCountByUser(mediaInfo.UserName)
                 DTCount.Provider.CountService.UpdateUploadCount(DateTime.Now)

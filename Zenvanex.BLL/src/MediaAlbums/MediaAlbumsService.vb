@@ -108,8 +108,8 @@ Namespace MediaAlbums
             ' id must be a Guid string, or New Guid throws before any lookup; when no row matches,
             ' the unloaded object's ImageUrl is returned.
             album.ID = New Guid(id)
-            Provider.mediaAlbusSer.Data = album
-            If Provider.mediaAlbusSer.SelectSingleInstance Then album = Provider.mediaAlbusSer.Data
+            Provider.MediaAlbumsService.Data = album
+            If Provider.MediaAlbumsService.SelectSingleInstance Then album = Provider.MediaAlbumsService.Data
             Return album.ImageUrl
         End Function
 
@@ -117,7 +117,7 @@ Namespace MediaAlbums
         Public Function UpdateTotalViewByID(ByVal artID As String) As Boolean
             Dim art As MediaAlbums = Provider.NewMediaAlbums
             art.ID = New Guid(artID)
-            Provider.mediaAlbusSer.Data = art
+            Provider.MediaAlbumsService.Data = art
             If SelectSingleInstance() Then
 
                 ' Counters are Integer, and VB checks overflow by default, so incrementing past
@@ -135,7 +135,7 @@ Namespace MediaAlbums
         Public Function UpdateFileCountByID(ByVal artID As String) As Boolean
             Dim art As MediaAlbums = Provider.NewMediaAlbums
             art.ID = New Guid(artID)
-            Provider.mediaAlbusSer.Data = art
+            Provider.MediaAlbumsService.Data = art
             If SelectSingleInstance() Then
                 ''''''''''''''' 更新今日访问数
                 Dim lastdate As Date

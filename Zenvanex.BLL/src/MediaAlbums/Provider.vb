@@ -14,7 +14,7 @@ Public Class Provider
     ''' Shared accessor used by GetImgUrl and the counter methods; resolved through GetInstance
     ''' under the key "MediaAlbumsService".
     ''' </summary>
-    Public Shared ReadOnly Property mediaAlbusSer() As MediaAlbumsService
+    Public Shared ReadOnly Property MediaAlbumsService() As MediaAlbumsService
         Get
             Return _Instance.GetInstance(Of MediaAlbumsService)("MediaAlbumsService")
         End Get

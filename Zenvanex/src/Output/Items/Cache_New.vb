@@ -282,7 +282,7 @@ Namespace Output.Items
 
                 Case TemplateType.专辑
                     dtHelper.SysTag = New Analysis.DataBind.Items.Albums
-                    Dim listCnt As Integer = BLL.MediaAlbums.Provider.mediaAlbusSer.GetPageCount(dtHelper.SysTag.PageSize)
+                    Dim listCnt As Integer = BLL.MediaAlbums.Provider.MediaAlbumsService.GetPageCount(dtHelper.SysTag.PageSize)
                     If listCnt <= 0 Then
                         listCountPage = 1
                     Else
@@ -609,7 +609,7 @@ Namespace Output.Items
                 Case TemplateType.专辑视频列表
                     Select Case multiType
                         Case CacheType.All
-                            table = BLL.MediaAlbums.Provider.mediaAlbusSer.SelectAllInstance
+                            table = BLL.MediaAlbums.Provider.MediaAlbumsService.SelectAllInstance
                     End Select
                 Case TemplateType.高清专辑视频列表
                     Select Case multiType

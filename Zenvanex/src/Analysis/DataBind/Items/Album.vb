@@ -33,7 +33,7 @@ Public Class Album
             Case "AlbumTop1"
                 Dim mediaAlbum As MediaAlbums.MediaAlbums = CType(MediaAlbums.Provider.NewMediaAlbums(), MediaAlbums.MediaAlbums)
                 mediaAlbum.ID = New Guid(Me.ID)
-                With MediaAlbums.Provider.mediaAlbusSer
+                With MediaAlbums.Provider.MediaAlbumsService
                     .Data = mediaAlbum
                     .SelectSingleInstance()
                     mediaAlbum = .Data

@@ -26,11 +26,11 @@ Public Class Albums
                 End Select
 
                 ' List and count both use PageSize, so every counted page has albums to show.
-                Return MediaAlbums.Provider.mediaAlbusSer.GetPageInstance(Page, PageSize, RecordCount, order)
+                Return MediaAlbums.Provider.MediaAlbumsService.GetPageInstance(Page, PageSize, RecordCount, order)
             Case "ListPageIndex"
                 Return Page
             Case "ListPageCount"
-                Return MediaAlbums.Provider.mediaAlbusSer.GetPageCount(PageSize, Nothing)
+                Return MediaAlbums.Provider.MediaAlbumsService.GetPageCount(PageSize, Nothing)
         End Select
         Return ""
     End Function
