@@ -128,29 +128,28 @@ Namespace HDMediaAlbums
             conItem.ID = New Guid(artID)
             Provider.HDMediaAlbumsService.Data = conItem
             If Me.SelectSingleInstance Then
-                ' now holds the stored last update time, not the current time.
-                Dim now As Date = conItem.LastUpdate
+                Dim lastUpdate As Date = conItem.LastUpdate
                 Dim today As Date = DateAndTime.Now
                 ' On a new day the old today count moves to YestodayUpdate if the last update was
                 ' yesterday; otherwise YestodayUpdate becomes 0.
-                If now.Date = today.Date Then
+                If lastUpdate.Date = today.Date Then
                     conItem.TodayUpdate += 1
                 Else
-                    conItem.YestodayUpdate = IIf(now.Date = today.Date.AddDays(-1), conItem.TodayUpdate, 0)
+                    conItem.YestodayUpdate = IIf(lastUpdate.Date = today.Date.AddDays(-1), conItem.TodayUpdate, 0)
                     conItem.TodayUpdate = 1
                 End If
                 ' DayOfWeek formatted with "d" gives its number, Sunday 0 to Saturday 6. On
                 ' Wednesday (3) firstDay is today minus 2 days, the Monday. Sunday (0) counts as 7,
                 ' so firstDay is the Monday before it, at midnight, as the last update's date is.
-                Dim sun As Integer = today.DayOfWeek.ToString("d")
-                If sun = 0 Then sun = 7
-                Dim firstDay As Date = today.Date.AddDays(1 - sun)
-                Dim suba As TimeSpan = now.Date.Subtract(firstDay)
+                Dim dayNumber As Integer = today.DayOfWeek.ToString("d")
+                If dayNumber = 0 Then dayNumber = 7
+                Dim firstDay As Date = today.Date.AddDays(1 - dayNumber)
+                Dim sinceFirstDay As TimeSpan = lastUpdate.Date.Subtract(firstDay)
                 ' The week count goes on only if the last update lies 0 to 6 whole days after
                 ' firstDay; otherwise it restarts at 1.
-                conItem.WeekUpdate = IIf(suba.Days < 7 And suba.Days > -1, conItem.WeekUpdate + 1, 1)
+                conItem.WeekUpdate = IIf(sinceFirstDay.Days < 7 And sinceFirstDay.Days > -1, conItem.WeekUpdate + 1, 1)
                 ' Same year and month as the last update; otherwise the month count restarts at 1.
-                conItem.MonthUpdate = IIf(now.Year = today.Year And now.Month = today.Month, conItem.MonthUpdate + 1, 1)
+                conItem.MonthUpdate = IIf(lastUpdate.Year = today.Year And lastUpdate.Month = today.Month, conItem.MonthUpdate + 1, 1)
                 conItem.NewCount += 1
 
                 '新增加图片总数

@@ -157,20 +157,20 @@ Namespace MediaAlbums
 
                 End If
                 ''''''''''''计算周更新
-                Dim today As Integer
-                Dim Allday As Date
+                Dim daysSinceMonday As Integer
+                Dim firstDay As Date
                 ' ToString("d") on a DayOfWeek gives its number, Sunday 0 to Saturday 6; shifted so
-                ' today counts days since Monday, 0 to 6. On a Wednesday, today is 2, so Allday is
+                ' daysSinceMonday runs 0 to 6. On a Wednesday it is 2, so firstDay is
                 ' midnight of the Monday two days earlier.
-                today = (CInt(nowDate.DayOfWeek.ToString("d")) + 6) Mod 7
-                Allday = nowDate.Date.AddDays(-today)
-                Dim mydy As TimeSpan
-                mydy = lastdate.Date.Subtract(Allday)
+                daysSinceMonday = (CInt(nowDate.DayOfWeek.ToString("d")) + 6) Mod 7
+                firstDay = nowDate.Date.AddDays(-daysSinceMonday)
+                Dim sinceFirstDay As TimeSpan
+                sinceFirstDay = lastdate.Date.Subtract(firstDay)
 
-                ' It is the same week when the last update lies 0 to 6 whole days after Allday;
+                ' It is the same week when the last update lies 0 to 6 whole days after firstDay;
                 ' otherwise the week count restarts at 1. IIf evaluates both arguments, which has
                 ' no side effect here.
-                art.WeekUpdate = IIf(mydy.Days < 7 And mydy.Days > -1, art.WeekUpdate + 1, 1)
+                art.WeekUpdate = IIf(sinceFirstDay.Days < 7 And sinceFirstDay.Days > -1, art.WeekUpdate + 1, 1)
 
                 ' The month count continues only when both year and month match, so the same month
                 ' in another year also resets it.
