@@ -79,9 +79,7 @@ Public Class Common
     Public Shared Function ReadFile(ByVal tempDir As String) As String
         Try
             Using sr As New StreamReader(HttpContext.Current.Request.PhysicalApplicationPath + tempDir, Encoding.UTF8)
-                Dim str As String = sr.ReadToEnd()
-                sr.Close()
-                Return str
+                Return sr.ReadToEnd()
             End Using
         Catch ex As Exception
             Throw ex
@@ -95,7 +93,6 @@ Public Class Common
         Try
             Using sw As New StreamWriter(HttpContext.Current.Request.PhysicalApplicationPath + tempDir, False, Encoding.UTF8)
                 sw.Write(TxtStr)
-                sw.Close()
             End Using
         Catch ex As Exception
             Throw ex

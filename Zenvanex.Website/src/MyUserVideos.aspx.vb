@@ -45,7 +45,6 @@ Public Class MyUserVideos
         If Not Zenvanex.BLL.Media.Provider.Medias.SelectSingleInstance OrElse mediaData.UserName <> userName Then
             Return False
         End If
-        Zenvanex.BLL.Media.Provider.Medias.Data = mediaData
         Return Zenvanex.BLL.Media.Provider.Medias.DeleteInstance(True)
     End Function
     <Ajax.AjaxMethod()> _

@@ -398,10 +398,6 @@ Public Class UsersInRoles
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function ExistRoleByRoleName(ByVal RoleName As String) As Boolean
-        Dim arr As New ArrayList
-        Dim para As New DAL.SqlWhereParam("RoleName", RoleName, DAL.SqlWhereType.Equal, DAL.LogicType.And)
-        arr.Add(para)
-
         Return Provider.Roles.ExistRoleByRoleName(RoleName)
     End Function
 #End Region
