@@ -70,13 +70,7 @@ Public Class MyAlbum
         Dim ownList As New ArrayList
         ownList.Add(New SqlWhereParam("ID", id))
         ownList.Add(New SqlWhereParam("UserName", userName, SqlWhereType.Equal, LogicType.And))
-        Dim own As DataTable
-        If isHd Then
-            own = Zenvanex.BLL.HDMediaAlbums.Provider.HDMediaAlbumsService.GetPageInstanceByWhereList(1, 1, PageCount, ownList, "CreateDate DESC")
-        Else
-            own = Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService.GetPageInstanceByWhereList(1, 1, PageCount, ownList, "CreateDate DESC")
-        End If
-        If own Is Nothing OrElse own.Rows.Count = 0 Then
+        If If(isHd, Zenvanex.BLL.HDMediaAlbums.Provider.HDMediaAlbumsService.GetCount(ownList), Zenvanex.BLL.MediaAlbums.Provider.MediaAlbumsService.GetCount(ownList)) = 0 Then
             Return False
         End If
 

@@ -41,9 +41,7 @@ Public Class MyProfile
         Dim ownList As New ArrayList
         ownList.Add(New Zenvanex.DAL.SqlWhereParam("ID", pac.ID, Zenvanex.DAL.SqlWhereType.Equal, Zenvanex.DAL.LogicType.None))
         ownList.Add(New Zenvanex.DAL.SqlWhereParam("UserName", userName, Zenvanex.DAL.SqlWhereType.Equal, Zenvanex.DAL.LogicType.And))
-        PageCount = 0
-        Zenvanex.BLL.Pack.Provider.Packs.GetPageInstanceByWhereList(1, 1, PageCount, ownList, "CreationDate DESC")
-        If Not PageCount > 0 Then Return False
+        If Zenvanex.BLL.Pack.Provider.Packs.GetCount(ownList) = 0 Then Return False
         Zenvanex.BLL.Pack.Provider.Packs.Data = pac
         Return Zenvanex.BLL.Pack.Provider.Packs.DeleteInstance(True)
     End Function
