@@ -99,10 +99,7 @@ Public Class MediaConvert
                 Loop
             Catch ex As Exception
                 ErrorStr = ex.Message
-                Try
-                    If Not tCmd.HasExited Then tCmd.Kill()
-                Catch
-                End Try
+                KillRunning(tCmd)
                 Return False
             Finally
                 tCmd.Dispose()
@@ -181,10 +178,7 @@ Public Class MediaConvert
                 Loop
             Catch ex As Exception
                 ErrorStr = ex.Message
-                Try
-                    If Not tCmd.HasExited Then tCmd.Kill()
-                Catch
-                End Try
+                KillRunning(tCmd)
                 Return False
             Finally
                 tCmd.Dispose()
@@ -241,10 +235,7 @@ Public Class MediaConvert
             Loop
         Catch ex As Exception
             ErrorStr = ex.Message
-            Try
-                If Not tCmd.HasExited Then tCmd.Kill()
-            Catch
-            End Try
+            KillRunning(tCmd)
             Return False
         Finally
             tCmd.Dispose()
@@ -311,10 +302,7 @@ Public Class MediaConvert
             Loop
         Catch ex As Exception
             ErrorStr = ex.Message
-            Try
-                If Not tCmd.HasExited Then tCmd.Kill()
-            Catch
-            End Try
+            KillRunning(tCmd)
             Return False
         Finally
             tCmd.Dispose()
@@ -358,12 +346,7 @@ Public Class MediaConvert
             ErrorStr = ex.Message
             Return False
         Finally
-            ' Kill throws if the process never started or has already exited, so that error is
-            ' swallowed here.
-            Try
-                If Not tCmd.HasExited Then tCmd.Kill()
-            Catch
-            End Try
+            KillRunning(tCmd)
             tCmd.Dispose()
         End Try
         Return True
@@ -434,6 +417,17 @@ Public Class MediaConvert
         End If
         Return True
     End Function
+
+    ''' <summary>
+    ''' Kills the process if it still runs. Kill throws if the process never started or has already
+    ''' exited, so that error is swallowed here.
+    ''' </summary>
+    Private Shared Sub KillRunning(ByVal tCmd As Process)
+        Try
+            If Not tCmd.HasExited Then tCmd.Kill()
+        Catch
+        End Try
+    End Sub
 
     Public Shared Function GetMediaInfo(ByVal inMediaFilePath As String) As MediaInfo
         Dim tCmd As New Process
