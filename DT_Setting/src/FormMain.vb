@@ -66,13 +66,13 @@ Public Class FormMain
 
             xmlWriter.WriteComment(" 服务轮询间隔时间（单位：秒） ")
             xmlWriter.WriteStartElement("add")
-            ' WriteRaw does no escaping. A key or value containing a double quote, & or < produces
-            ' a file that XmlDocument.Load rejects, so values here must avoid those characters.
+            ' Keys are written raw; the text box values go through WriteString, which escapes a
+            ' double quote, & or <, so XmlDocument.Load reads them back as typed.
             xmlWriter.WriteStartAttribute("key", String.Empty)
             xmlWriter.WriteRaw("TimerInterval")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_TimerInterval.Text)
+            xmlWriter.WriteString(Txt_TimerInterval.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -82,7 +82,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("MaxThread")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_MaxThread.Text)
+            xmlWriter.WriteString(Txt_MaxThread.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -108,7 +108,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("ConnStr")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_ConnStr.Text)
+            xmlWriter.WriteString(Txt_ConnStr.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -118,7 +118,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("VideoFilePath")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_VideoFilePath.Text)
+            xmlWriter.WriteString(Txt_VideoFilePath.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -128,7 +128,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("ImageFilePath")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_ImageFilePath.Text)
+            xmlWriter.WriteString(Txt_ImageFilePath.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -138,7 +138,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("ConvertProviderPath")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_ConvertProviderPath.Text)
+            xmlWriter.WriteString(Txt_ConvertProviderPath.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -150,7 +150,7 @@ Public Class FormMain
             xmlWriter.WriteStartAttribute("value", String.Empty)
             ' This text box is hidden in the designer but is still loaded and written back, so its
             ' value passes through unchanged.
-            xmlWriter.WriteRaw(Txt_DgvConvertProviderPath.Text)
+            xmlWriter.WriteString(Txt_DgvConvertProviderPath.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -160,7 +160,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("FlvPath")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_FlvPath.Text)
+            xmlWriter.WriteString(Txt_FlvPath.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -170,7 +170,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("3gpPath")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_3gpPath.Text)
+            xmlWriter.WriteString(Txt_3gpPath.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -180,7 +180,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("DgvPath")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_DgvPath.Text)
+            xmlWriter.WriteString(Txt_DgvPath.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -190,7 +190,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("DgpPath")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_DgpPath.Text)
+            xmlWriter.WriteString(Txt_DgpPath.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -200,7 +200,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("MP4Path")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_MP4Path.Text)
+            xmlWriter.WriteString(Txt_MP4Path.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -210,7 +210,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("DgvUrl")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_DgvUrl.Text)
+            xmlWriter.WriteString(Txt_DgvUrl.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -264,7 +264,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("ImageCount")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_ImageCount.Text)
+            xmlWriter.WriteString(Txt_ImageCount.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -274,7 +274,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("FlvMeidaInfo")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_FlvMeidaInfo.Text)
+            xmlWriter.WriteString(Txt_FlvMeidaInfo.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -284,7 +284,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("3gpMeidaInfo")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_3gpMeidaInfo.Text)
+            xmlWriter.WriteString(Txt_3gpMeidaInfo.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -294,7 +294,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("HD_FlvMeidaInfo")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_HD_FlvMeidaInfo.Text)
+            xmlWriter.WriteString(Txt_HD_FlvMeidaInfo.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 
@@ -304,7 +304,7 @@ Public Class FormMain
             xmlWriter.WriteRaw("HD_3gpMeidaInfo")
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteStartAttribute("value", String.Empty)
-            xmlWriter.WriteRaw(Txt_HD_3gpMeidaInfo.Text)
+            xmlWriter.WriteString(Txt_HD_3gpMeidaInfo.Text)
             xmlWriter.WriteEndAttribute()
             xmlWriter.WriteEndElement()
 

@@ -163,9 +163,10 @@ Public Class SqlOperation
                 For Each obj In inParameters.Params
                     Dim Param As SqlParam = obj
                     If Param.FunType = SqlFunType.EXEC Then
-                        cmd.Parameters.Add(New SqlParameter(Param.Name, Param.Value))
+                        cmd.Parameters.Add(New SqlParameter(Param.Name, Param.Value) With {.Direction = ParameterDirection.InputOutput})
                     End If
                 Next
+                cmd.Parameters.Add(New SqlParameter("@ReturnValue", SqlDbType.Int) With {.Direction = ParameterDirection.ReturnValue})
                 sqlconn.Open()
                 cmd.ExecuteNonQuery()
                 Dim ParamValueIndex As Integer = cmd.Parameters.Count - 1
@@ -197,7 +198,7 @@ Public Class SqlOperation
                 For Each obj In inOutParameters.Params
                     Dim Param As SqlParam = obj
                     If Param.FunType = SqlFunType.EXEC Then
-                        cmd.Parameters.Add(New SqlParameter(Param.Name, Param.Value))
+                        cmd.Parameters.Add(New SqlParameter(Param.Name, Param.Value) With {.Direction = ParameterDirection.InputOutput})
                     End If
                 Next
                 sqlconn.Open()

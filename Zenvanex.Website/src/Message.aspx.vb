@@ -18,7 +18,7 @@ Public Class Message
         _msg = Zenvanex.BLL.Message.Provider.NewMessage
         _msg.ID = New Guid(_id)
         Zenvanex.BLL.Message.Provider.Messages.Data = _msg
-        If Zenvanex.BLL.Message.Provider.Messages.SelectSingleInstance Then
+        If Zenvanex.BLL.Message.Provider.Messages.SelectSingleInstance AndAlso String.Equals(_msg.ReceiveUserName, If(__AdminDebug, __AdminName, User.Identity.Name), StringComparison.OrdinalIgnoreCase) Then
             _msg = Zenvanex.BLL.Message.Provider.Messages.Data
         Else
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType(), "查询失败！")
@@ -57,7 +57,7 @@ Public Class Message
         _msg = Zenvanex.BLL.Message.Provider.NewMessage
         _msg.ID = New Guid(_id)
         Zenvanex.BLL.Message.Provider.Messages.Data = _msg
-        If Zenvanex.BLL.Message.Provider.Messages.DeleteInstance(True) Then
+        If Zenvanex.BLL.Message.Provider.Messages.SelectSingleInstance AndAlso String.Equals(_msg.ReceiveUserName, If(__AdminDebug, __AdminName, User.Identity.Name), StringComparison.OrdinalIgnoreCase) AndAlso Zenvanex.BLL.Message.Provider.Messages.DeleteInstance(True) Then
             Zenvanex.Web.MsgBox.ShowAndRedirect(Page, Me.GetType(), "删除成功！", "MessageList.aspx")
             Return
         End If

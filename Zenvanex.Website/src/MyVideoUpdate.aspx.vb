@@ -69,7 +69,7 @@ Public Class MyVideoUpdate
             mv.ID = CInt(Web.Common.q("id"))
             mv.ID = mv.ID
             Provider.Medias.Data = mv
-            If Provider.Medias.SelectSingleInstance() Then
+            If Provider.Medias.SelectSingleInstance() AndAlso String.Equals(mv.UserName, name, StringComparison.OrdinalIgnoreCase) Then
                 mv.ChannelID = New Guid(channalid.Items(channalid.SelectedIndex).Value)
                 mv.Detail = videoDetail.Value
                 mv.Download = ifUpload.Checked

@@ -71,7 +71,7 @@ Public Class PlayerHandler
                         msg = Media.Provider.Medias.Tread(id)
                     Case "collect"
                         Dim url As String = Request.Params("url")
-                        Dim userName As String = Request.Params("username")
+                        Dim userName As String = User.Identity.Name
                         Dim mediaItem As Media.Media = Media.Provider.Medias.GetMediaById(id)
                         Dim packItem As Pack.Pack = Pack.Provider.NewPack()
                         packItem.UserName = userName
@@ -94,7 +94,7 @@ Public Class PlayerHandler
                             Media.Provider.Medias.UpdatePackCountByID2(mediaItem.ID2.ToString)
                         End If
                     Case "friend"
-                        Dim userName As String = Request.Params("username")
+                        Dim userName As String = User.Identity.Name
                         Dim mediaItem As Media.Media = Media.Provider.Medias.GetMediaById(id)
                         If userName = mediaItem.UserName Then
                             Return "您不能添加自己为好友!"
@@ -121,7 +121,7 @@ Public Class PlayerHandler
                         Return jsonArray.ToString()
                     Case "point"
                         Dim count As Integer = Request.Params("val")
-                        Dim userName As String = Request.Params("username")
+                        Dim userName As String = User.Identity.Name
                         Dim visit As VisitIPList.IVisitIPList = VisitIPList.Provider.NewVisitIPList()
                         visit.UserName = userName
                         visit.IPAddress = Me.Request.UserHostAddress
@@ -144,7 +144,7 @@ Public Class PlayerHandler
                         msg = HDMedia.Provider.HDMedias.Tread(id)
                     Case "collect"
                         Dim url As String = Request.Params("url")
-                        Dim userName As String = Request.Params("username")
+                        Dim userName As String = User.Identity.Name
                         Dim mediaItem As HDMedia.HDMedia = HDMedia.Provider.HDMedias.GetMediaById(id)
                         Dim packItem As Pack.Pack = Pack.Provider.NewPack()
                         packItem.UserName = userName
@@ -167,7 +167,7 @@ Public Class PlayerHandler
                             HDMedia.Provider.HDMedias.UpdatePackCountByID2(mediaItem.ID2.ToString)
                         End If
                     Case "friend"
-                        Dim userName As String = Request.Params("username")
+                        Dim userName As String = User.Identity.Name
                         Dim mediaItem As HDMedia.HDMedia = HDMedia.Provider.HDMedias.GetMediaById(id)
                         If userName = mediaItem.UserName Then
                             Return "您不能添加自己为好友!"
@@ -194,7 +194,7 @@ Public Class PlayerHandler
                         Return jsonArray.ToString()
                     Case "point"
                         Dim count As Integer = Request.Params("val")
-                        Dim userName As String = Request.Params("username")
+                        Dim userName As String = User.Identity.Name
                         Dim visit As VisitIPList.IVisitIPList = VisitIPList.Provider.NewVisitIPList()
                         visit.UserName = userName
                         visit.IPAddress = Me.Request.UserHostAddress

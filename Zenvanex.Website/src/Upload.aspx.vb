@@ -42,6 +42,11 @@ Public Class Upload
         Dim savedName As String = ""
         Try
             savedName = Path.GetFileName(fileDate.FileName)
+            ' Only the site's upload types, and only inside ~/Uploads/ ("\" is a separator here too).
+            Dim target As String = Path.GetFullPath((fileName + savedName).Replace("\"c, Path.DirectorySeparatorChar))
+            If Not target.StartsWith(Path.GetFullPath(Server.MapPath("~/Uploads/")), StringComparison.OrdinalIgnoreCase) OrElse Array.IndexOf(".gif .jpg .png .wmv .wm .wma .wav .asf .asx .3gp .mp3 .mp4 .m4v .rm .ra .rmvb .ram .mpg .mpeg .mpe .vob .mov .avi .flv".Split(" "c), Path.GetExtension(target).ToLower()) = -1 Then
+                Throw New ArgumentException("folder or type not allowed: " + target)
+            End If
             If Not Directory.Exists(fileName) Then
                 Directory.CreateDirectory(fileName)
             End If

@@ -273,6 +273,7 @@ Partial Public Class Upload2
             BLL.User.Provider.Users.UpdatePointByUserName(mediaFinal.UserName, point)
 
         Next
+        If Not suc Then GoTo 出错
 
         If hdUpload Then
             suc = pk.CacheHtmlSingle(Output.Items.TemplateType.HD_Index)

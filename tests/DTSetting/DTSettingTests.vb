@@ -54,7 +54,8 @@ Public Class DTSettingTests
         Return dir
     End Function
 
-    ' Every text box and check box ConfigSave writes comes back through ConfigLoad into a new form.
+    ' Every text box and check box ConfigSave writes comes back through ConfigLoad into a new form,
+    ' a value with & as typed.
     <Fact>
     Public Sub ConfigSaveThenLoadRoundTrip()
         Dim dir = NewDir()
@@ -63,7 +64,7 @@ Public Class DTSettingTests
             Dim i = 0
             For Each c In All(form)
                 i += 1
-                If TypeOf c Is TextBox Then c.Text = c.Name & "\值" & i : saved(c.Name) = c.Text
+                If TypeOf c Is TextBox Then c.Text = c.Name & "\值&" & i : saved(c.Name) = c.Text
                 If TypeOf c Is CheckBox Then CType(c, CheckBox).Checked = (i Mod 2 = 0) : saved(c.Name) = CStr(i Mod 2 = 0)
             Next
             Assert.Equal({"鼎太播客提示：|保存成功！"}, Run(form, dir, "ConfigSave"))

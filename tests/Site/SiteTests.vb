@@ -62,6 +62,15 @@ Public Class SiteTests
         Dim init As String = Browser.Send("/PlayerHandler.ashx?type=player&func=init&id=" & id)
         Assert.Contains("""Dig"":1", init)
         Assert.Contains("""TotalView"":1", init)
+        ' A view in a new week restarts the week count, also after a view late on the Sunday before.
+        Dim lastSunday As Date = Date.Today.AddDays(-((Date.Today.DayOfWeek + 6) Mod 7) - 1).AddSeconds(86399)
+        SiteClient.Sql("UPDATE dbo.DT_Media_List SET WeekView = 5, LastView = @p0 WHERE ID = @p1", lastSunday, id)
+        Assert.Equal("success", Browser.Send("/PlayerHandler.ashx?type=player&id=" & id))
+        Assert.Equal(1, CInt(SiteClient.Sql("SELECT WeekView FROM dbo.DT_Media_List WHERE ID = @p0", id)))
+        Dim hd As String = SiteClient.Sql("INSERT INTO dbo.DT_HDMedia_List (ID2, UserName, Name, IsApproved, IsConverted, WeekView, LastView) VALUES (@p0, 'admin', @p1, 1, 1, 5, @p2); SELECT ID FROM dbo.DT_HDMedia_List WHERE ID2 = @p0",
+                                          Guid.NewGuid, name, lastSunday).ToString()
+        Assert.Equal("success", Browser.Send("/PlayerHandler.ashx?type=hdplayer&id=" & hd))
+        Assert.Equal(1, CInt(SiteClient.Sql("SELECT WeekView FROM dbo.DT_HDMedia_List WHERE ID = @p0", hd)))
 
         Assert.Equal("1", Browser.Send("/SubmitCommentHandler.ashx", SiteClient.Form("type", "player", "id", id, "name", "admin", "msg", "好看 ""\" & vbLf & name, "pageSize", "10")))
         Assert.Contains("好看 \""\\\n" & name, Browser.Send("/playerCommentdataservice.ashx?type=player&page=1&pageSize=10&id=" & id))
@@ -83,12 +92,15 @@ Public Class SiteTests
         Dim owner As String = "o" & Guid.NewGuid.ToString("N").Substring(0, 9)
         Dim p As String = "/PlayerHandler.ashx?type=player&id=" & AddMedia(owner, owner, False, Guid.Empty, 0)
         Assert.Equal("视频未审核,不能播放!", Browser.Send(p))
-        Assert.Equal("True", Browser.Send(p & "&func=collect&username=admin&url=%2Fhtml%2Fplayer%2Fp.htm"))
-        Assert.Equal("该视频您已经收藏过了!", Browser.Send(p & "&func=collect&username=admin&url=%2Fhtml%2Fplayer%2Fp.htm"))
-        Assert.Equal("您不能添加自己为好友!", Browser.Send(p & "&func=friend&username=" & owner))
-        Assert.Equal("True", Browser.Send(p & "&func=friend&username=admin"))
-        Assert.Equal("True", Browser.Send(p & "&func=point&val=4&username=admin"))
-        Assert.Equal("您已经对此视频打过分了!", Browser.Send(p & "&func=point&val=5&username=admin"))
+        ' The member is the signed-in one, not a name in the request.
+        Dim m As New SiteMember
+        Assert.Equal("True", m.Send(p & "&func=collect&url=%2Fhtml%2Fplayer%2Fp.htm"))
+        Assert.Equal("该视频您已经收藏过了!", m.Send(p & "&func=collect&url=%2Fhtml%2Fplayer%2Fp.htm"))
+        Assert.Equal("您不能添加自己为好友!", m.Send("/PlayerHandler.ashx?type=player&func=friend&id=" & AddMedia(m.Name, m.Name, False, Guid.Empty, 0)))
+        Assert.Equal("True", m.Send(p & "&func=friend"))
+        Assert.Equal(m.Name, SiteClient.Sql("SELECT UserName FROM DT_Friends WHERE FriendName = @p0", owner))
+        Assert.Equal("True", m.Send(p & "&func=point&val=4"))
+        Assert.Equal("您已经对此视频打过分了!", m.Send(p & "&func=point&val=5"))
         Assert.Contains("""Point"":4,""PointCount"":1", Browser.Send(p & "&func=init"))
     End Sub
 

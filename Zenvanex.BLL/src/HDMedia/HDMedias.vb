@@ -151,12 +151,13 @@ Namespace HDMedia
                     media.TodayView = 1
                 End If
                 ' The numeric DayOfWeek string is converted to an Integer, and AddDays(1 - wd)
-                ' moves to Monday with the time of day kept. For example, Wednesday is wd=3, so
-                ' AddDays(-2).
+                ' moves to midnight of Monday. For example, Wednesday is wd=3, so AddDays(-2);
+                ' Sunday (0) counts as 7, so its Monday is six days back.
                 Dim wd As Integer = ndate.DayOfWeek.ToString("d")
+                If wd = 0 Then wd = 7
                 Dim newWeek As DateTime
-                newWeek = ndate.AddDays(1 - wd)
-                Dim span As TimeSpan = ldate.Subtract(newWeek)
+                newWeek = ndate.Date.AddDays(1 - wd)
+                Dim span As TimeSpan = ldate.Date.Subtract(newWeek)
                 ' The week count continues only while span.Days is between 0 and 6. Otherwise it
                 ' restarts at 1.
                 media.WeekView = IIf(span.Days < 7 And span.Days > -1, media.WeekView + 1, 1)

@@ -300,18 +300,18 @@ Namespace Media
                     _media.TodayView = 1
                 End If
                 ' ToString("d") on DayOfWeek gives its number, from Sunday = 0 to Saturday = 6. On
-                ' a Wednesday dayIndex is 3 and firstDayOfWeek is two days back, on Monday. On a
-                ' Sunday it is 0 and the result is the next day.
+                ' a Wednesday dayIndex is 3 and firstDayOfWeek is two days back, on Monday. A
+                ' Sunday counts as 7, so its Monday is six days back.
                 Dim dayIndex As Integer = CInt(nowDate.DayOfWeek.ToString("d"))
+                If dayIndex = 0 Then dayIndex = 7
                 '这星期的第一天
-                Dim firstDayOfWeek As DateTime = nowDate.AddDays(1 - dayIndex)
+                Dim firstDayOfWeek As DateTime = nowDate.Date.AddDays(1 - dayIndex)
                 '上次访问的时间距离这星期的第一天的时间间隔
-                Dim spanValue As TimeSpan = lastVisit.Subtract(firstDayOfWeek)
-                ' WeekView grows while the last view lies 0 to 6 whole days after firstDayOfWeek;
-                ' otherwise it restarts at 1. Example: now is Wednesday 15:00, so firstDayOfWeek
-                ' is Monday 15:00. A last view on Tuesday 10:00 gives Days 0, so WeekView + 1.
-                ' Days truncates toward zero, so a last view less than a day before firstDayOfWeek
-                ' also gives 0.
+                Dim spanValue As TimeSpan = lastVisit.Date.Subtract(firstDayOfWeek)
+                ' WeekView grows while the last view lies 0 to 6 whole days after firstDayOfWeek,
+                ' midnight of Monday; otherwise it restarts at 1. Example: now is Wednesday 15:00,
+                ' so firstDayOfWeek is Monday 0:00. A last view on Tuesday 10:00 gives Days 1, so
+                ' WeekView + 1; one on the Sunday before gives Days -1, so WeekView is 1.
                 _media.WeekView = CInt(IIf(spanValue.Days < 7 And spanValue.Days > -1, _media.WeekView + 1, 1))
 
                 ' A different month (or year) restarts MonthView at 1.
