@@ -163,7 +163,7 @@ Public Class SqlOperation
                 For Each obj In inParameters.Params
                     Dim Param As SqlParam = obj
                     If Param.FunType = SqlFunType.EXEC Then
-                        cmd.Parameters.Add(New SqlParameter(Param.Name, Param.Value) With {.Direction = ParameterDirection.InputOutput})
+                        cmd.Parameters.Add(New SqlParameter(Param.Name, Param.Value))
                     End If
                 Next
                 cmd.Parameters.Add(New SqlParameter("@ReturnValue", SqlDbType.Int) With {.Direction = ParameterDirection.ReturnValue})
