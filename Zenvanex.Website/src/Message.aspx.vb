@@ -18,7 +18,7 @@ Public Class Message
         _msg = Zenvanex.BLL.Message.Provider.NewMessage
         _msg.ID = New Guid(_id)
         Zenvanex.BLL.Message.Provider.Messages.Data = _msg
-        If Zenvanex.BLL.Message.Provider.Messages.SelectSingleInstance AndAlso String.Equals(_msg.ReceiveUserName, If(__AdminDebug, __AdminName, User.Identity.Name), StringComparison.OrdinalIgnoreCase) Then
+        If Zenvanex.BLL.Message.Provider.Messages.SelectSingleInstance AndAlso IsReceiver(_msg) Then
             _msg = Zenvanex.BLL.Message.Provider.Messages.Data
         Else
             Zenvanex.Web.MsgBox.Show(Page, Me.GetType(), "查询失败！")
@@ -33,6 +33,13 @@ Public Class Message
         Zenvanex.BLL.Message.Provider.Messages.Data = _msg
         Zenvanex.BLL.Message.Provider.Messages.UpdateInstance(True)
     End Sub
+    ''' <summary>
+    ''' Only the receiver (or the debug administrator, as in MessageList) reads and deletes a message.
+    ''' </summary>
+    Private Function IsReceiver(ByVal msg As Zenvanex.BLL.Message.Message) As Boolean
+        Return String.Equals(msg.ReceiveUserName, If(__AdminDebug, __AdminName, User.Identity.Name), StringComparison.OrdinalIgnoreCase)
+    End Function
+
     Private Sub receive_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles receive.ServerClick
         _id = lblid.Text
         If _id = "" Then
@@ -57,7 +64,7 @@ Public Class Message
         _msg = Zenvanex.BLL.Message.Provider.NewMessage
         _msg.ID = New Guid(_id)
         Zenvanex.BLL.Message.Provider.Messages.Data = _msg
-        If Zenvanex.BLL.Message.Provider.Messages.SelectSingleInstance AndAlso String.Equals(_msg.ReceiveUserName, If(__AdminDebug, __AdminName, User.Identity.Name), StringComparison.OrdinalIgnoreCase) AndAlso Zenvanex.BLL.Message.Provider.Messages.DeleteInstance(True) Then
+        If Zenvanex.BLL.Message.Provider.Messages.SelectSingleInstance AndAlso IsReceiver(_msg) AndAlso Zenvanex.BLL.Message.Provider.Messages.DeleteInstance(True) Then
             Zenvanex.Web.MsgBox.ShowAndRedirect(Page, Me.GetType(), "删除成功！", "MessageList.aspx")
             Return
         End If

@@ -38,10 +38,10 @@ var Player = {
     },
     ding: function () { Player.handler({ func: "ding" }, Player.figures); },
     cai: function () { Player.handler({ func: "cai" }, Player.figures); },
-    // collect, friend and point are the signed-in member's: the handler takes the name.
+    // collect, friend and point are the signed-in member's: the handler takes the name from the sign-in.
     act: function (func, o, ok) {
         if (Player.user == "") { Player.say("请先登录"); return; }
-        o.func = func; o.username = Player.user;
+        o.func = func;
         Player.handler(o, function (t) { Player.say(t == "True" ? ok : t); Player.figures(); });
     },
     collect: function () { Player.act("collect", { url: location.pathname }, "收藏成功"); },
