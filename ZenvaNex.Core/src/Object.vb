@@ -83,11 +83,11 @@ Public Module [Object]
             End If
         Next
 
-        ' Child elements take precedence. If any were produced, the root is written as an element
-        ' and the collected attributes are not used. Otherwise a self-closing root carries the
-        ' attributes. With neither, an empty string is returned.
+        ' The root carries the collected attributes. With child elements it is written as an
+        ' element around them; otherwise it is self-closing. With neither, an empty string is
+        ' returned.
         If Not String.IsNullOrEmpty(str1.ToString) Then
-            Return "<" & rootName & ">" & vbCrLf & _
+            Return "<" & rootName & attr & ">" & vbCrLf & _
                    str1.ToString & vbCrLf & _
                    "</" & rootName & ">"
         ElseIf Not String.IsNullOrEmpty(attr) Then

@@ -70,7 +70,7 @@ Public Class SqlOperation
             Return _whereParams
         End Get
         Set(ByVal value As ArrayList)
-            _whereParams.Clear()
+            If value IsNot _whereParams Then _whereParams.Clear()
             _whereParams = value
         End Set
     End Property
@@ -467,7 +467,7 @@ Public Class SqlOperation
                         If dfname = _cName Then
                             Select Case dataAttr.FieldType
                                 Case DataType.Field
-                                    item.SetValue(idata, dt.Rows(0)(_cName))
+                                    If Not IsDBNull(dt.Rows(0)(_cName)) Then item.SetValue(idata, dt.Rows(0)(_cName))
                                     Exit For
                                 Case Else
                                     Continue For

@@ -27,7 +27,7 @@ Public Class SqlParams
     End Sub
 
     Public Sub AddWhereParams(ByRef params As ArrayList)
-        _whereParams.Clear()
+        If params IsNot _whereParams Then _whereParams.Clear()
         _whereParams = params
     End Sub
 

@@ -38,3 +38,17 @@ Public Class DateTests
         Assert.False(ZenvaNex.Date.IsEmpty(New DateTime(1900, 1, 1, 0, 0, 1)))
     End Sub
 End Class
+
+Public Class ObjectTests
+    Public Class MixedXml
+        <ZenvaNex.ComponentModel.Xml(True, ZenvaNex.ComponentModel.XmlPropertyType.Attribute)> Public Property Id As String = "7"
+        <ZenvaNex.ComponentModel.Xml(True, ZenvaNex.ComponentModel.XmlPropertyType.Tag)> Public Property Name As String = "a&b"
+    End Class
+
+    <Fact>
+    Public Sub ToXmlKeepsRootAttributesBesideChildElements()
+        Dim xml = ZenvaNex.Object.ToXml(New MixedXml())
+        Assert.StartsWith("<MixedXml Id=""7"">", xml)
+        Assert.Contains("<Name>a&amp;b</Name>", xml)
+    End Sub
+End Class
